@@ -1,0 +1,57 @@
+Partial Class UwmMain
+    Inherits ISH.PlugInLib.AbstractPlugInUC
+
+    Friend WithEvents toolTipMain As System.Windows.Forms.ToolTip
+    Friend WithEvents errPro As System.Windows.Forms.ErrorProvider
+    Friend WithEvents DataGridViewImageColumn1 As System.Windows.Forms.DataGridViewImageColumn
+    Friend WithEvents panMain As System.Windows.Forms.Panel
+    Friend WithEvents tabMain As System.Windows.Forms.TabControl
+    Friend WithEvents tpLiegList As System.Windows.Forms.TabPage
+    Friend WithEvents tpDesign As System.Windows.Forms.TabPage
+    Friend WithEvents panNoDataSource As System.Windows.Forms.Panel
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents panTop As System.Windows.Forms.Panel
+    Friend WithEvents dgInv As ISH.ISH_DataGridView
+    Friend WithEvents lblFilter As System.Windows.Forms.Label
+    Friend WithEvents txtFilter As System.Windows.Forms.TextBox
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents picFilter As System.Windows.Forms.PictureBox
+    Friend WithEvents cmnuKU As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuSelectAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeselectAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInvert As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents panList As System.Windows.Forms.Panel
+    Friend WithEvents cmdRechtsregister As System.Windows.Forms.Button
+    Friend WithEvents cmdImport As System.Windows.Forms.Button
+    Friend WithEvents cmdCopyJahr As System.Windows.Forms.Button
+    Friend WithEvents chkAnzeige As System.Windows.Forms.CheckBox
+    Friend WithEvents cmdVerwaltung As System.Windows.Forms.Button
+    Friend WithEvents cmsVerwaltung As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cmsBezeichnungAnpassen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsKorrBearbeiter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsKorrQuittierung As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsImportRechtsreg2011 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FlowLayoutPanel1 As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents cmnuAbschließendeNamen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents colSelected As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents colInventarnr As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colAnlage As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colBezeichnung As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colAnz As ISH.ISH_LinkColumn
+    Friend WithEvents colRefRegister As ISH.ISH_LinkColumn
+    Friend WithEvents colZuw As System.Windows.Forms.DataGridViewImageColumn
+    Friend WithEvents colSpan As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents cmnuQuittiertBereinigen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmnBearbeiterBereinigen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsImportRechtsreg2012 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmnProzesseNeu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmnuImportRechtsregister2013 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmnuAktivePers As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmnuUeberprufefung As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn4 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents cmnuImportRechtsregister2014 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmnuImportRechtsregister2015 As ToolStripMenuItem
+End Class
