@@ -3,15 +3,15 @@ Imports System.Windows.Controls
 Imports System.Windows.Media
 Imports System.Windows.Data
 Imports System.Data
-Imports ISH
-Imports ISH.BLL
+Imports TORTERIO
+Imports TORTERIO.BLL
 Imports System.Xml
-Imports ISH.CL
+Imports TORTERIO.CL
 
 Public Class CatalogGrid
     Inherits Grid
 
-    Private m_ds As ISH.XMLStructure.ISHDataSource
+    Private m_ds As ISH.XMLStructure.TORTERIODataSource
     Private m_SecPol As LROOESecurityPolicy
     Private m_Catalog As DataRow
     Private m_Public As Boolean
@@ -60,7 +60,7 @@ Public Class CatalogGrid
         m_userid = LROOESecurityProvider.CurrentUser.ID
     End Sub
 
-    Public Sub Fill(CatalogId As Integer, ds As ISH.XMLStructure.ISHDataSource)
+    Public Sub Fill(CatalogId As Integer, ds As ISH.XMLStructure.TORTERIODataSource)
         m_ds = ds
         Me.Children.Clear()
         m_Catalog = FMUmweltLayer.SelectCatalog(CatalogId, ds)
@@ -603,7 +603,7 @@ Public Class CatalogGrid
         ' The document categories are prepared before the dialog opens.
         FMUmweltLayer.AddDocCategories(m_ds)
 
-        Dim tfDoc As New LROOE.FDoc(m_ds, _
+        Dim tfDoc As New DRARALIO.FDoc(m_ds, _
                                     UwmMain.PManager, _
                                     801, _
                                     10, _

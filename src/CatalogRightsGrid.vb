@@ -1,12 +1,12 @@
 Imports System.Windows.Controls
 Imports System.ComponentModel
-Imports ISH.BLL
-Imports ISH.BLL.Uwm
+Imports TORTERIO.BLL
+Imports TORTERIO.BLL.Uwm
 Imports System.Windows
 Imports System.Windows.Data
 Imports System.Windows.Media
-Imports ISH.LogHandler
-Imports ISH.Wpf.Common
+Imports TORTERIO.LogHandler
+Imports TORTERIO.Wpf.Common
 
 ''' <summary>
 ''' Editable grid for one legal register. Row 0 holds the column headers. Below it, each group row
@@ -18,7 +18,7 @@ Public Class CatalogRightsGrid
     Inherits Grid
     Public Const MAX_NAMES As Integer = 10
 
-    Private m_ds As ISH.XMLStructure.ISHDataSource
+    Private m_ds As ISH.XMLStructure.TORTERIODataSource
 
     Private m_SecPol As LROOESecurityPolicy
     Private m_SecPolRechtsregister As LROOESecurityPolicy
@@ -212,7 +212,7 @@ Public Class CatalogRightsGrid
     ''' m_ItemsDomain first, because a leftover key makes Dictionary.Add throw. AddOGroup's empty
     ''' Catch would then drop that group without a message.
     ''' </summary>
-    Public Sub Fill(ByVal RechtsregisterId As Integer, ds As ISH.XMLStructure.ISHDataSource)
+    Public Sub Fill(ByVal RechtsregisterId As Integer, ds As ISH.XMLStructure.TORTERIODataSource)
         m_ds = ds
         m_CatalogID = RechtsregisterId
 
@@ -867,7 +867,7 @@ Public Class CatalogRightsGrid
 
             tUGruppe.BorderThickness = New Thickness(1)
             tUGruppe.BorderBrush = Brushes.Black
-            tUGruppe.Background = New SolidColorBrush(System.Windows.Media.Color.FromArgb(ISH.ISH_Theming.Theming.CurrentTheme.IndicatorColorOrange.A, ISH.ISH_Theming.Theming.CurrentTheme.IndicatorColorOrange.R, ISH.ISH_Theming.Theming.CurrentTheme.IndicatorColorOrange.G, ISH.ISH_Theming.Theming.CurrentTheme.IndicatorColorOrange.B))
+            tUGruppe.Background = New SolidColorBrush(System.Windows.Media.Color.FromArgb(ISH.TORTERIO_Theming.Theming.CurrentTheme.IndicatorColorOrange.A, ISH.TORTERIO_Theming.Theming.CurrentTheme.IndicatorColorOrange.R, ISH.TORTERIO_Theming.Theming.CurrentTheme.IndicatorColorOrange.G, ISH.TORTERIO_Theming.Theming.CurrentTheme.IndicatorColorOrange.B))
             tUGruppe.Padding = New Thickness(11, 1, 1, 1)
             tUGruppe.VerticalContentAlignment = VerticalAlignment.Center
             SetFont(tUGruppe, "Arial", 12, FontWeights.Bold)
@@ -1540,7 +1540,7 @@ Public Class CatalogRightsGrid
         End If
 
         '28.05.2024 Die Version im cloudData für UmwRR Dokumente kommt aus dem Layer. Finma_CategoryID =802
-        Dim frmDoc As New ISH.BLL.LROOE.FDoc(m_ds, UwmMain.PManager, 802, MAX_NAMES, RKVId, AllowWrite())
+        Dim frmDoc As New ISH.BLL.DRARALIO.FDoc(m_ds, UwmMain.PManager, 802, MAX_NAMES, RKVId, AllowWrite())
         '17.11.22
         frmDoc.DocServerPath = DocServerLib.DocServer.SettingDocServerPath
         frmDoc.DocServerTimeOut = DocServerLib.DocServer.SettingDocServerTimeOut

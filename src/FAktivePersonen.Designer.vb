@@ -30,7 +30,7 @@ Partial Class FAktivePersonen
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.Panel2 = New System.Windows.Forms.Panel()
-        Me.dgStammdaten = New ISH.ISH_DataGridView()
+        Me.dgStammdaten = New ISH.TORTERIO_DataGridView()
         Me.FlowLayoutPanel2 = New System.Windows.Forms.FlowLayoutPanel()
         Me.cmbRechtsregdef = New System.Windows.Forms.ComboBox()
         Me.cmdAuswertung = New System.Windows.Forms.Button()
@@ -92,7 +92,7 @@ Partial Class FAktivePersonen
         '
         Me.Panel2.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Panel2.BackColor = ISH.ISH_Theming.Theming.CurrentTheme.AccentColor
+        Me.Panel2.BackColor = ISH.TORTERIO_Theming.Theming.CurrentTheme.AccentColor
         Me.TableLayoutPanel1.SetColumnSpan(Me.Panel2, 2)
         Me.Panel2.Location = New System.Drawing.Point(3, 33)
         Me.Panel2.Name = "Panel2"
@@ -385,7 +385,7 @@ End Sub
     Friend WithEvents Label1 As Label
     Friend WithEvents cmdClose As Button
     Friend WithEvents FlowLayoutPanel1 As FlowLayoutPanel
-    Friend WithEvents dgStammdaten As ISH.ISH_DataGridView
+    Friend WithEvents dgStammdaten As ISH.TORTERIO_DataGridView
     Friend WithEvents Panel2 As Panel
     Friend WithEvents FlowLayoutPanel2 As FlowLayoutPanel
     Friend WithEvents cmdAuswertung As System.Windows.Forms.Button

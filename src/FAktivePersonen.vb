@@ -1,8 +1,8 @@
-Imports ISH
-Imports ISH.XMLStructure
-Imports ISH.BLL.Persons
+Imports TORTERIO
+Imports TORTERIO.XMLStructure
+Imports TORTERIO.BLL.Persons
 Imports System.Windows.Forms
-Imports ISH.BLL
+Imports TORTERIO.BLL
 
 ''' <summary>
 ''' Lists person assignments (responsible party or editor) on the items of one legal register and
@@ -13,13 +13,13 @@ Public Class FAktivePersonen
     ''' <summary>
     ''' Every read and write of this form goes through this data source.
     ''' </summary>
-    Dim m_ds As ISH.XMLStructure.ISHDataSource
+    Dim m_ds As ISH.XMLStructure.TORTERIODataSource
     ''' <summary>
     ''' Holds the table most recently bound to the grid; it is replaced on each evaluation.
     ''' </summary>
     Dim m_dt As DataTable
 
-    Public Sub New(ByVal ds As ISHDataSource)
+    Public Sub New(ByVal ds As TORTERIODataSource)
         MyBase.New()
 
         ' Dieser Aufruf ist für den Designer erforderlich.

@@ -30,7 +30,7 @@ Partial Class FSortierung
         Me.cmdAbschliessen = New System.Windows.Forms.Button()
         Me.cmdSave = New System.Windows.Forms.Button()
         Me.cmdClose = New System.Windows.Forms.Button()
-        Me.dgStammdaten = New ISH.ISH_DataGridView()
+        Me.dgStammdaten = New ISH.TORTERIO_DataGridView()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.TableLayoutPanel2.SuspendLayout()
         CType(Me.dgStammdaten, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -160,6 +160,6 @@ Partial Class FSortierung
     Friend WithEvents cmdAbschliessen As Button
     Friend WithEvents cmdSave As Button
     Friend WithEvents cmdClose As Button
-    Friend WithEvents dgStammdaten As ISH.ISH_DataGridView
+    Friend WithEvents dgStammdaten As ISH.TORTERIO_DataGridView
     Friend WithEvents Label1 As Label
 End Class

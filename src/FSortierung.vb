@@ -1,8 +1,8 @@
 Public Class FSortierung
 
-    Private m_ds As ISH.XMLStructure.ISHDataSource
+    Private m_ds As ISH.XMLStructure.TORTERIODataSource
     Private m_RechtsregisterDefID As Integer
-    Sub New(ByVal ds As ISH.XMLStructure.ISHDataSource, ByVal RechtsRegID As Integer)
+    Sub New(ByVal ds As ISH.XMLStructure.TORTERIODataSource, ByVal RechtsRegID As Integer)
 
         ' This call is required by the designer.
         InitializeComponent()

@@ -29,7 +29,7 @@ Partial Class FZuweisung
         Dim DataGridViewCellStyle2 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Me.cmbToDef = New System.Windows.Forms.ComboBox()
         Me.cmbFromDef = New System.Windows.Forms.ComboBox()
-        Me.dgZuweisung = New ISH.ISH_DataGridView()
+        Me.dgZuweisung = New ISH.TORTERIO_DataGridView()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.cmdClose = New System.Windows.Forms.Button()
@@ -299,7 +299,7 @@ Partial Class FZuweisung
 
     Friend WithEvents cmbToDef As System.Windows.Forms.ComboBox
     Friend WithEvents cmbFromDef As System.Windows.Forms.ComboBox
-    Friend WithEvents dgZuweisung As ISH.ISH_DataGridView
+    Friend WithEvents dgZuweisung As ISH.TORTERIO_DataGridView
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents cmdClose As System.Windows.Forms.Button

@@ -1,9 +1,9 @@
-Imports ISH
+Imports TORTERIO
 Imports System.Data.Common
 
 Public Class FZuweisung
-    Private m_ds As XMLStructure.ISHDataSource
-    Public Sub New(ds As XMLStructure.ISHDataSource)
+    Private m_ds As XMLStructure.TORTERIODataSource
+    Public Sub New(ds As XMLStructure.TORTERIODataSource)
 
         ' Dieser Aufruf ist für den Designer erforderlich.
         InitializeComponent()

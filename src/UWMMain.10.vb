@@ -1,11 +1,11 @@
-Imports ISH
-Imports ISH.PlugInLib.PlugInManager
-Imports ISH.XMLStructure
-Imports ISH.XMLStructure.ISHDataSource
+Imports TORTERIO
+Imports TORTERIO.PlugInLib.PlugInManager
+Imports TORTERIO.XMLStructure
+Imports TORTERIO.XMLStructure.TORTERIODataSource
 Imports System.Data.Common
 Imports System.Data.SqlClient
-Imports ISH.Wpf.Common
-Imports ISH.BLL
+Imports TORTERIO.Wpf.Common
+Imports TORTERIO.BLL
 
 Partial Public Class UwmMain
     Inherits ISH.PlugInLib.AbstractPlugInUC
@@ -21,7 +21,7 @@ Partial Public Class UwmMain
 
 
             Dim catalogid As Integer = 1593
-            Dim ds As ISHDataSource = m_datasource
+            Dim ds As TORTERIODataSource = m_datasource
             Dim ObjektverantwortlicherText As String = "Objektverantwortlicher"
 
             Dim LiegID As String = ""
@@ -327,7 +327,7 @@ Partial Public Class UwmMain
     ''' pointed at it.
     ''' </summary>
     Private Sub SpeichernVirtuellePersonen(ByVal tcatalogid As Integer, ByVal tLiegIDRechts As String)
-        Dim ds As ISHDataSource = m_datasource
+        Dim ds As TORTERIODataSource = m_datasource
         Dim msg As String = ""
         Dim ObjektverantwortlicherText As String = "Objektverantwortlicher"
 
@@ -470,7 +470,7 @@ Partial Public Class UwmMain
     ''' True when a person of type 11500 exists with this vnam and with dort equal to rkvid. rkvid
     ''' is either a site id or "site-object".
     ''' </summary>
-    Private Function FMSPersonExistsVirtuelleAutomAnlage(ds As ISHDataSource, rkvid As String, Kategorie As String) As Boolean
+    Private Function FMSPersonExistsVirtuelleAutomAnlage(ds As TORTERIODataSource, rkvid As String, Kategorie As String) As Boolean
         Dim Sql2 As String = "select * from t_fms_person" & vbCrLf
         Sql2 += "where dort = '" & SqlText(rkvid) & "'" & vbCrLf
         Sql2 += "and vnam='" & SqlText(Kategorie) & "'" & vbCrLf

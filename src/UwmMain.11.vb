@@ -1,13 +1,13 @@
 Imports CommonUIControls
-Imports ISH
-Imports ISH.BLL
-Imports ISH.Generic
-Imports ISH.Interfaces
-Imports ISH.Model
-Imports ISH.PlugInLib
-Imports ISH.Utilites.Clipboard
-Imports ISH.Wpf.Common
-Imports ISH.XMLStructure
+Imports TORTERIO
+Imports TORTERIO.BLL
+Imports TORTERIO.Generic
+Imports TORTERIO.Interfaces
+Imports TORTERIO.Model
+Imports TORTERIO.PlugInLib
+Imports TORTERIO.Utilites.Clipboard
+Imports TORTERIO.Wpf.Common
+Imports TORTERIO.XMLStructure
 Imports PMRuntime.ClientInterface
 
 Partial Public Class UwmMain

@@ -1,9 +1,9 @@
 Option Explicit On
 
-Imports ISH.BLL
-Imports ISH.Parsers
-Imports ISH.PlugInLib
-Imports ISH.XMLStructure
+Imports TORTERIO.BLL
+Imports TORTERIO.Parsers
+Imports TORTERIO.PlugInLib
+Imports TORTERIO.XMLStructure
 Imports System.Data.Common
 
 Partial Public Class UwmMain
@@ -31,7 +31,7 @@ Partial Public Class UwmMain
             ' Throws when no catalog is selected. The handler reports it and nothing is changed.
             Dim catID As Integer = CInt(cmbKataloge.ComboBox.SelectedValue)
 
-            Dim ds As ISHDataSource = m_datasource
+            Dim ds As TORTERIODataSource = m_datasource
             Dim rkvid As String = ""
             Dim ObjID As String = ""
             Dim liegid As String = ""

@@ -11,7 +11,7 @@ Partial Class UwmMain
     Friend WithEvents panNoDataSource As System.Windows.Forms.Panel
     Friend WithEvents Label38 As System.Windows.Forms.Label
     Friend WithEvents panTop As System.Windows.Forms.Panel
-    Friend WithEvents dgInv As ISH.ISH_DataGridView
+    Friend WithEvents dgInv As ISH.TORTERIO_DataGridView
     Friend WithEvents lblFilter As System.Windows.Forms.Label
     Friend WithEvents txtFilter As System.Windows.Forms.TextBox
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
@@ -37,8 +37,8 @@ Partial Class UwmMain
     Friend WithEvents colInventarnr As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents colAnlage As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents colBezeichnung As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents colAnz As ISH.ISH_LinkColumn
-    Friend WithEvents colRefRegister As ISH.ISH_LinkColumn
+    Friend WithEvents colAnz As ISH.TORTERIO_LinkColumn
+    Friend WithEvents colRefRegister As ISH.TORTERIO_LinkColumn
     Friend WithEvents colZuw As System.Windows.Forms.DataGridViewImageColumn
     Friend WithEvents colSpan As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents cmnuQuittiertBereinigen As System.Windows.Forms.ToolStripMenuItem

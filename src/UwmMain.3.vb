@@ -175,13 +175,13 @@ Partial Public Class UwmMain
     End Sub
 #Region "public functions"
 
-    Public Overrides Sub GraphDocChanged(GraphDoc As ISHGDocument)
+    Public Overrides Sub GraphDocChanged(GraphDoc As TORTERIOGDocument)
     End Sub
 
     Public Overrides Sub InitializeContainerForm()
     End Sub
 
-    Public Overrides Function InitializePlugIn(GraphDoc As ISHGDocument, CurrXMLDoc As XMLDoc) As Boolean
+    Public Overrides Function InitializePlugIn(GraphDoc As TORTERIOGDocument, CurrXMLDoc As XMLDoc) As Boolean
     End Function
 
     Public Overrides Function ShutDownPlugIn() As Boolean

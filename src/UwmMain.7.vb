@@ -1,12 +1,12 @@
 Imports System.Windows.Forms
-Imports ISH
-Imports ISH.XMLStructure
-Imports ISH.BLL
-Imports ISH.BLL.PM.Parameters
+Imports TORTERIO
+Imports TORTERIO.XMLStructure
+Imports TORTERIO.BLL
+Imports TORTERIO.BLL.PM.Parameters
 
-Imports ISH.PM.Runtime.ClientInterface
+Imports TORTERIO.PM.Runtime.ClientInterface
 
-Imports ISH.PlugInLib
+Imports TORTERIO.PlugInLib
 
 Partial Public Class UwmMain
     Inherits ISH.PlugInLib.AbstractPlugInUC

@@ -1,19 +1,19 @@
-Imports ISH
-Imports ISH.BLL
-Imports ISH.Plugin.GENERAL
+Imports TORTERIO
+Imports TORTERIO.BLL
+Imports TORTERIO.Plugin.GENERAL
 
-Imports ISH.LayoutDesigner.GlobalTools
+Imports TORTERIO.LayoutDesigner.GlobalTools
 Imports ISH.LayoutDesigner.disp_list
-Imports ISH.XMLStructure
+Imports TORTERIO.XMLStructure
 Imports PMRuntime.ClientInterface
 
 Imports System.Xml.Serialization
 
 
-Imports ISH.XMLConvert
-Imports ISH.ClientInterface
+Imports TORTERIO.XMLConvert
+Imports TORTERIO.ClientInterface
 Imports Microsoft.VisualBasic.FileIO
-Imports ISH.Wpf.Common
+Imports TORTERIO.Wpf.Common
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement
 
 

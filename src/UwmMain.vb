@@ -1,22 +1,22 @@
 Imports GarlaRen.ISHMeldungAPI
 
 
-Imports ISH.XMLStructure
-Imports ISH.Localization
-Imports ISH.PlugInLib
+Imports TORTERIO.XMLStructure
+Imports TORTERIO.Localization
+Imports TORTERIO.PlugInLib
 Imports DocServerLib
 Imports LROOESecure
 Imports System.ComponentModel
-Imports ISH.BLL
+Imports TORTERIO.BLL
 Imports RKVView.BLL
 Imports XMLStructure
 Imports System.Windows.Forms
 Imports CommonUIControls
 Imports GarlaRen.LRZH.Abschliessung
-Imports ISH.BLL.ISHAbstrBO
-Imports ISH.BLL.ISHObject
-Imports ISH.Enums
-Imports ISH.Wpf.Common
+Imports TORTERIO.BLL.ISHAbstrBO
+Imports TORTERIO.BLL.ISHObject
+Imports TORTERIO.Enums
+Imports TORTERIO.Wpf.Common
 Imports System.Drawing
 
 Imports CommonReports
@@ -37,10 +37,10 @@ Partial Public Class UwmMain
     Public Const ProvidedName As String = "Umweltmanagement"
     Public Const ProvidedNameReg As String = "UmweltmanagementRechtsregister"
     Public Const ProvidedNameAlleAbschliessen As String = "UmweltmanagementAlleAbschliessen"
-    Private m_SelectedGraphNode As ISHGraphNode
+    Private m_SelectedGraphNode As TORTERIOGraphNode
     Private m_EventsEnabled As Boolean
 
-    Private m_datasource As ISHDataSource
+    Private m_datasource As TORTERIODataSource
     Private m_SecPolicy As LROOESecurityPolicy
     Private m_SecPolicyRechtsregister As LROOESecurityPolicy
 
@@ -61,7 +61,7 @@ Partial Public Class UwmMain
     ''' Unlike m_datasource, which is per instance, this data source is shared by all instances
     ''' and open to other classes.
     ''' </summary>
-    Public Shared p_ds As ISHDataSource
+    Public Shared p_ds As TORTERIODataSource
 
 #Region " Windows Form Designer generated code "
 
@@ -78,12 +78,12 @@ Partial Public Class UwmMain
     Friend WithEvents ImportRechtsregister2019ToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents PVAImportRechtsregisterToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents DataGridViewCheckBoxColumn1 As DataGridViewCheckBoxColumn
-    Friend WithEvents DataGridViewLinkColumn1 As ISH.ISH_LinkColumn
-    Friend WithEvents DataGridViewLinkColumn2 As ISH.ISH_LinkColumn
+    Friend WithEvents DataGridViewLinkColumn1 As ISH.TORTERIO_LinkColumn
+    Friend WithEvents DataGridViewLinkColumn2 As ISH.TORTERIO_LinkColumn
     Friend WithEvents cmbKataloge As ToolStripComboBox
     Friend WithEvents DatenAktualisierenToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ImportRechtsregister2020ToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents hlp As ISHHelpProvider
+    Friend WithEvents hlp As TORTERIO.BLL.TORTERIOHelpProvider
     Friend WithEvents ImportRechtsregister2021ToolStripMenuItem As ToolStripMenuItem
 
     ''' <summary>

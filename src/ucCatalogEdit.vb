@@ -6,7 +6,7 @@ Imports TORTERIO.XMLStructure
 
 Public Class ucCatalogEdit
     Private m_ds As TORTERIODataSource
-    Private m_SecPol As DRARALIO.DRARALIOSecurityPolicy
+    Private m_SecPol As DRARALIOSecurityPolicy
     Private m_CatalogId As Integer
     Private m_Public As Boolean
     Private m_CatalogGrid As CatalogGrid
@@ -31,7 +31,7 @@ Public Class ucCatalogEdit
         Dim liegBez As String
         Dim rowCatalog As DataRow = FMUmweltLayer.SelectCatalog(CatalogId, ds)
         m_RkvID = rowCatalog("IDT").ToString
-        m_SecPol = DRARALIO.Secure.DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend("Umweltmanagement", rowCatalog("IDT").ToString)
+        m_SecPol = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend("Umweltmanagement", rowCatalog("IDT").ToString)
         liegBez = FMLiegenschaftsLayer.GetLiegDaten(m_ds, rowCatalog("IDT"), True, True)
 
         Dim grid As New ucCatalogHeader
