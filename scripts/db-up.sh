@@ -7,7 +7,7 @@ DB=garlaren
 if ! pg_lsclusters -h 2>/dev/null | grep -q '^15 \+main '; then
     pg_createcluster 15 main --port 5432
 fi
-pg_ctlcluster 15 main start 2>/dev/null || pg_ctlcluster 15 main status >/dev/null
+pg_ctlcluster 15 main start >/dev/null 2>&1 || true
 for i in $(seq 1 30); do pg_isready -q -h localhost -p 5432 && break; sleep 1; done
 psql_su() { su postgres -c "psql -v ON_ERROR_STOP=1 -X -q -p 5432 $*"; }
 if [ -z "$(psql_su "-tAc \"select 1 from pg_roles where rolname='$DB'\"")" ]; then

@@ -92,7 +92,7 @@ INSERT INTO t_umw_items (autoid, berid, catalogid, catalogidref, catalogoid, cat
                          bemerkung, fromanlagen, cruid) VALUES
 (200, 230, 20, 10, 10, 20, 100, '1', '1', '§ 15 AWG 2002', 'Abfälle getrennt sammeln', 'Trennsystem', 'Dienststelle', '1000001;', '1000001;1000002;',
       '20241130', '20240930', NULL, '', 0, 1, NULL, 0, 1),
-(201, 230, 20, 10, 10, 20, 101, '2', '2', '§ 17 AWG 2002', 'Aufzeichnungen führen', 'Abfallbuch', NULL, '1000001;', '1000002;',
+(201, 230, 20, 10, 10, 20, 101, '2', '2', '§ 17 AWG 2002', 'Aufzeichnungen führen', 'Abfallbuch', NULL, '1000001;', '1000002;1000004;',
       '20241231', '20241130', NULL, '', 0, 1, NULL, 1, 1),
 (202, 230, 20, 10, 11, 21, 102, '3', '3', '§ 4 AVV', 'Gefährliche Abfälle kennzeichnen', NULL, NULL, '', '',
       '20240630', '20240531', NULL, '', 0, 1, NULL, 1, 1),

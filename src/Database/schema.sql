@@ -309,6 +309,14 @@ CREATE FUNCTION dbo.text_eq_int(text, integer) RETURNS boolean
     $$SELECT CASE WHEN btrim($1) ~ '^[+-]?[0-9]+(\.[0-9]*)?$' THEN btrim($1)::numeric = $2 ELSE false END$$;
 CREATE OPERATOR = (LEFTARG = text, RIGHTARG = integer, FUNCTION = dbo.text_eq_int);
 
+-- a 0/1 column compared with a Boolean parameter (isnull(b.Quittiert,0) = @p)
+CREATE FUNCTION dbo.int_eq_bool(integer, boolean) RETURNS boolean
+    LANGUAGE sql IMMUTABLE AS 'SELECT ($1 <> 0) = $2';
+CREATE OPERATOR = (LEFTARG = integer, RIGHTARG = boolean, FUNCTION = dbo.int_eq_bool, NEGATOR = <>);
+CREATE FUNCTION dbo.int_ne_bool(integer, boolean) RETURNS boolean
+    LANGUAGE sql IMMUTABLE AS 'SELECT ($1 <> 0) <> $2';
+CREATE OPERATOR <> (LEFTARG = integer, RIGHTARG = boolean, FUNCTION = dbo.int_ne_bool, NEGATOR = =);
+
 -- replace(list, 1000001, 1000002): numbers stand for their text
 CREATE FUNCTION replace(text, numeric, numeric) RETURNS text
     LANGUAGE sql IMMUTABLE AS 'SELECT replace($1, $2::text, $3::text)';

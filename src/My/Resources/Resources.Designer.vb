@@ -167,7 +167,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to In der Textbox sollen nur Buchstaben eingegeben werden..
+        '''  Looks up a localized string similar to Suchtext hier eingeben....
         '''</summary>
         Friend ReadOnly Property strFilterBox() As String
             Get

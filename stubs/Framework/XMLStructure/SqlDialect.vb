@@ -83,10 +83,11 @@ Namespace TORTERIO.XMLStructure
                     start = i + 1
                 End If
             Next
-            Dim tail As String = Regex.Replace(sql.Substring(orderBy.Index), "(?i)\b\w+\.\w+\b", Function(x)
-                                                                                                        Dim n As Integer = items.FindIndex(Function(s) s.Equals(x.Value, StringComparison.OrdinalIgnoreCase))
-                                                                                                        Return If(n < 0, x.Value, CStr(n + 1))
-                                                                                                    End Function)
+            Dim tail As String = Regex.Replace(sql.Substring(orderBy.Index), "(?i)\b\w+\.\w+\b",
+                Function(x)
+                    Dim n As Integer = items.FindIndex(Function(e) e.Equals(x.Value, StringComparison.OrdinalIgnoreCase))
+                    Return If(n < 0, x.Value, CStr(n + 1))
+                End Function)
             Return sql.Substring(0, orderBy.Index) & tail
         End Function
 
@@ -113,8 +114,7 @@ Namespace TORTERIO.XMLStructure
         ''' with the statements of the batch separated by semicolons.
         ''' </summary>
         Private Function TranslateTableVariables(ByVal sql As String) As String
-            Dim m As Match = s_TableVariable.Match(sql)
-            If Not m.Success Then Return sql
+            If Not s_TableVariable.IsMatch(sql) Then Return sql
             For Each tv As Match In s_TableVariable.Matches(sql)
                 Dim name As String = tv.Groups(1).Value
                 Dim columns As String = Regex.Replace(tv.Groups(2).Value, "(?i)\bnvarchar\b", "varchar")

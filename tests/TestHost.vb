@@ -1,0 +1,87 @@
+Imports System.Reflection
+
+''' <summary>
+''' Starts the plug-in through the host stand-in on a freshly loaded sample database, and answers the
+''' modal message boxes and dialogs that a job opens.
+''' </summary>
+Public Module TestHost
+    Private ReadOnly s_Root As String = FindRoot()
+
+    Private Function FindRoot() As String
+        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.File.Exists(IO.Path.Combine(dir, "scripts", "db-up.sh"))
+            dir = IO.Path.GetDirectoryName(dir.TrimEnd(IO.Path.DirectorySeparatorChar))
+        Loop
+        Return dir
+    End Function
+
+    ''' <summary>Drops and reloads the sample database.</summary>
+    Public Sub ResetDatabase()
+        Dim psi As New ProcessStartInfo("bash", "scripts/db-up.sh --reset") With {.WorkingDirectory = s_Root, .UseShellExecute = False}
+        Using p As Process = Process.Start(psi)
+            p.WaitForExit()
+            If p.ExitCode <> 0 Then Throw New InvalidOperationException("db-up.sh --reset failed")
+        End Using
+    End Sub
+
+    ''' <summary>Resets the database and starts the host with the plug-in; returns the shown container form.</summary>
+    Public Function StartHost() As Host.HostForm
+        ResetDatabase()
+        TORTERIO.LogHandler.ShowMessages = False
+        Dim form As Host.HostForm = Host.Program.Start()
+        form.Show()
+        Pump()
+        Return form
+    End Function
+
+    Public Function Plugin(ByVal form As Host.HostForm) As GarlaRen.UwmMain
+        Return CType(form.Tabs.TabPages(0).Controls(0), GarlaRen.UwmMain)
+    End Function
+
+    Public Sub Pump()
+        For i As Integer = 1 To 5
+            Application.DoEvents()
+        Next
+    End Sub
+
+    Public Function Query(ByVal sql As String) As DataTable
+        Return TORTERIO.XMLStructure.XMLProject.ActiveProject.GetDataSource("DRARALIO_SqlServer").RunQuery(sql)
+    End Function
+
+    ''' <summary>
+    ''' Runs an action that opens modal message boxes or dialogs, closing each with the next of the given
+    ''' results; returns the texts of the message boxes it closed.
+    ''' </summary>
+    Public Function Answering(ByVal action As Action, ParamArray results As DialogResult()) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Dim index As Integer = 0
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                    If Not known.Contains(f) AndAlso f.Visible AndAlso f.Modal Then
+                        known.Add(f)
+                        seen.Add(MessageText(f))
+                        f.DialogResult = If(index < results.Length, results(index), DialogResult.OK)
+                        index += 1
+                    End If
+                Next
+            End Sub
+        timer.Start()
+        Try
+            action()
+            Pump()
+        Finally
+            timer.Stop()
+            timer.Dispose()
+        End Try
+        Return seen
+    End Function
+
+    Private Function MessageText(ByVal f As Form) As String
+        Dim field As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+        If field IsNot Nothing Then Return CStr(field.GetValue(f))
+        Return f.Text
+    End Function
+End Module
