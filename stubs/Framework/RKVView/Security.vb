@@ -63,10 +63,15 @@ Namespace TORTERIO.RKVView
             Return New DRARALIOSecurityPolicy(100, True, True)
         End Function
 
-        ''' <summary>The policy of a key for one site (rkv id); without an own entry the key's policy holds.</summary>
+        ''' <summary>
+        ''' The policy of a key for one site or object (rkv id "liegid" or "liegid-objid"): an object without an
+        ''' own entry inherits its site's, a site without one the key's.
+        ''' </summary>
         Public Shared Function GetInheritedSecPolicyProjectDependend(ByVal key As String, ByVal rkvId As Object) As DRARALIOSecurityPolicy
             Dim policy As DRARALIOSecurityPolicy = Nothing
-            If Policies.TryGetValue(key & "." & Convert.ToString(rkvId), policy) Then Return policy
+            Dim id As String = Convert.ToString(rkvId)
+            If Policies.TryGetValue(key & "." & id, policy) Then Return policy
+            If id.Contains("-") AndAlso Policies.TryGetValue(key & "." & id.Split("-"c)(0), policy) Then Return policy
             Return GetInheritedSecPolicy(key)
         End Function
     End Class
