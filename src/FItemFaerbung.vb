@@ -236,8 +236,8 @@ Public Class FItemFaerbung
         Try
 
             For Each dr As DataGridViewRow In dgZuweisung.Rows
-                If Not IsDBNull(dr.Cells("colColorName").Tag) Then
-                    ' One update per row, keyed on autoid. Colour and keyword are always written
+                If dr.Cells("colUnterscheidung").Value = "I" Then
+                    ' One update per obligation row, keyed on autoid. Colour and keyword are always written
                     ' together, so the keyword is rewritten even when only the colour changed.
                     Dim insertUpateManager As New InsertUpateManager(m_ds, "T_UMW_ITEMS")
                     insertUpateManager.AddDataParameter("itemcolor", dr.Cells("colARGB").Value)

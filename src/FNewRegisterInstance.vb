@@ -71,6 +71,7 @@ Public Class FNewRegisterInstance
             Else
                 registerid = FMUmweltRechtsregisterLayer.InsertRechtsregisterIns(cbRechtsregisterdef.Text & " - " & CStr(numJahr.Value), tbBeschreibung.Text, m_rkvID, CInt(cbRechtsregisterdef.SelectedValue), m_uid, m_datasource)
             End If
+            If registerid = 0 Then Exit Sub
 
             'Füge die Register Positionen hinzu
             Dim sql As String

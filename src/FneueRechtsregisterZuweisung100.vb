@@ -183,6 +183,7 @@ Public Class FneueRechtsregisterZuweisung100
                 Else
                     newcatalogID = FMUmweltRechtsregisterLayer.InsertRechtsregisterIns(cbRechtsregisterdef.Text & " - " & numJahr.Value, tbBeschreibung.Text, Me.m_rkvID, Me.cbRechtsregisterdef.SelectedValue, Me.m_uid, Me.m_datasource)
                 End If
+                If newcatalogID = 0 Then Exit Sub
 
                 'Zuweisung Definition>Catalog (Ref)
                 sqlp = "select Itemb.*,ItemC.ItemDefID as itemdefid130,itemc.sortierung as SortierungFuerAbfrage from T_UMW_ITEMS ItemB" & vbNewLine
@@ -281,11 +282,10 @@ Public Class FneueRechtsregisterZuweisung100
                             For Each sValue As String In drRef("Verantwortung").ToString().Split(";")
                                 If Not sValue = String.Empty Then
                                     Call TORTERIO.BLL.FMPersonVirtuelle.GetZuweisungRealePersonen(Me.m_datasource, sValue, True, 1, objRealeS)
-                                    For Each element As String In objRealeS
-                                        real_ver += element & ";"
-                                    Next
-
                                 End If
+                            Next
+                            For Each element As String In objRealeS
+                                real_ver += element & ";"
                             Next
                             objInsert1.AddDataParameter("Verantwortung", real_ver)
                         End If
@@ -307,11 +307,10 @@ Public Class FneueRechtsregisterZuweisung100
                             For Each sValue As String In drRef("Bearbeiter").ToString().Split(";")
                                 If Not sValue = String.Empty Then
                                     Call TORTERIO.BLL.FMPersonVirtuelle.GetZuweisungRealePersonen(Me.m_datasource, sValue, True, 1, objRealeS)
-                                    For Each element As String In objRealeS
-                                        real_ver += element & ";"
-                                    Next
-
                                 End If
+                            Next
+                            For Each element As String In objRealeS
+                                real_ver += element & ";"
                             Next
                             objInsert1.AddDataParameter("Bearbeiter", real_ver)
                         End If
@@ -341,13 +340,13 @@ Public Class FneueRechtsregisterZuweisung100
                         'Erinnerung
                         If Me.cbErinnerung.SelectedValue = 2 Then
                             If Not drRef("Erinnerung") = dr("Erinnerung") Then
-                                If Not dr("termin").ToString = String.Empty Then
+                                If Not dr("Erinnerung").ToString = String.Empty Then
                                     Dim termin As Date = FMCommon.FromX8Date(dr("Erinnerung"))
                                     objInsert1.AddDataParameter("Erinnerung", FMCommon.ToX8Date(termin.AddYears(1)))
                                     terminparameter.ErinnerungsDT = termin
                                 End If
                             Else
-                                If Not drRef("termin").ToString = String.Empty Then
+                                If Not drRef("Erinnerung").ToString = String.Empty Then
                                     Dim termin As Date = FMCommon.FromX8Date(drRef("Erinnerung"))
                                     objInsert1.AddDataParameter("Erinnerung", FMCommon.ToX8Date(termin.AddYears(1)))
                                     terminparameter.ErinnerungsDT = termin
@@ -375,9 +374,7 @@ Public Class FneueRechtsregisterZuweisung100
                         'Berechtigung anlegen
                         Dim nextAutoIDItem As Integer = FMCommon.GetMaxAutoIDFromTable(m_datasource, "T_umw_items", "autoid")
 
-                        ' Each new item gets its rights in Instance mode, with one grid per item.
-                        Dim GridPlugIn As New CatalogRightsGrid(Me.m_sec, CatalogRightsGrid.REGMode.Instance, Nothing)
-                        GridPlugIn.Fill(nextAutoIDItem, Me.m_datasource)
+                        FillRightsGrid(nextAutoIDItem)
 
                     End If
 
@@ -392,6 +389,7 @@ Public Class FneueRechtsregisterZuweisung100
                 Else
                     newcatalogID = FMUmweltRechtsregisterLayer.InsertRechtsregisterIns(cbRechtsregisterdef.Text & " - " & numJahr.Value, tbBeschreibung.Text, Me.m_rkvID, Me.cbRechtsregisterdef.SelectedValue, Me.m_uid, Me.m_datasource)
                 End If
+                If newcatalogID = 0 Then Exit Sub
 
                 Dim datax = FMUmweltRechtsregisterLayer.SelectItemsLieg(Me.cbRechtsregisterdef.SelectedValue, newcatalogID, Me.m_datasource)
 
@@ -456,11 +454,10 @@ Public Class FneueRechtsregisterZuweisung100
                                             For Each sValueneu As String In sValue.ToString().Split(";")
                                                 If Not sValueneu = String.Empty Then
                                                     Call TORTERIO.BLL.FMPersonVirtuelle.GetZuweisungRealePersonen(Me.m_datasource, sValueneu, True, 1, objRealeS)
-                                                    For Each element As String In objRealeS
-                                                        real_ver += element & ";"
-                                                    Next
-
                                                 End If
+                                            Next
+                                            For Each element As String In objRealeS
+                                                real_ver += element & ";"
                                             Next
                                             sValue = real_ver
                                         End If
@@ -477,7 +474,7 @@ Public Class FneueRechtsregisterZuweisung100
                                 'Abfragen ob bereits vorhanden doppelten Namen abfragen
                                 For Each Value As String In sValue.ToString.Split(";")
                                     If Not Value = String.Empty Then
-                                        If Value.Contains(verfok) Then
+                                        If verfok.Contains(Value) Then
                                             'Verantwortung bereits vorhanden
                                         Else
                                             verfok += ";" & Value
@@ -535,11 +532,10 @@ Public Class FneueRechtsregisterZuweisung100
                                             For Each sValueneu As String In sValue.ToString().Split(";")
                                                 If Not sValueneu = String.Empty Then
                                                     Call TORTERIO.BLL.FMPersonVirtuelle.GetZuweisungRealePersonen(Me.m_datasource, sValueneu, True, 1, objRealeS)
-                                                    For Each element As String In objRealeS
-                                                        real_ver += element & ";"
-                                                    Next
-
                                                 End If
+                                            Next
+                                            For Each element As String In objRealeS
+                                                real_ver += element & ";"
                                             Next
                                             sValue = real_ver
                                         End If
@@ -556,7 +552,7 @@ Public Class FneueRechtsregisterZuweisung100
                                 'Abfragen ob bereits vorhanden doppelten Namen abfragen
                                 For Each Value As String In sValue.ToString.Split(";")
                                     If Not Value = String.Empty Then
-                                        If Value.Contains(verError) Then
+                                        If verError.Contains(Value) Then
                                             'Verantwortung bereits vorhanden
                                         Else
                                             verError += ";" & Value
@@ -609,6 +605,15 @@ Public Class FneueRechtsregisterZuweisung100
         Catch ex As Exception
             TORTERIO.LogHandler.ShowError(GetType(FneueRechtsregisterZuweisung100), "Fehler " & ex.Message, ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Each new item gets its rights in Instance mode, with one grid per item. Kept apart from
+    ''' cmdSave_Click because the grid needs WPF.
+    ''' </summary>
+    Private Sub FillRightsGrid(ByVal nextAutoIDItem As Integer)
+        Dim GridPlugIn As New CatalogRightsGrid(Me.m_sec, CatalogRightsGrid.REGMode.Instance, Nothing)
+        GridPlugIn.Fill(nextAutoIDItem, Me.m_datasource)
     End Sub
 
     Private Sub Schliessen()
