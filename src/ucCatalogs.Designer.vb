@@ -81,12 +81,11 @@ Partial Class ucCatalogs
         '
         'colEdit
         '
+        Me.colEdit.DataPropertyName = "bearbeiten"
         Me.colEdit.HeaderText = ""
         Me.colEdit.LinkBehavior = System.Windows.Forms.LinkBehavior.HoverUnderline
         Me.colEdit.Name = "colEdit"
         Me.colEdit.ReadOnly = True
-        Me.colEdit.Text = "Bearbeiten"
-        Me.colEdit.UseColumnTextForLinkValue = True
         Me.colEdit.Width = 80
         '
         'colArt
@@ -124,12 +123,11 @@ Partial Class ucCatalogs
         '
         'colGruppe
         '
+        Me.colGruppe.DataPropertyName = "gruppe"
         Me.colGruppe.HeaderText = ""
         Me.colGruppe.LinkBehavior = System.Windows.Forms.LinkBehavior.HoverUnderline
         Me.colGruppe.Name = "colGruppe"
         Me.colGruppe.ReadOnly = True
-        Me.colGruppe.Text = "Gruppe hinzufügen"
-        Me.colGruppe.UseColumnTextForLinkValue = True
         Me.colGruppe.Width = 120
         '
         'FlowLayoutPanel1

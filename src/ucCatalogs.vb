@@ -72,10 +72,11 @@ Public Class ucCatalogs
             Dim sql As String
             Dim params As New List(Of DbParameter)
             If m_RegisterDefMode Then
-                sql = "select autoid, berid, name, beschreibung, catalogidref, oeffentlich, jahr, 'Fußnote' as fussnote" & vbNewLine
+                sql = "select autoid, berid, name, beschreibung, catalogidref, oeffentlich, jahr," & vbNewLine
+                sql &= " 'Bearbeiten' as bearbeiten, 'Fußnote' as fussnote, 'Gruppe hinzufügen' as gruppe" & vbNewLine
                 sql &= " from t_umw_definitionen where berid = 100 and (status is null or status <> 'del') order by name"
             Else
-                sql = "select autoid, berid, name, beschreibung, catalogidref, oeffentlich, jahr," & vbNewLine
+                sql = "select autoid, berid, name, beschreibung, catalogidref, oeffentlich, jahr, 'Bearbeiten' as bearbeiten," & vbNewLine
                 sql &= " case when berid = 2 then 'Katalog' else @register end as art," & vbNewLine
                 sql &= " case when berid = 2 then null else 'Fußnote' end as fussnote" & vbNewLine
                 sql &= " from t_umw_definitionen where liegid = @liegid and berid in (2, 200) and (status is null or status <> 'del')" & vbNewLine
@@ -114,28 +115,34 @@ Public Class ucCatalogs
 
     ''' <summary>
     ''' Creates the editor of a row: a catalog in the catalog editor, a site's register or a
-    ''' definition in the register editor. Kept apart from its callers because the editors need
-    ''' WPF; where it is missing, the call fails and the caller reports it.
+    ''' definition in the register editor. Each editor is created in a method of its own, apart
+    ''' from the callers, because the editors need WPF; where it is missing, the call fails and
+    ''' the caller reports it.
     ''' </summary>
     Private Function CreateEditor(ByVal row As DataRow) As Control
-        Dim berid As Integer = CInt(row("berid"))
-        If berid = 2 Then
-            Dim uc As New ucCatalogEdit(m_ds, CInt(row("autoid")), row("oeffentlich").ToString = "1")
-            AddHandler uc.Closed, AddressOf EditorClosed
-            Return uc
-        End If
-        Dim ucReg As ucCatalogRightsEdit
-        If berid = 200 Then
+        If CInt(row("berid")) = 2 Then Return CreateCatalogEditor(row)
+        Return CreateRegisterEditor(row)
+    End Function
+
+    Private Function CreateCatalogEditor(ByVal row As DataRow) As Control
+        Dim uc As New ucCatalogEdit(m_ds, CInt(row("autoid")), row("oeffentlich").ToString = "1")
+        AddHandler uc.Closed, AddressOf EditorClosed
+        Return uc
+    End Function
+
+    Private Function CreateRegisterEditor(ByVal row As DataRow) As Control
+        Dim uc As ucCatalogRightsEdit
+        If CInt(row("berid")) = 200 Then
             ' The year is the register's own, else the suffix of its name "<definition> - <year>".
             Dim jahr As String = row("jahr").ToString
             Dim name As String = row("name").ToString
             If jahr = String.Empty AndAlso name.Contains(" - ") Then jahr = name.Substring(name.LastIndexOf(" - ") + 3)
-            ucReg = New ucCatalogRightsEdit(m_ds, CInt(row("catalogidref")), row("autoid").ToString, True, jahr, Nothing)
+            uc = New ucCatalogRightsEdit(m_ds, CInt(row("catalogidref")), row("autoid").ToString, True, jahr, Nothing)
         Else
-            ucReg = New ucCatalogRightsEdit(m_ds, CInt(row("autoid")), "0", False, "", Nothing)
+            uc = New ucCatalogRightsEdit(m_ds, CInt(row("autoid")), "0", False, "", Nothing)
         End If
-        AddHandler ucReg.Closed, AddressOf EditorClosed
-        Return ucReg
+        AddHandler uc.Closed, AddressOf EditorClosed
+        Return uc
     End Function
 
     ''' <summary>
