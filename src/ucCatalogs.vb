@@ -13,11 +13,6 @@ Public Class ucCatalogs
     Private m_SecPol As DRARALIOSecurityPolicy
     Private m_uid As Integer
     Private m_Dirty As Boolean = False
-    ''' <summary>
-    ''' The open editor. Typed as Control: the editors are WPF screens, and a field of their type
-    ''' would keep this list from loading where WPF is missing.
-    ''' </summary>
-    Private m_Editor As Control
 
     Public Event Close(ByVal sender As Object, ByVal e As EventArgs)
 
@@ -149,7 +144,6 @@ Public Class ucCatalogs
     ''' Puts the editor in place of this list, in the panel that holds the list.
     ''' </summary>
     Private Sub ShowEditor(ByVal editor As Control)
-        m_Editor = editor
         Me.Parent.Controls.Add(editor)
         editor.Dock = DockStyle.Fill
         editor.BringToFront()
@@ -161,7 +155,6 @@ Public Class ucCatalogs
         ' Both editors have Dirty; it is read late-bound so that no WPF type is named here.
         If sender.Dirty Then m_Dirty = True
         If editor.Parent IsNot Nothing Then editor.Parent.Controls.Remove(editor)
-        m_Editor = Nothing
         Me.Visible = True
         LoadData()
         editor.Dispose()
