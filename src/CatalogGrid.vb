@@ -311,7 +311,7 @@ Public Class CatalogGrid
                     ' list stays empty.
                     tBinding.Source = m_Kriterien
                     tBinding.Mode = BindingMode.OneWay
-                    tKriterien.DisplayMemberPath = "kriterium"
+                    tKriterien.DisplayMemberPath = "Kriterium"
                     tKriterien.SetBinding(ComboBox.ItemsSourceProperty, tBinding)
 
                     tKriterien.DataContext = tItem

@@ -1,4 +1,5 @@
 Imports System.ComponentModel
+Imports TORTERIO
 Imports TORTERIO.BLL
 Imports TORTERIO.BLL.Uwm
 Imports TORTERIO.Wpf.Common
@@ -39,7 +40,7 @@ Public Class ucCatalogEdit
         grid.Width = Double.NaN
         grid.Height = Double.NaN
         LoadImages(grid)
-        grid.txtHeaderLine1.Text = NewUwm.UwmMain.p_KatalogUeberschrift
+        grid.txtHeaderLine1.Text = UwmMain.p_KatalogUeberschrift
         grid.txtHeaderLine2.Text = liegBez
         ' And binds tighter than Or, so this reads (AllowWrite And GroupLevel <= 500) Or m_Public:
         ' public catalogues are editable by anyone, private ones only with write rights at group
@@ -90,7 +91,7 @@ Public Class ucCatalogEdit
     Private Sub OnShowDocuments(sender As Object, e As Windows.RoutedEventArgs)
         ' The document key joins the catalogue's IDT and id, e.g. IDT "123" and id 7 give
         ' "123-C7". The write flag follows the same rights rule as the links.
-        Dim frm As New Bll.DRARALIO.FDoc(m_ds, NewUwm.UwmMain.PManager, 801, 10, m_RkvID & "-C" & m_CatalogId, m_SecPol.AllowWrite And m_SecPol.GroupLevel <= 500 Or m_Public)
+        Dim frm As New Bll.DRARALIO.FDoc(m_ds, UwmMain.PManager, 801, 10, m_RkvID & "-C" & m_CatalogId, m_SecPol.AllowWrite And m_SecPol.GroupLevel <= 500 Or m_Public)
 
         frm.DocServerPath = DocServerLib.DocServer.SettingDocServerPath
         frm.DocServerTimeOut = DocServerLib.DocServer.SettingDocServerTimeOut
