@@ -102,22 +102,7 @@ Public Class CatalogGrid
 
 
         'Alle momentanen Eintraege im grid entfernen
-        For Each dr As DataRow In tOGroups.Rows
-            Dim tItems As List(Of Uwm.CatalogItem) = FMUmweltLayer.SelectItems(CInt(m_Catalog("IDN")), dr("IDN"), m_ds)
-            Dim ControlsOGroup As List(Of UIElement) = New List(Of UIElement)
-            For Each tItem As Uwm.CatalogItem In tItems
-                ' This collects every logical child of the grid, not only this group's. Once any
-                ' item exists, the whole grid is emptied before the header and groups are added
-                ' again.
-                Dim tControls = LogicalTreeHelper.GetChildren(Me)
-                For Each tControl In tControls
-                    If TypeOf tControl Is UIElement Then ControlsOGroup.Add(DirectCast(tControl, UIElement))
-                Next
-                For Each tControl As UIElement In ControlsOGroup
-                    Me.Children.Remove(tControl)
-                Next
-            Next
-        Next
+        Me.Children.Clear()
 
         'Gruppenliste löschen um cache zu vermeiden
         m_OGroups.Clear()

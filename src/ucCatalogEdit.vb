@@ -156,6 +156,7 @@ Public Class ucCatalogEdit
                 For Each grp In m_CatalogGrid.ChangedGroups
                     FMUmweltLayer.UpdateCatalogGroup(grp, m_ds)
                 Next
+                m_CatalogGrid.ChangedGroups.Clear()
             End If
             ' The catalogue row, including the footer, is written on every save, even when no item
             ' or group changed.

@@ -99,7 +99,7 @@ Namespace TORTERIO.BLL
         End Function
 
         Public Shared Function SelectCatalogOGroup(ByVal catalogId As Integer, ByVal groupId As Integer, ByVal ds As TORTERIODataSource) As CatalogGroup
-            Dim row As DataRow = ds.GetFirstRow("select autoid, catalogid, coalesce(name, '') as name from t_umw_gruppen where berid = 3 and catalogid = @cat and autoid = @id",
+            Dim row As DataRow = ds.GetFirstRow("select autoid, catalogid, coalesce(name, '') as name from t_umw_gruppen where berid = 3 and catalogid = @cat and autoid = @id and " & Live,
                                                 P(ds, "@cat", catalogId, "@id", groupId))
             If row Is Nothing Then Return Nothing
             Return New CatalogGroup(CInt(row("autoid")), CInt(row("catalogid")), CStr(row("name")))
@@ -205,6 +205,7 @@ Namespace TORTERIO.BLL
                                        ByVal idt As String, ByVal ds As TORTERIODataSource, ByVal userId As Integer)
             Dim source As CatalogItem = SelectItem(srcCatalogId, srcGroupId, srcItemId, ds)
             If source Is Nothing Then Throw New InvalidOperationException("Der Eintrag " & srcItemId & " ist nicht mehr vorhanden.")
+            If SelectCatalogOGroup(dstCatalogId, dstGroupId, ds) Is Nothing Then Throw New InvalidOperationException("Bitte wählen Sie eine Gruppe des Zielkatalogs.")
             ds.BeginTransaction()
             Try
                 Dim nr As Integer = GetNextItemNumber(dstCatalogId, dstGroupId, ds)
