@@ -13,7 +13,7 @@ Imports PMRuntime.ClientInterface
 Partial Public Class UwmMain
     Inherits AbstractPlugInUC
 
-    Private Sub UpdateRechtsregister2018LROOEAufVirtuelleAutomAnlageToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UpdateRechtsregister2018LROOEAufVirtuelleAutomAnlageToolStripMenuItem.Click
+    Private Sub UpdateRechtsregister2018LROOEAufVirtuelleAutomAnlageToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UpdateRechtsregister2018LROOEAufVirtuelleAutomAnlageToolStripMenuItem.Click, UpdateRechtsregister2018DRARALIOAufVirtuelleAutomAnlageToolStripMenuItem.Click
         Try
             Dim ucatid = 1593
             Dim sqlstr As String = ""
@@ -115,7 +115,7 @@ Partial Public Class UwmMain
         End Try
 
     End Sub
-    Private Sub LROOEBereinigungBearbeiterToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LROOEBereinigungBearbeiterToolStripMenuItem.Click
+    Private Sub LROOEBereinigungBearbeiterToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LROOEBereinigungBearbeiterToolStripMenuItem.Click, DRARALIOBereinigungBearbeiterToolStripMenuItem.Click
         Try
             ' Each list is rebuilt with its unique non-empty numbers in order of first
             ' appearance, each followed by ";", e.g. "12;;12;7" becomes "12;7;".
@@ -212,7 +212,7 @@ Partial Public Class UwmMain
         End Try
     End Sub
 
-    Private Sub LORVEMEXImportRechtsregisterToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LORVEMEXImportRechtsregisterToolStripMenuItem.Click
+    Private Sub LORVEMEXImportRechtsregisterToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LORVEMEXImportRechtsregisterToolStripMenuItem.Click, PVAImportRechtsregisterToolStripMenuItem.Click
         Try
             If MsgBox("wollen sie die LORVEMEX Daten updaten?", vbYesNo) = vbYes Then
                 Dim sqlstr As String = ""

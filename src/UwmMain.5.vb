@@ -48,7 +48,7 @@ Partial Public Class UwmMain
                 ' use yyyyMMdd.
                 ins.AddDataParameter("lastcheck", "01.07.2012")
                 ins.AddDataParameter("nextcheck", "01.07.2013")
-                ins.AddDataParameter("cruid", DRARALIOSecurity.DRARALIOSecurityProvider.CurrentUser.ID)
+                ins.AddDataParameter("cruid", TORTERIO.RKVView.DRARALIOSecurityProvider.CurrentUser.ID)
                 ins.AddDataParameter("crdat", Now)
                 ins.PerformInsert()
                 ' get new catid
@@ -215,7 +215,7 @@ Partial Public Class UwmMain
                 ins.AddDataParameter("footers", rowcat("footers"))
                 ins.AddDataParameter("lastcheck", "01.07.2013")
                 ins.AddDataParameter("nextcheck", "01.07.2014")
-                ins.AddDataParameter("cruid", DRARALIOSecurity.DRARALIOSecurityProvider.CurrentUser.ID)
+                ins.AddDataParameter("cruid", TORTERIO.RKVView.DRARALIOSecurityProvider.CurrentUser.ID)
                 ins.AddDataParameter("crdat", Now)
                 ins.PerformInsert()
                 ' get new catid
