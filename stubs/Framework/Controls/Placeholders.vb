@@ -102,7 +102,11 @@ Namespace TORTERIO
 
         Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
             MyBase.OnTextChanged(e)
-            If m_ShowsHint Then Return
+            If m_ShowsHint AndAlso Text = m_Hint Then Return
+            If m_ShowsHint Then
+                m_ShowsHint = False
+                ForeColor = SystemColors.WindowText
+            End If
             m_Timer.Stop()
             m_Timer.Start()
         End Sub
@@ -149,7 +153,8 @@ Namespace TORTERIO
             filter = Join(filter, ManualFilter, ManualFilterOr)
             dv.RowFilter = filter
             If FilterLabel IsNot Nothing Then
-                FilterLabel.Text = If(dv.Count = 0, "keine Daten gefunden!", dv.Count & " Datensätze")
+                Dim n As Integer = dv.Table.Select(dv.RowFilter).Length
+                FilterLabel.Text = If(n = 0, "keine Daten gefunden!", n & " Datensätze")
             End If
         End Sub
 
