@@ -156,7 +156,7 @@ Partial Class FBeschreibungen
         Me.Label5.Margin = New System.Windows.Forms.Padding(3, 8, 3, 0)
         Me.Label5.Name = "Label5"
         Me.Label5.TabIndex = 8
-        Me.Label5.Text = "Bezeichnung Rechtsregister"
+        Me.Label5.Text = "Rechtsregister"
         '
         'tbRechtsregister
         '

@@ -119,11 +119,10 @@ Partial Public Class UwmMain
                                         If dtb2.Rows.Count > 0 AndAlso dtb2.Rows(0)("PNR") <> String.Empty Then
                                             item = dtb2.Rows(0)("PNR")
                                         Else
-                                            ' This last query has no site filter, so any row of
-                                            ' the same categories may be taken. The processor
-                                            ' chain below limits this step to rows without site
-                                            ' and object.
+                                            ' Only assignments without site and object qualify
+                                            ' here, as in the processor chain below.
                                             strSQl1 = "Select    dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & SqlText(item.ToString.Replace(";", "")) & "')" & vbCrLf
+                                            strSQl1 &= "And lieg_id Is null And obj_id Is null "
                                             Dim dtb3 = m_datasource.RunQuery(strSQl1)
                                             If dtb3.Rows.Count > 0 AndAlso dtb3.Rows(0)("PNR") <> String.Empty Then
                                                 item = dtb3.Rows(0)("PNR")
