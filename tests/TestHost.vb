@@ -85,3 +85,21 @@ Public Module TestHost
         Return f.Text
     End Function
 End Module
+
+''' <summary>Clicks on grid cells as a user would (the grid raises its CellClick and CellContentClick events).</summary>
+Public Module GridClicks
+    Public Sub ClickCell(ByVal grid As DataGridView, ByVal rowIndex As Integer, ByVal columnName As String)
+        Dim e As New DataGridViewCellEventArgs(grid.Columns(columnName).Index, rowIndex)
+        Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+        GetType(DataGridView).GetMethod("OnCellClick", flags).Invoke(grid, New Object() {e})
+        GetType(DataGridView).GetMethod("OnCellContentClick", flags).Invoke(grid, New Object() {e})
+        TestHost.Pump()
+    End Sub
+
+    Public Function RowIndex(ByVal grid As DataGridView, ByVal columnName As String, ByVal value As String) As Integer
+        For Each r As DataGridViewRow In grid.Rows
+            If Convert.ToString(r.Cells(columnName).Value) = value Then Return r.Index
+        Next
+        Throw New ArgumentException("no row with " & columnName & " = " & value)
+    End Function
+End Module

@@ -67,7 +67,7 @@ INSERT INTO t_umw_items (autoid, berid, catalogid, catalogoid, nr, sortierung, k
                          termin, erinnerung, vorkommnisse, durchgefuehrt, cruid) VALUES
 (1, 4, 1, 1, '1', '1', 'Trennquote', 'Sammelbehälter je Stockwerk', '2024', '1000002;', 'Anzahl Behälter', 'Hausverwaltung', '1000001;', 'vor Jahresende', '20241130', '20241015', NULL, '', 1),
 (2, 4, 1, 1, '2', '2', 'Schulung',   'Schulung der Mitarbeiter',    '2024', NULL,       'Teilnehmer',      NULL,             '1000002;', NULL,             '20240630', '20240601', NULL, '20240610', 1),
-(3, 4, 1, 2, '3', '3', 'Entsorger',  'Entsorgungsvertrag prüfen',   '2025', NULL,       NULL,              NULL,             '1000001;', NULL,             '20250331', '20250301', NULL, '', 1),
+(3, 4, 1, 2, '1', '3', 'Entsorger',  'Entsorgungsvertrag prüfen',   '2025', NULL,       NULL,              NULL,             '1000001;', NULL,             '20250331', '20250301', NULL, '', 1),
 (4, 4, 2, 3, '1', '1', 'Verbrauch',  'Zählerstände erfassen',       '2024', NULL,       'kWh',             NULL,             '1000002;', NULL,             '20241231', '20241201', NULL, '', 1);
 
 -- definition items (berid 130); catalogid and catalogidref are the definition

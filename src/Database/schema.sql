@@ -346,7 +346,7 @@ CREATE FUNCTION dbo.resolvePNRS(refpnr text, delimiter text) RETURNS text
         SELECT v.zuwpnr, r.depth + 1 FROM r JOIN t_fms_person_virtuelle v ON v.refpnr = r.pnr
         WHERE r.depth < 20
     )
-    SELECT string_agg(DISTINCT r.pnr, delimiter ORDER BY r.pnr) FROM r
+    SELECT coalesce(string_agg(DISTINCT r.pnr, delimiter ORDER BY r.pnr), '') FROM r
     WHERE NOT EXISTS (SELECT 1 FROM t_fms_person_virtuelle v WHERE v.refpnr = r.pnr)
 $$;
 
