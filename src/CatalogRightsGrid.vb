@@ -199,8 +199,8 @@ Public Class CatalogRightsGrid
         '09.12.2013
         If AllowWrite() = False Then m_ColOffset = 0
 
-        ' Checked after the write rule, so Instance mode ends at 1 whatever AllowWrite returns.
-        If m_Mode = REGMode.Instance Then m_ColOffset = 1
+        ' Instance mode has one button column, and only with write rights (see AddColumns).
+        If m_Mode = REGMode.Instance AndAlso AllowWrite() Then m_ColOffset = 1
 
         AddColumns()
         m_userid = LROOESecurityProvider.CurrentUser.ID
@@ -208,15 +208,17 @@ Public Class CatalogRightsGrid
     End Sub
 
     ''' <summary>
-    ''' Only Children is cleared here. Callers that refill clear m_OGroups, m_UGroups and
-    ''' m_ItemsDomain first, because a leftover key makes Dictionary.Add throw. AddOGroup's empty
-    ''' Catch would then drop that group without a message.
+    ''' Children, rows and the element lists are cleared here. Callers that refill clear m_OGroups,
+    ''' m_UGroups and m_ItemsDomain first, because a leftover key makes Dictionary.Add throw.
+    ''' AddOGroup's empty Catch would then drop that group without a message.
     ''' </summary>
     Public Sub Fill(ByVal RechtsregisterId As Integer, ds As ISH.XMLStructure.TORTERIODataSource)
         m_ds = ds
         m_CatalogID = RechtsregisterId
 
         Me.Children.Clear()
+        Me.RowDefinitions.Clear()
+        m_UGroupsDomain.Clear() : m_ItemsByOGroup.Clear() : m_ItemsByUGroup.Clear()
 
         m_drREGRef = FMUmweltRechtsregisterLayer.SelectRechtsregisterRef(RechtsregisterId, ds)
         m_CatalogID = RechtsregisterId
@@ -324,8 +326,9 @@ Public Class CatalogRightsGrid
                                                                                                                       m_ShowOnlyNOTQuitt,
                                                                                                                       m_Textfilter)
                             ItemsDT = New List(Of CatalogItemRightsRef)
+                            Dim ObjektTyp As String = m_ds.GetValue("select objekttyp from t_liegenschaft where liegid='" & m_drREGIns("idt").ToString.Substring(0, 6).Replace("'", "''") & "'")
                             For Each it As CatalogItemRightsRef In lItems
-                                ItemsDT.Add(it)
+                                If IsShownInInstance(it, ObjektTyp) Then ItemsDT.Add(it)
                             Next
 
                         End If
@@ -669,40 +672,7 @@ Public Class CatalogRightsGrid
                     If m_Mode = REGMode.Reference Then
                         AddItem(item, dtPnrQuittiert)
                     Else
-                        Dim vON As Boolean = False
-
-                        ' Split always returns at least one element, so the checks below run even
-                        ' when Liegenschaft is empty. An item is shown if any entry matches the
-                        ' register's idt or its first six characters, if the idt is exactly six
-                        ' characters long, or if the item's Objekttyp contains the site's
-                        ' Objekttyp.
-                        Dim liegs() As String = item.Liegenschaft.ToString.Split(",")
-                        For Each Lieg As String In liegs
-                            If Lieg = m_drREGIns("idt") Then
-                                vON = True
-                            Else
-                                If Lieg = m_drREGIns("idt").ToString.Substring(0, 6) Then
-                                    vON = True
-                                Else
-                                    'wenn item global hinzugefügt wird dann in instanz immer anzeigen!
-                                    If m_drREGIns("idt").ToString.Length = 6 Then
-                                        vON = True
-                                    Else
-                                        If (CType(item, CatalogItemRightsIns)).Objekttyp.Contains(ObjektTyp) Then vON = True
-                                    End If
-                                End If
-                            End If
-                        Next
-
-                        If vON Or item.FromAnlagen Then
-                            ' In Instance mode every item comes from SelectItemsLieg as
-                            ' CatalogItemRightsIns, so this cast holds. A list of Nothing means no
-                            ' filter by item definition.
-                            Dim ItemId As Integer = CType(item, CatalogItemRightsIns).ItemIdRef
-                            If m_ListOfItemDefIds Is Nothing OrElse m_ListOfItemDefIds.Contains(ItemId) Then
-                                AddItem(item, dtPnrQuittiert)
-                            End If
-                        End If
+                        If IsShownInInstance(item, ObjektTyp) Then AddItem(item, dtPnrQuittiert)
 
                     End If
 
@@ -714,6 +684,45 @@ Public Class CatalogRightsGrid
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' Instance filter of an item: the site or object rule and the list of item definitions.
+    ''' </summary>
+    Private Function IsShownInInstance(ByVal item As CatalogItemRightsRef, ByVal ObjektTyp As String) As Boolean
+        Dim vON As Boolean = False
+
+        ' Split always returns at least one element, so the checks below run even
+        ' when Liegenschaft is empty. An item is shown if any entry matches the
+        ' register's idt or its first six characters, if the idt is exactly six
+        ' characters long, or if the item's Objekttyp contains the site's
+        ' Objekttyp.
+        Dim liegs() As String = item.Liegenschaft.ToString.Split(",")
+        For Each Lieg As String In liegs
+            If Lieg = m_drREGIns("idt") Then
+                vON = True
+            Else
+                If Lieg = m_drREGIns("idt").ToString.Substring(0, 6) Then
+                    vON = True
+                Else
+                    'wenn item global hinzugefügt wird dann in instanz immer anzeigen!
+                    If m_drREGIns("idt").ToString.Length = 6 Then
+                        vON = True
+                    Else
+                        If (CType(item, CatalogItemRightsIns)).Objekttyp.Contains(ObjektTyp) Then vON = True
+                    End If
+                End If
+            End If
+        Next
+
+        If vON Or item.FromAnlagen Then
+            ' In Instance mode every item comes from SelectItemsLieg as
+            ' CatalogItemRightsIns, so this cast holds. A list of Nothing means no
+            ' filter by item definition.
+            Dim ItemId As Integer = CType(item, CatalogItemRightsIns).ItemIdRef
+            Return m_ListOfItemDefIds Is Nothing OrElse m_ListOfItemDefIds.Contains(ItemId)
+        End If
+        Return False
+    End Function
 
     Private Sub AddOGroup(ByVal dr As DataRow)
         Try
@@ -1024,7 +1033,7 @@ Public Class CatalogRightsGrid
 
                     Dim btnQuittBearbeiterPushToAll As New Button
                     btnQuittBearbeiterPushToAll.Width = 20
-                    btnQuittBearbeiter.Height = 20
+                    btnQuittBearbeiterPushToAll.Height = 20
                     Dim ImgChck1 As New Image
                     ImgChck1.Stretch = Stretch.Uniform
                     ImgChck1.Source = ImageUtil.FromImage(My.Resources.ico_Edit)
@@ -1194,7 +1203,7 @@ Public Class CatalogRightsGrid
                                 ' background. Otherwise the value is a packed ARGB integer.
                                 ' Example: &HFFFF0000 gives A 255, R 255, G 0, B 0, an opaque red.
                                 If tItem.ItemColor Then
-                                    Dim col As System.Drawing.Color = Drawing.Color.FromArgb(tItem.ItemColor)
+                                    Dim col As System.Drawing.Color = System.Drawing.Color.FromArgb(tItem.ItemColor)
                                     Dim col1 As System.Windows.Media.Color = Windows.Media.Color.FromArgb(col.A, col.R, col.G, col.B)
                                     t.Background = New SolidColorBrush(col1)
                                 End If
@@ -1244,10 +1253,9 @@ Public Class CatalogRightsGrid
                 Grid.SetColumn(v, iCol)
                 Grid.SetRow(v, Row)
 
-                ' With the usual Reference offset of 2, column 11 is data index 9, the last
-                ' Reference column. The loop stops once a control is placed there, so later
-                ' properties get no cell.
-                If iCol = 11 AndAlso m_Mode = REGMode.Reference Then
+                ' Data index 9 is the last Reference column. The loop stops once a control is
+                ' placed there, so later properties get no cell.
+                If iCol = 9 + m_ColOffset AndAlso m_Mode = REGMode.Reference Then
 
                     '21.11.2013
                     '   **
@@ -1679,6 +1687,7 @@ Public Class CatalogRightsGrid
             For Each uie As UIElement In list
                 Me.Children.Remove(uie)
             Next
+            m_ItemsDomain.Remove(tItem.Id)
 
             ' Every direct child on that row has already been removed, so the rows below can move
             ' up. The database delete follows, and then renumbering.
@@ -1725,6 +1734,7 @@ Public Class CatalogRightsGrid
             m_OGroups.Clear()
             m_UGroups.Clear()
             m_ItemsDomain.Clear()
+            m_UGroupsDomain.Clear() : m_ItemsByOGroup.Clear() : m_ItemsByUGroup.Clear()
             Me.Children.Clear()
             ' With m_OGroups empty, Refresh adds every group again through AddOGroup.
             CreateColumnHeader(False)
