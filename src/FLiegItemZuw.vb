@@ -34,6 +34,7 @@ Public Class FLiegItemZuw
         Dim chk As New DataGridViewCheckBoxColumn()
         chk.Name = "colCHK"
         chk.DataPropertyName = "chk"
+        chk.HeaderText = "Zuw."
         chk.Width = 25
         dgZuw.Columns.Add(chk)
         For Each c As String() In {New String() {"colRkvId", "Liegenschaft/Objekt", "rkv_id"}, New String() {"colStandort", "Standort", "standort"}}
@@ -81,7 +82,7 @@ Public Class FLiegItemZuw
             dgZuw.EndEdit()
             Dim known As New HashSet(Of String)(m_dt.Rows.Cast(Of DataRow).Select(Function(r) r("rkv_id").ToString()))
             Dim liegs As List(Of String) = AssignedIds().Where(Function(x) Not known.Contains(x)).ToList()
-            liegs.AddRange(m_dt.Rows.Cast(Of DataRow).Where(Function(r) CBool(r("chk"))).Select(Function(r) r("rkv_id").ToString()))
+            liegs.AddRange(dgZuw.Rows.Cast(Of DataGridViewRow).Where(Function(r) CBool(r.Cells("colCHK").Value)).Select(Function(r) r.Cells("colRkvId").Value.ToString()))
             Dim newliegid As String = String.Join(",", liegs)
 
             Dim sql As String = "update t_umw_items set liegid = @liegid where autoid = @autoid"
