@@ -426,8 +426,9 @@ Public Class CatalogRightsGrid
         ' Every key in m_UGroups is also in m_UGroupsDomain, because AddUGroup adds to
         ' m_UGroupsDomain first. The lookup below relies on this.
         For Each id As Integer In m_UGroups.Keys
+            ' A sub group goes with its top group, which a filter may have removed above.
             Dim drs() As DataRow = dtAllUGroups.Select("IDN='" & id & "'")
-            If drs Is Nothing OrElse drs.Length = 0 Then
+            If drs Is Nothing OrElse drs.Length = 0 OrElse ToRemove.Contains(m_UGroupsDomain(id).OGroupId) Then
                 Children.Remove(m_UGroups(id))
                 UToRemove.Add(id)
             End If
