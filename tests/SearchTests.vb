@@ -5,8 +5,11 @@ Imports TORTERIO.Search
 <Collection("UI")>
 Public Class SearchTests
     Private Shared Function Ids(ByVal form As Host.HostForm, ByVal name As String, ByVal value As Object) As List(Of Integer)
-        Dim provider As SearchProviderBase = Plugin(form).PlugInManager.SearchProviders.Values.Single()
+        ' UwmMain registers its provider once per process, with the first host's manager.
+        Dim provider As SearchProviderBase = GarlaRen.UmweltSearchProvider.Instance
+        Assert.NotNull(provider)
         Dim parameters As List(Of ISearchParameter) = provider.Parameters.ToList()
+        parameters.ForEach(Sub(p) p.Value = Nothing)
         If name IsNot Nothing Then parameters.Single(Function(p) p.Name = name).Value = value
         Dim result As ISearchResultList = provider.Search(parameters)
         Return result.Entries.Select(Function(e) CInt(e.GetValue(provider.ItemIDColumn))).OrderBy(Function(i) i).ToList()

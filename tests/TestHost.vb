@@ -22,6 +22,7 @@ Public Module TestHost
             p.WaitForExit()
             If p.ExitCode <> 0 Then Throw New InvalidOperationException("db-up.sh --reset failed")
         End Using
+        Npgsql.NpgsqlConnection.ClearAllPools()
     End Sub
 
     ''' <summary>Resets the database and starts the host with the plug-in; returns the shown container form.</summary>

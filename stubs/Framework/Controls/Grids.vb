@@ -7,6 +7,43 @@ Namespace TORTERIO
 
     Public Class TORTERIO_LinkColumn
         Inherits DataGridViewLinkColumn
+
+        ' The designers set the link colours before the column is in a grid; the cell template takes them then.
+        Public Shadows Property ActiveLinkColor As Color
+            Get
+                Return MyBase.ActiveLinkColor
+            End Get
+            Set(ByVal value As Color)
+                If DataGridView Is Nothing Then CType(CellTemplate, DataGridViewLinkCell).ActiveLinkColor = value Else MyBase.ActiveLinkColor = value
+            End Set
+        End Property
+
+        Public Shadows Property LinkColor As Color
+            Get
+                Return MyBase.LinkColor
+            End Get
+            Set(ByVal value As Color)
+                If DataGridView Is Nothing Then CType(CellTemplate, DataGridViewLinkCell).LinkColor = value Else MyBase.LinkColor = value
+            End Set
+        End Property
+
+        Public Shadows Property VisitedLinkColor As Color
+            Get
+                Return MyBase.VisitedLinkColor
+            End Get
+            Set(ByVal value As Color)
+                If DataGridView Is Nothing Then CType(CellTemplate, DataGridViewLinkCell).VisitedLinkColor = value Else MyBase.VisitedLinkColor = value
+            End Set
+        End Property
+
+        Public Shadows Property LinkBehavior As LinkBehavior
+            Get
+                Return MyBase.LinkBehavior
+            End Get
+            Set(ByVal value As LinkBehavior)
+                If DataGridView Is Nothing Then CType(CellTemplate, DataGridViewLinkCell).LinkBehavior = value Else MyBase.LinkBehavior = value
+            End Set
+        End Property
     End Class
 
     Public Class TORTERIO_AlternatingRowsDefaultCellStyleDG

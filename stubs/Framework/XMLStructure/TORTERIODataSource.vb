@@ -7,7 +7,6 @@ Imports Npgsql
 Namespace TORTERIO.XMLStructure
     Public Class TORTERIODataSource
         Private ReadOnly m_ConnectionString As String
-        Private m_Connection As NpgsqlConnection
         Private m_Transaction As NpgsqlTransaction
 
         Public Property Name As String
@@ -29,16 +28,16 @@ Namespace TORTERIO.XMLStructure
             Return If(String.IsNullOrEmpty(value), defaultValue, value)
         End Function
 
-        Private Function Connection() As NpgsqlConnection
-            If m_Connection Is Nothing Then
-                m_Connection = New NpgsqlConnection(m_ConnectionString)
-                m_Connection.Open()
-            End If
-            Return m_Connection
-        End Function
-
+        ' Outside a transaction each statement takes a pooled connection of its own.
         Private Function CreateCommand(ByVal sql As String, ByVal parameters As IEnumerable(Of DbParameter)) As NpgsqlCommand
-            Dim cmd As New NpgsqlCommand(SqlDialect.Translate(sql), Connection(), m_Transaction)
+            Dim connection As NpgsqlConnection
+            If m_Transaction IsNot Nothing Then
+                connection = m_Transaction.Connection
+            Else
+                connection = New NpgsqlConnection(m_ConnectionString)
+                connection.Open()
+            End If
+            Dim cmd As New NpgsqlCommand(SqlDialect.Translate(sql), connection, m_Transaction)
             If parameters IsNot Nothing Then
                 For Each p As DbParameter In parameters
                     cmd.Parameters.Add(p)
@@ -47,10 +46,17 @@ Namespace TORTERIO.XMLStructure
             Return cmd
         End Function
 
+        Private Sub Release(ByVal cmd As NpgsqlCommand)
+            cmd.Parameters.Clear()
+            If m_Transaction Is Nothing Then cmd.Connection.Dispose()
+            cmd.Dispose()
+        End Sub
+
         ''' <summary>Runs a statement and returns its rows (an empty table for statements without rows).</summary>
         Public Function RunQuery(ByVal sql As String, Optional ByVal parameters As DbParameter() = Nothing) As DataTable
             Dim dt As New DataTable()
-            Using cmd As NpgsqlCommand = CreateCommand(sql, parameters)
+            Dim cmd As NpgsqlCommand = CreateCommand(sql, parameters)
+            Try
                 Using reader As NpgsqlDataReader = cmd.ExecuteReader()
                     Do
                         If reader.FieldCount > 0 Then
@@ -62,17 +68,19 @@ Namespace TORTERIO.XMLStructure
                         End If
                     Loop
                 End Using
-                cmd.Parameters.Clear()
-            End Using
+            Finally
+                Release(cmd)
+            End Try
             Return dt
         End Function
 
         Public Function ExcecuteNonQuery(ByVal sql As String, Optional ByVal parameters As DbParameter() = Nothing) As Integer
-            Using cmd As NpgsqlCommand = CreateCommand(sql, parameters)
-                Dim n As Integer = cmd.ExecuteNonQuery()
-                cmd.Parameters.Clear()
-                Return n
-            End Using
+            Dim cmd As NpgsqlCommand = CreateCommand(sql, parameters)
+            Try
+                Return cmd.ExecuteNonQuery()
+            Finally
+                Release(cmd)
+            End Try
         End Function
 
         ''' <summary>Calls a set-returning function with the parameters in the order given.</summary>
@@ -103,17 +111,25 @@ Namespace TORTERIO.XMLStructure
         End Function
 
         Public Sub BeginTransaction()
-            m_Transaction = Connection().BeginTransaction()
+            Dim connection As New NpgsqlConnection(m_ConnectionString)
+            connection.Open()
+            m_Transaction = connection.BeginTransaction()
         End Sub
 
         Public Sub CommitTransaction()
-            If m_Transaction IsNot Nothing Then m_Transaction.Commit()
-            m_Transaction = Nothing
+            EndTransaction(True)
         End Sub
 
         Public Sub RollbackTransaction()
-            If m_Transaction IsNot Nothing Then m_Transaction.Rollback()
+            EndTransaction(False)
+        End Sub
+
+        Private Sub EndTransaction(ByVal commit As Boolean)
+            If m_Transaction Is Nothing Then Return
+            Dim connection As NpgsqlConnection = m_Transaction.Connection
+            If commit Then m_Transaction.Commit() Else m_Transaction.Rollback()
             m_Transaction = Nothing
+            connection.Dispose()
         End Sub
     End Class
 End Namespace
