@@ -23,8 +23,8 @@ Namespace TORTERIO.XMLStructure
         End Sub
 
         Private Shared Function Setting(ByVal key As String, ByVal defaultValue As String) As String
-            Dim value As String = ConfigurationManager.AppSettings(key)
-            If String.IsNullOrEmpty(value) Then value = Environment.GetEnvironmentVariable("GARLAREN_" & key.ToUpperInvariant())
+            Dim value As String = Environment.GetEnvironmentVariable("GARLAREN_" & key.ToUpperInvariant())
+            If String.IsNullOrEmpty(value) Then value = ConfigurationManager.AppSettings(key)
             Return If(String.IsNullOrEmpty(value), defaultValue, value)
         End Function
 
