@@ -3,4 +3,4 @@
 set -euo pipefail
 cd "$(dirname "$0")/.."
 bash scripts/db-up.sh
-xvfb-run -a dotnet test tests/GarlaRen.Tests.vbproj "$@"
+xvfb-run -a -n $((100 + RANDOM % 800)) dotnet test tests/GarlaRen.Tests.vbproj "$@"
