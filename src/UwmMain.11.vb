@@ -1,9 +1,9 @@
 Imports CommonUIControls
 Imports TORTERIO
 Imports TORTERIO.BLL
-Imports TORTERIO.Generic
-Imports TORTERIO.Interfaces
-Imports TORTERIO.Model
+Imports ISH.Generic
+Imports ISH.Interfaces
+Imports ISH.Model
 Imports TORTERIO.PlugInLib
 Imports TORTERIO.Utilites.Clipboard
 Imports TORTERIO.Wpf.Common

@@ -1,8 +1,8 @@
 Imports TORTERIO
 Imports TORTERIO.BLL
-Imports TORTERIO.Plugin.GENERAL
+Imports ISH.Plugin.GENERAL
 
-Imports TORTERIO.LayoutDesigner.GlobalTools
+Imports ISH.LayoutDesigner.GlobalTools
 Imports ISH.LayoutDesigner.disp_list
 Imports TORTERIO.XMLStructure
 Imports PMRuntime.ClientInterface
@@ -10,8 +10,8 @@ Imports PMRuntime.ClientInterface
 Imports System.Xml.Serialization
 
 
-Imports TORTERIO.XMLConvert
-Imports TORTERIO.ClientInterface
+Imports ISH.XMLConvert
+Imports ISH.ClientInterface
 Imports Microsoft.VisualBasic.FileIO
 Imports TORTERIO.Wpf.Common
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement

@@ -2,7 +2,7 @@ Imports GarlaRen.ISHMeldungAPI
 
 
 Imports TORTERIO.XMLStructure
-Imports TORTERIO.Localization
+Imports ISH.Localization
 Imports TORTERIO.PlugInLib
 Imports DocServerLib
 Imports LROOESecure
@@ -13,9 +13,9 @@ Imports XMLStructure
 Imports System.Windows.Forms
 Imports CommonUIControls
 Imports GarlaRen.LRZH.Abschliessung
-Imports TORTERIO.BLL.ISHAbstrBO
-Imports TORTERIO.BLL.ISHObject
-Imports TORTERIO.Enums
+Imports ISH.BLL.ISHAbstrBO
+Imports ISH.BLL.ISHObject
+Imports ISH.Enums
 Imports TORTERIO.Wpf.Common
 Imports System.Drawing
 
