@@ -326,7 +326,7 @@ Public Class CatalogRightsGrid
                                                                                                                       m_ShowOnlyNOTQuitt,
                                                                                                                       m_Textfilter)
                             ItemsDT = New List(Of CatalogItemRightsRef)
-                            Dim ObjektTyp As String = m_ds.GetValue("select objekttyp from t_liegenschaft where liegid='" & m_drREGIns("idt").ToString.Substring(0, 6).Replace("'", "''") & "'")
+                            Dim ObjektTyp As String = m_ds.GetValue("select objekttyp from t_liegenschaft where liegid=@liegid", New System.Data.Common.DbParameter() {m_ds.GetNewParameter("@liegid", m_drREGIns("idt").ToString.Substring(0, 6))})
                             For Each it As CatalogItemRightsRef In lItems
                                 If IsShownInInstance(it, ObjektTyp) Then ItemsDT.Add(it)
                             Next
