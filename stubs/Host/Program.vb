@@ -32,6 +32,7 @@ Namespace Host
             plugin.Dock = DockStyle.Fill
             page.Controls.Add(plugin)
             Tabs.TabPages.Add(page)
+            AddHandler entry.TabNameChanged, Sub() page.Text = entry.TabName
         End Sub
 
         Private Sub OpenSearch(ByVal sender As Object, ByVal e As EventArgs)

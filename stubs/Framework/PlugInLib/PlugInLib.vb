@@ -59,8 +59,19 @@ Namespace TORTERIO.PlugInLib
 
     ''' <summary>A registered plug-in: its type's full name, its tab caption and, once created, its control.</summary>
     Public Class PlugInEntry
+        Private m_TabName As String
         Public Property TypeName As String
+        ''' <summary>The tab caption; the host shows a new caption at once (TabNameChanged).</summary>
         Public Property TabName As String
+            Get
+                Return m_TabName
+            End Get
+            Set(ByVal value As String)
+                m_TabName = value
+                RaiseEvent TabNameChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+        Public Event TabNameChanged As EventHandler
         Public Property Instance As AbstractPlugInUC
     End Class
 
