@@ -32,10 +32,11 @@ Public Class FBeschreibungen
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
         Try
             For Each tb As TextBox In TextBoxes()
-                m_ds.ExcecuteNonQuery("insert into t_modul_texte (modul, schluessel, text) values (@modul, @schluessel, @text) " &
-                                      "on conflict (modul, schluessel) do update set text = excluded.text",
-                                      {m_ds.GetNewParameter("@modul", UwmMain.ProvidedName), m_ds.GetNewParameter("@schluessel", CStr(tb.Tag)),
-                                       m_ds.GetNewParameter("@text", tb.Text.Trim())})
+                Dim values = Function() {m_ds.GetNewParameter("@modul", UwmMain.ProvidedName), m_ds.GetNewParameter("@schluessel", CStr(tb.Tag)),
+                                         m_ds.GetNewParameter("@text", tb.Text.Trim())}
+                If m_ds.ExcecuteNonQuery("update t_modul_texte set text = @text where modul = @modul and schluessel = @schluessel", values()) = 0 Then
+                    m_ds.ExcecuteNonQuery("insert into t_modul_texte (modul, schluessel, text) values (@modul, @schluessel, @text)", values())
+                End If
             Next
             Me.DialogResult = DialogResult.OK
             Close()
