@@ -103,7 +103,7 @@ Partial Public Class UwmMain
                                 FMUmweltLayer.InsertLogSQL(m_datasource, ProvidedName, "", "wenn nicht alle mitarbeiter quittiert haben", sql)
                                 m_datasource.ExcecuteNonQuery(sql)
                             End If
-                            If Not IsDBNull(dr("quittiert")) AndAlso dr("quittiert") = True Then
+                            If Not IsDBNull(dr("quittiert")) AndAlso CBool(dr("quittiert")) Then
                                 '21042011 correction
                                 sql = "update t_umw_items set quittiert='0' where autoid=" & dr("autoid")
                                 FMUmweltLayer.InsertLogSQL(m_datasource, ProvidedName, "", "wenn nicht alle mitarbeiter quittiert haben", sql)
