@@ -1,0 +1,290 @@
+''' <summary>Issue 7: the administration menu (Verwaltung) of UwmMain, clicked as the host loads the plug-in.</summary>
+<Collection("UI")>
+Public Class AdminMenuTests
+    ''' <summary>Ticks a row of the site list in its check column, as a user clicks it.</summary>
+    Private Shared Sub Mark(ByVal uwm As GarlaRen.UwmMain, ByVal rkvId As String)
+        ClickCell(uwm.dgInv, RowIndex(uwm.dgInv, uwm.colInventarnr.Name, rkvId), uwm.colSelected.Name)
+    End Sub
+
+    Private Shared Function Value(ByVal sql As String) As String
+        Return Convert.ToString(Query(sql).Rows(0)(0))
+    End Function
+
+    ''' <summary>The rows the jobs write, as text, to see that nothing changed.</summary>
+    Private Shared Function Snapshot() As String
+        Dim text As New Text.StringBuilder()
+        For Each statement In {"select * from t_umw_items order by autoid", "select * from t_umw_items_quittiert order by autoid", "select * from t_modul_texte order by schluessel"}
+            For Each r As DataRow In Query(statement).Rows
+                text.AppendLine(String.Join("|", r.ItemArray.Select(Function(o) Convert.ToString(o))))
+            Next
+        Next
+        Return text.ToString()
+    End Function
+
+    ''' <summary>Runs an action; the first form it shows that matches is handed to handle (which closes it).</summary>
+    Private Shared Sub WhenShown(ByVal match As Func(Of Form, Boolean), ByVal handle As Action(Of Form), ByVal action As Action)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso match(x))
+                                   If f IsNot Nothing Then
+                                       timer.Stop()
+                                       handle(f)
+                                   End If
+                               End Sub
+        timer.Start()
+        Try
+            action()
+            Pump()
+        Finally
+            timer.Stop()
+            timer.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>Picks the person with the given number in the person selector that the action opens.</summary>
+    Private Shared Sub PickingPerson(ByVal pnr As String, ByVal action As Action)
+        WhenShown(Function(f) f.Text = "Personenauswahl",
+                  Sub(f)
+                      Dim list = f.Controls.OfType(Of CheckedListBox)().Single()
+                      list.SetItemChecked(list.Items.Cast(Of Object)().ToList().FindIndex(Function(i) CStr(i).Contains("(" & pnr & ")")), True)
+                      f.DialogResult = DialogResult.OK
+                  End Sub, action)
+    End Sub
+
+    Private Shared Function OpenAktivePersonen(ByVal uwm As GarlaRen.UwmMain) As GarlaRen.FAktivePersonen
+        uwm.cmnuAktivePers.PerformClick()
+        Pump()
+        Return Application.OpenForms.OfType(Of GarlaRen.FAktivePersonen)().Single()
+    End Function
+
+    <Fact>
+    Public Sub BezeichnungenAnpassenSavesTheCaptionsAndThePluginShowsThem()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            WhenShown(Function(f) TypeOf f Is GarlaRen.FBeschreibungen,
+                      Sub(f)
+                          Dim fb = CType(f, GarlaRen.FBeschreibungen)
+                          Assert.Equal("Rechtsregister", fb.tbRechtsregister.Text)
+                          fb.tbRechtsregister.Text = "Rechtskataster"
+                          fb.tbPlugInUeberschrift.Text = "Umwelt"
+                          fb.cmdSave.PerformClick()
+                      End Sub, Sub() uwm.cmsBezeichnungAnpassen.PerformClick())
+            Assert.Equal("Rechtskataster", Value("select text from t_modul_texte where schluessel = 'Rechtsregister'"))
+            Assert.Equal("Umwelt", Value("select text from t_modul_texte where schluessel = 'PlugInUeberschrift'"))
+            Assert.Equal("Kataloge", Value("select text from t_modul_texte where schluessel = 'KatalogUeberschrift'"))
+            Assert.Equal("Rechtskataster", GarlaRen.UwmMain.p_Rechtsregister)
+            Assert.Equal("Umwelt", form.Tabs.TabPages(0).Text)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub KorrekturQuittierungClosesFullyAcknowledgedItemsAndReopensTheOthers()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' Item 200 (editors 1000001 and 1000002) gets its second acknowledgement; item 201 is closed
+            ' though nobody acknowledged it.
+            Query("insert into t_umw_items_quittiert (itemautoid, pnr, cruid, crdat) values (200, '1000001', 1, '2024-04-02 08:00')")
+            Query("update t_umw_items set quittiert = 1, durchgefuehrt = '20240101', ueberpruefungabgeschlossen = 'Ja' where autoid in (201, 204)")
+            Mark(uwm, "100001")
+            Dim msgs = Answering(Sub() uwm.cmsKorrQuittierung.PerformClick(), DialogResult.Yes, DialogResult.OK)
+            Assert.Equal("Abgleich durchgeführt", msgs.Last())
+            Assert.Equal("20240402|Ja|1", Value("select durchgefuehrt || '|' || ueberpruefungabgeschlossen || '|' || quittiert from t_umw_items where autoid = 200"))
+            Assert.Equal("||0", Value("select durchgefuehrt || '|' || ueberpruefungabgeschlossen || '|' || quittiert from t_umw_items where autoid = 201"))
+            ' Item 204 belongs to the unmarked object 100001-001.
+            Assert.Equal("20240101|Ja|1", Value("select durchgefuehrt || '|' || ueberpruefungabgeschlossen || '|' || quittiert from t_umw_items where autoid = 204"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub QuittiertBereinigenKeepsTheFirstAcknowledgementOfEachItemAndPerson()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            Query("insert into t_umw_items_quittiert (itemautoid, pnr, cruid, crdat) values (200, '1000002', 1, '2024-05-01 08:00')")
+            Dim msgs = Answering(Sub() uwm.cmnuQuittiertBereinigen.PerformClick(), DialogResult.Yes, DialogResult.OK)
+            Assert.Equal("durch", msgs.Last())
+            Assert.Equal("200|1000002|2024-03-01;203|1000003|2024-03-15",
+                         Value("select string_agg(itemautoid || '|' || pnr || '|' || to_char(crdat, 'YYYY-MM-DD'), ';' order by itemautoid) from t_umw_items_quittiert"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BearbeiterBereinigenDeletesAcknowledgementsOfPersonsNoLongerEditors()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            Query("insert into t_umw_items_quittiert (itemautoid, pnr, cruid, crdat) values (201, '1000003', 1, '2024-05-01 08:00'), (201, '1000004', 1, '2024-05-01 08:00')")
+            Answering(Sub() uwm.cmnBearbeiterBereinigen.PerformClick(), DialogResult.Yes)
+            Assert.Equal("200|1000002;201|1000004;203|1000003", Value("select string_agg(itemautoid || '|' || pnr, ';' order by itemautoid) from t_umw_items_quittiert"))
+            Assert.Equal("1", Value("select count(*) from t_log_sql where beschreibung = 'quittierung wird korrigiert'"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BereinigungDoppelteEintraegeRemovesRepeatedPersons()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            Query("update t_umw_items set bearbeiter = '1000002;1000004;1000002;', verantwortung = '1000001;;1000001' where autoid = 201")
+            Dim msgs = Answering(Sub() uwm.DRARALIOBereinigungBearbeiterToolStripMenuItem.PerformClick(), DialogResult.Yes, DialogResult.OK)
+            Assert.Equal("Update der Personen erfolgreich", msgs.Last())
+            Assert.Equal("1000002;1000004;|1000001;", Value("select bearbeiter || '|' || verantwortung from t_umw_items where autoid = 201"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DatenAktualisierenGivesTheMarkedSitesItemsTheSitePersonsOfTheCategory()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            uwm.cmbKataloge.SelectedIndex = uwm.cmbKataloge.FindStringExact("Rechtsregister Abfall")
+            Mark(uwm, "100001")
+            Dim msgs = Answering(Sub() uwm.DatenAktualisierenToolStripMenuItem.PerformClick(), DialogResult.Yes, DialogResult.OK)
+            Assert.Equal("Das Update der Personen war erfolgreich", msgs.Last())
+            ' Item 202 copies definition item 102, whose virtual person 9000001 ("Abfallbeauftragter")
+            ' stands at site 100001 for 1000003.
+            Assert.Equal("1000003|1000003;", Value("select verantwortung || '|' || bearbeiter from t_umw_items where autoid = 202"))
+            ' Site 100002 is not marked.
+            Assert.Equal("1000002;|1000003;", Value("select verantwortung || '|' || bearbeiter from t_umw_items where autoid = 203"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnlagenSynchronisierenAddsTheMissingPlantItemsToTheMarkedSitesRegister()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            Mark(uwm, "100002")
+            For i = 1 To 2
+                Dim msgs = Answering(Sub() uwm.cmnuAnlagenSynch.PerformClick(), DialogResult.Yes, DialogResult.OK)
+                Assert.Equal("Umweltdaten synchronisiert (Anlagenmanagement)", msgs.Last())
+            Next
+            ' Definition item 102 comes from the plant management and names no site; the second run adds nothing.
+            Assert.Equal("100,102", Value("select string_agg(itemidref::text, ',' order by itemidref) from t_umw_items where berid = 230 and catalogid = 21"))
+            Assert.Equal("100002|§ 4 AVV|1", Value("select liegid || '|' || paragraph || '|' || fromanlagen from t_umw_items where catalogid = 21 and itemidref = 102"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PersonenzuweisungenListsLeftPersonsAndReplacesOne()
+        Dim form = StartHost()
+        Try
+            Dim fa = OpenAktivePersonen(Plugin(form))
+            fa.cmdAuswertung.PerformClick()
+            ' Without "active and inactive" only persons who left are listed: Leitner Eva, editor of item 201.
+            Assert.Equal({"201|1000004"}, fa.dgStammdaten.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells("colAutoID").Value & "|" & r.Cells("colPNR").Value).ToArray())
+            PickingPerson("1000003", Sub() fa.cmdObjManInt.PerformClick())
+            fa.cmbPerstyp.SelectedItem = "Bearbeiter"
+            Dim msgs = Answering(Sub() fa.cmdZuweisungDurchfuehren.PerformClick(), DialogResult.Yes, DialogResult.OK)
+            Assert.Equal("Personen erfolgreich angepasst", msgs.Last())
+            Assert.Equal("1000002;1000003;", Value("select bearbeiter from t_umw_items where autoid = 201"))
+            fa.Close()
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PersonenzuweisungenRemovesThePersonFromBothLists()
+        Dim form = StartHost()
+        Try
+            Query("update t_umw_items set verantwortung = '1000004;1000001;' where autoid = 200")
+            Dim fa = OpenAktivePersonen(Plugin(form))
+            fa.cmdAuswertung.PerformClick()
+            Answering(Sub() fa.cmdZuweisungDurchfuehren.PerformClick(), DialogResult.Yes, DialogResult.OK)
+            Assert.Equal("1000001;|1000001;1000002;", Value("select verantwortung || '|' || bearbeiter from t_umw_items where autoid = 200"))
+            Assert.Equal("1000001;|1000002;", Value("select verantwortung || '|' || bearbeiter from t_umw_items where autoid = 201"))
+            fa.Close()
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PersonenzuweisungenFillsItemsWithoutPersonsOfTheChosenSite()
+        Dim form = StartHost()
+        Try
+            Dim fa = OpenAktivePersonen(Plugin(form))
+            fa.chkEintraegeOhnePers.Checked = True
+            fa.cmdAuswertung.PerformClick()
+            Assert.Equal("100001", CStr(fa.cmbLiegenschaften.SelectedValue))
+            Assert.Equal(2, fa.dgStammdaten.Rows.Count)
+            PickingPerson("1000003", Sub() fa.cmdObjManInt.PerformClick())
+            Answering(Sub() fa.cmdZuweisungDurchfuehren.PerformClick(), DialogResult.Yes, DialogResult.OK)
+            Assert.Equal("1000003;|1000003;", Value("select verantwortung || '|' || bearbeiter from t_umw_items where autoid = 202"))
+            fa.Close()
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UeberpruefungListsTheItemsTheSecondDefinitionHasAndTheFirstLacks()
+        Dim form = StartHost()
+        Try
+            ' A copy of item 100 (same item identity) in definition 11 is no change.
+            Query("insert into t_umw_items (berid, catalogid, catalogidref, catalogoid, cataloguid, itemdefid, nr, paragraph) values (130, 11, 11, 12, 22, 100, '3', '§ 15 AWG 2002')")
+            Plugin(form).cmnuUeberprufefung.PerformClick()
+            Pump()
+            Dim fu = Application.OpenForms.OfType(Of GarlaRen.FUeberpruefung)().Single()
+            fu.cmbRegVon.SelectedIndex = fu.cmbRegVon.FindStringExact("Rechtsregister Abfall")
+            fu.cmbRegNach.SelectedIndex = fu.cmbRegNach.FindStringExact("Rechtsregister Wasser")
+            fu.cmdStart.PerformClick()
+            Assert.Equal({"103|Wasserrecht|WRG 1959", "104|Wasserrecht|WRG 1959"},
+                         fu.dgDaten.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells("colAutoID").Value & "|" & r.Cells("colOgrpName").Value & "|" & r.Cells("colUgrpName").Value).OrderBy(Function(s) s).ToArray())
+            fu.Close()
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MistakesGiveTheirMessageAndChangeNothing()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            Dim before = Snapshot()
+            ' No marked row.
+            Assert.Equal("Keine Liegenschaft ausgewählt", Answering(Sub() uwm.cmsKorrQuittierung.PerformClick(), DialogResult.Yes, DialogResult.OK).Last())
+            Assert.Equal("Umweltdaten synchronisiert (Anlagenmanagement)", Answering(Sub() uwm.cmnuAnlagenSynch.PerformClick(), DialogResult.Yes, DialogResult.OK).Last())
+            ' No catalog chosen.
+            Mark(uwm, "100001")
+            uwm.cmbKataloge.SelectedIndex = -1
+            Assert.Equal("Das Update der Personen war erfolgreich", Answering(Sub() uwm.DatenAktualisierenToolStripMenuItem.PerformClick(), DialogResult.Yes, DialogResult.OK).Last())
+            ' Questions answered with No, and the captions dialog cancelled.
+            For Each item In {uwm.cmsKorrQuittierung, uwm.cmnuQuittiertBereinigen, uwm.cmnBearbeiterBereinigen, uwm.DRARALIOBereinigungBearbeiterToolStripMenuItem,
+                              uwm.DatenAktualisierenToolStripMenuItem, uwm.cmnuAnlagenSynch}
+                Assert.Single(Answering(Sub() item.PerformClick(), DialogResult.No))
+            Next
+            WhenShown(Function(f) TypeOf f Is GarlaRen.FBeschreibungen,
+                      Sub(f)
+                          Dim fb = CType(f, GarlaRen.FBeschreibungen)
+                          fb.tbRechtsregister.Text = "Rechtskataster"
+                          fb.cmdClose.PerformClick()
+                      End Sub, Sub() uwm.cmsBezeichnungAnpassen.PerformClick())
+            Dim fa = OpenAktivePersonen(uwm)
+            fa.cmdAuswertung.PerformClick()
+            Assert.Single(Answering(Sub() fa.cmdZuweisungDurchfuehren.PerformClick(), DialogResult.No))
+            fa.Close()
+            Assert.Equal(before, Snapshot())
+        Finally
+            form.Close()
+        End Try
+    End Sub
+End Class
