@@ -357,6 +357,8 @@ Public Class FneueRechtsregisterZuweisung100
                         terminparameter.Name = "Umweltmanagement Erinnerung"
                         terminparameter.Bereich = "UmweltmanagementRechtsregister"
                         terminparameter.SubBereich = "UwmErinnerung"
+                        ' The reminder belongs to the new item, so the item is inserted before its id is read.
+                        objInsert1.PerformInsert()
                         terminparameter.ZuID = FMCommon.GetMaxAutoIDFromTable(m_datasource, "T_UMW_ITEMS", "autoid")
                         terminparameter.ZUIDText = FMUmweltRechtsregisterLayer.GetItemDocRKVId(Me.m_rkvID, newcatalogID, drRef("catalogOID"), drRef("catalogUID"), terminparameter.ZuID)
 
@@ -368,8 +370,6 @@ Public Class FneueRechtsregisterZuweisung100
                         Dim ErledigungsDT As Date?
                         If terminparameter.ErledigungsDT = String.Empty Then ErledigungsDT = Nothing
                         FMTerminLayer.SaveDates(m_datasource, "UmweltmanagementRechtsregister", "UwmErinnerung", terminparameter.ZuID, terminparameter.ZUIDText, ErinnerungsDT, Nothing, ErledigungsDT, -1, TORTERIO.BLL.FMTerminLayer.IntervalEH.none, "UwmErinnerung", drRef("relevanteverpflichtung"))
-
-                        objInsert1.PerformInsert()
 
                         'Berechtigung anlegen
                         Dim nextAutoIDItem As Integer = FMCommon.GetMaxAutoIDFromTable(m_datasource, "T_umw_items", "autoid")
