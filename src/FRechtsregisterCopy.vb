@@ -22,15 +22,13 @@ Public Class FRechtsregisterCopy
         m_CopyCatalog = CopyCatalog
         m_RkvId = RkvId
 
+        LoadIndividuelleTexte()
         If CopyCatalog Then
             Me.Text = "Umweltkatalog kopieren..."
             lblOldCatalog.Text = "Refrenzkatalog"
             lblNewCatalog.Text = "Neuer Katalogname"
         End If
         LoadCombo()
-        ' Runs after the CopyCatalog texts, so its caption and label text replace the ones set
-        ' above.
-        LoadIndividuelleTexte()
 
     End Sub
 
