@@ -33,7 +33,9 @@ Namespace TORTERIO.BLL
                                                 Optional ByVal autoSize As DataGridViewAutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None,
                                                 Optional ByVal [readOnly] As Boolean = False, Optional ByVal visible As Boolean = True,
                                                 Optional ByVal threeState As Boolean = False)
-            Dim col As New DataGridViewCheckBoxColumn(threeState)
+            Dim col As New DataGridViewCheckBoxColumn()
+            col.CellTemplate = New ValueCheckBoxCell()
+            col.ThreeState = threeState
             col.Width = width
             col.Name = name
             col.HeaderText = headerText
@@ -55,6 +57,59 @@ Namespace TORTERIO.BLL
             If toolTipText IsNot Nothing Then col.ToolTipText = toolTipText
             dg.Columns.Add(col)
         End Sub
+
+        ''' <summary>
+        ''' Check box cell that shows and toggles numbers (0 / not 0) and "True"/"False" texts as checked or not,
+        ''' as .NET's cell does; Mono's cell reads only Boolean values (others show unticked and always tick).
+        ''' </summary>
+        Private Class ValueCheckBoxCell
+            Inherits DataGridViewCheckBoxCell
+
+            Private Shared Function IsChecked(ByVal value As Object) As Boolean
+                If value Is Nothing OrElse IsDBNull(value) Then Return False
+                If TypeOf value Is CheckState Then Return CType(value, CheckState) = CheckState.Checked
+                Dim text As String = Convert.ToString(value, CultureInfo.InvariantCulture)
+                Dim flag As Boolean
+                If Boolean.TryParse(text, flag) Then Return flag
+                Dim number As Decimal
+                Return Decimal.TryParse(text, NumberStyles.Any, CultureInfo.InvariantCulture, number) AndAlso number <> 0
+            End Function
+
+            Private Function CurrentChecked(ByVal value As Object) As Boolean
+                Return IsChecked(If(EditingCellValueChanged, EditingCellFormattedValue, value))
+            End Function
+
+            Protected Overrides Function GetFormattedValue(ByVal value As Object, ByVal rowIndex As Integer, ByRef cellStyle As DataGridViewCellStyle,
+                                                           ByVal valueTypeConverter As System.ComponentModel.TypeConverter,
+                                                           ByVal formattedValueTypeConverter As System.ComponentModel.TypeConverter,
+                                                           ByVal context As DataGridViewDataErrorContexts) As Object
+                If ThreeState Then Return MyBase.GetFormattedValue(value, rowIndex, cellStyle, valueTypeConverter, formattedValueTypeConverter, context)
+                Return IsChecked(value)
+            End Function
+
+            Protected Overrides Sub OnContentClick(ByVal e As DataGridViewCellEventArgs)
+                If Not [ReadOnly] AndAlso Not ThreeState Then
+                    ' Mono toggles from this state when it is marked as changed.
+                    EditingCellFormattedValue = CurrentChecked(Value)
+                    EditingCellValueChanged = True
+                End If
+                MyBase.OnContentClick(e)
+            End Sub
+
+            Protected Overrides Sub Paint(ByVal graphics As Graphics, ByVal clipBounds As Rectangle, ByVal cellBounds As Rectangle, ByVal rowIndex As Integer,
+                                          ByVal elementState As DataGridViewElementStates, ByVal value As Object, ByVal formattedValue As Object,
+                                          ByVal errorText As String, ByVal cellStyle As DataGridViewCellStyle,
+                                          ByVal advancedBorderStyle As DataGridViewAdvancedBorderStyle, ByVal paintParts As DataGridViewPaintParts)
+                If ThreeState OrElse (paintParts And DataGridViewPaintParts.ContentForeground) = 0 Then
+                    MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, elementState, value, formattedValue, errorText, cellStyle, advancedBorderStyle, paintParts)
+                    Return
+                End If
+                MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, elementState, value, formattedValue, errorText, cellStyle, advancedBorderStyle,
+                             paintParts And Not DataGridViewPaintParts.ContentForeground)
+                Dim at As New Point(cellBounds.X + (cellBounds.Width - 13) \ 2, cellBounds.Y + (cellBounds.Height - 13) \ 2)
+                CheckBoxRenderer.DrawCheckBox(graphics, at, If(CurrentChecked(value), VisualStyles.CheckBoxState.CheckedNormal, VisualStyles.CheckBoxState.UncheckedNormal))
+            End Sub
+        End Class
 
         ''' <summary>Adds the clickable edit column "colEdit".</summary>
         Public Shared Sub AddEditColumnToDG(ByVal dg As DataGridView)

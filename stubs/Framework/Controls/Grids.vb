@@ -3,6 +3,23 @@
 Namespace TORTERIO
     Public Class TORTERIO_DataGridView
         Inherits DataGridView
+
+        ' An image cell without a value shows its column's image, as in .NET (Mono paints an error image).
+        Protected Overrides Sub OnCellFormatting(ByVal e As DataGridViewCellFormattingEventArgs)
+            Dim column As DataGridViewImageColumn = TryCast(Columns(e.ColumnIndex), DataGridViewImageColumn)
+            If column IsNot Nothing AndAlso column.Image IsNot Nothing AndAlso (e.Value Is Nothing OrElse IsDBNull(e.Value)) Then
+                e.Value = column.Image
+                e.FormattingApplied = True
+            End If
+            MyBase.OnCellFormatting(e)
+        End Sub
+
+        ' When the focus leaves the grid, the current row's edit ends and reaches the bound table, as in .NET
+        ' (Mono keeps the current row in edit, so values set on it stay unsaved).
+        Protected Overrides Sub OnLeave(ByVal e As EventArgs)
+            MyBase.OnLeave(e)
+            If DataSource IsNot Nothing AndAlso BindingContext IsNot Nothing Then BindingContext(DataSource, DataMember).EndCurrentEdit()
+        End Sub
     End Class
 
     Public Class TORTERIO_LinkColumn
