@@ -343,7 +343,7 @@ Public Class FZuwLieg
 
     Private Sub cmnUmkehr_Click(sender As Object, e As EventArgs) Handles cmnUmkehr.Click
         For Each Row As DataGridViewRow In dgZuw.Rows
-            Row.Cells("colCHK").Value = Not Row.Cells("colCHK").Value
+            Row.Cells("colCHK").Value = Not CBool(Row.Cells("colCHK").Value)
             cmdSave.Enabled = True
         Next
     End Sub
@@ -372,12 +372,12 @@ Public Class FZuwLieg
         For Each Row As DataGridViewRow In dgZuw.Rows
             Dim rv As DataRowView = DirectCast(Row.DataBoundItem, DataRowView)
 
-            If Row.Cells("colFreigegeben").Value = True Then
+            If CBool(Row.Cells("colFreigegeben").Value) Then
                 SetFreigegeben(m_ds, CInt(rv("itemID")), 0)
             Else
                 SetFreigegeben(m_ds, CInt(rv("itemID")), 1)
             End If
-            Row.Cells("colFreigegeben").Value = Not Row.Cells("colFreigegeben").Value
+            Row.Cells("colFreigegeben").Value = Not CBool(Row.Cells("colFreigegeben").Value)
             cmdSave.Enabled = True
         Next
     End Sub
