@@ -116,7 +116,12 @@ Namespace TORTERIO.Search
 
         ''' <summary>Opens a hit: its ID column goes to the session value the plug-in listens for.</summary>
         Public Sub OpenHit(ByVal entry As ISearchResultEntry)
-            TORTERIO.SessionService.SetValue(ShowHitSessionKey, entry.GetValue(Provider.ItemIDColumn))
+            Try
+                TORTERIO.SessionService.SetValue(ShowHitSessionKey, entry.GetValue(Provider.ItemIDColumn))
+            Catch ex As Exception
+                ' A plug-in that fails to open the hit is reported, and the search stays open.
+                TORTERIO.LogHandler.ShowError(GetType(SearchForm), "Der Treffer konnte nicht geöffnet werden.", ex)
+            End Try
         End Sub
 
         Private Sub cmdSearch_Click(ByVal sender As Object, ByVal e As EventArgs)
