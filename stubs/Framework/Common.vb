@@ -13,7 +13,7 @@ Namespace TORTERIO
 
         Public Shared Sub ShowError(ByVal source As Type, ByVal message As String, ByVal ex As Exception)
             LogError(source, message, ex)
-            If ShowMessages Then MessageBox.Show(message & Environment.NewLine & If(ex Is Nothing, "", ex.Message), "Fehler", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If ShowMessages Then MessageBox.Show(message, "Fehler", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Sub
     End Class
 
