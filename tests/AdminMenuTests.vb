@@ -21,34 +21,14 @@ Public Class AdminMenuTests
         Return text.ToString()
     End Function
 
-    ''' <summary>Runs an action; the first form it shows that matches is handed to handle (which closes it).</summary>
-    Private Shared Sub WhenShown(ByVal match As Func(Of Form, Boolean), ByVal handle As Action(Of Form), ByVal action As Action)
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso match(x))
-                                   If f IsNot Nothing Then
-                                       timer.Stop()
-                                       handle(f)
-                                   End If
-                               End Sub
-        timer.Start()
-        Try
-            action()
-            Pump()
-        Finally
-            timer.Stop()
-            timer.Dispose()
-        End Try
-    End Sub
-
-    ''' <summary>Picks the person with the given number in the person selector that the action opens.</summary>
+    ''' <summary>Picks the person with the given number in the person selector (a plain form) that the action opens.</summary>
     Private Shared Sub PickingPerson(ByVal pnr As String, ByVal action As Action)
-        WhenShown(Function(f) f.Text = "Personenauswahl",
-                  Sub(f)
-                      Dim list = f.Controls.OfType(Of CheckedListBox)().Single()
-                      list.SetItemChecked(list.Items.Cast(Of Object)().ToList().FindIndex(Function(i) CStr(i).Contains("(" & pnr & ")")), True)
-                      f.DialogResult = DialogResult.OK
-                  End Sub, action)
+        Driving(Of Form)(action,
+                         Sub(f)
+                             Dim list = f.Controls.OfType(Of CheckedListBox)().Single()
+                             list.SetItemChecked(list.Items.Cast(Of Object)().ToList().FindIndex(Function(i) CStr(i).Contains("(" & pnr & ")")), True)
+                             f.DialogResult = DialogResult.OK
+                         End Sub)
     End Sub
 
     Private Shared Function OpenAktivePersonen(ByVal uwm As GarlaRen.UwmMain) As GarlaRen.FAktivePersonen
@@ -62,14 +42,13 @@ Public Class AdminMenuTests
         Dim form = StartHost()
         Try
             Dim uwm = Plugin(form)
-            WhenShown(Function(f) TypeOf f Is GarlaRen.FBeschreibungen,
-                      Sub(f)
-                          Dim fb = CType(f, GarlaRen.FBeschreibungen)
-                          Assert.Equal("Rechtsregister", fb.tbRechtsregister.Text)
-                          fb.tbRechtsregister.Text = "Rechtskataster"
-                          fb.tbPlugInUeberschrift.Text = "Umwelt"
-                          fb.cmdSave.PerformClick()
-                      End Sub, Sub() uwm.cmsBezeichnungAnpassen.PerformClick())
+            Driving(Of GarlaRen.FBeschreibungen)(Sub() uwm.cmsBezeichnungAnpassen.PerformClick(),
+                                                 Sub(fb)
+                                                     Assert.Equal("Rechtsregister", fb.tbRechtsregister.Text)
+                                                     fb.tbRechtsregister.Text = "Rechtskataster"
+                                                     fb.tbPlugInUeberschrift.Text = "Umwelt"
+                                                     fb.cmdSave.PerformClick()
+                                                 End Sub)
             Assert.Equal("Rechtskataster", Value("select text from t_modul_texte where schluessel = 'Rechtsregister'"))
             Assert.Equal("Umwelt", Value("select text from t_modul_texte where schluessel = 'PlugInUeberschrift'"))
             Assert.Equal("Kataloge", Value("select text from t_modul_texte where schluessel = 'KatalogUeberschrift'"))
@@ -272,12 +251,11 @@ Public Class AdminMenuTests
                               uwm.DatenAktualisierenToolStripMenuItem, uwm.cmnuAnlagenSynch}
                 Assert.Single(Answering(Sub() item.PerformClick(), DialogResult.No))
             Next
-            WhenShown(Function(f) TypeOf f Is GarlaRen.FBeschreibungen,
-                      Sub(f)
-                          Dim fb = CType(f, GarlaRen.FBeschreibungen)
-                          fb.tbRechtsregister.Text = "Rechtskataster"
-                          fb.cmdClose.PerformClick()
-                      End Sub, Sub() uwm.cmsBezeichnungAnpassen.PerformClick())
+            Driving(Of GarlaRen.FBeschreibungen)(Sub() uwm.cmsBezeichnungAnpassen.PerformClick(),
+                                                 Sub(fb)
+                                                     fb.tbRechtsregister.Text = "Rechtskataster"
+                                                     fb.cmdClose.PerformClick()
+                                                 End Sub)
             Dim fa = OpenAktivePersonen(uwm)
             fa.cmdAuswertung.PerformClick()
             Assert.Single(Answering(Sub() fa.cmdZuweisungDurchfuehren.PerformClick(), DialogResult.No))

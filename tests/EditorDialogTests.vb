@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports TORTERIO.BLL
 
 ''' <summary>
@@ -15,53 +14,6 @@ Public Class EditorDialogTests
         Return Convert.ToString(Query(sql).Rows(0)(0))
     End Function
 
-    ''' <summary>
-    ''' Runs an action that opens modal dialogs: each dialog is handed to drive when it shows (drive clicks its
-    ''' buttons; the dialog is closed after it), each message box is closed with the next of the given results.
-    ''' Returns the message texts.
-    ''' </summary>
-    Private Shared Function Driving(ByVal action As Action, ByVal drive As Action(Of Form), ParamArray results As DialogResult()) As List(Of String)
-        Dim seen As New List(Of String)
-        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
-        Dim index As Integer = 0
-        Dim failure As Exception = Nothing
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                    If known.Contains(f) OrElse Not f.Visible OrElse Not f.Modal Then Continue For
-                    known.Add(f)
-                    Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-                    If text Is Nothing Then
-                        ' Driven outside the tick, so that the tick can close the message boxes the dialog opens.
-                        f.BeginInvoke(Sub()
-                                          Try
-                                              drive(f)
-                                          Catch ex As Exception
-                                              failure = ex
-                                          Finally
-                                              If f.Visible Then f.Close()
-                                          End Try
-                                      End Sub)
-                    Else
-                        seen.Add(CStr(text.GetValue(f)))
-                        f.DialogResult = If(index < results.Length, results(index), DialogResult.OK)
-                        index += 1
-                    End If
-                Next
-            End Sub
-        timer.Start()
-        Try
-            action()
-            Pump()
-        Finally
-            timer.Stop()
-            timer.Dispose()
-        End Try
-        If failure IsNot Nothing Then Throw New InvalidOperationException("driving " & failure.Message, failure)
-        Return seen
-    End Function
-
     <Fact>
     Public Sub TransferMovesTheCatalogItemAndRenumbersBothGroups()
         Dim form = StartHost()
@@ -73,7 +25,7 @@ Public Class EditorDialogTests
             Dim item = FMUmweltLayer.SelectItems(1, 1, DataSource()).First()
             Dim dlg As New GarlaRen.FTransferCatalogItem(DataSource(), item.CatalogId, item.CatalogGroupId, item.Id)
             Dim result As DialogResult
-            Driving(Sub() result = dlg.ShowDialog(),
+            Driving(Of GarlaRen.FTransferCatalogItem)(Sub() result = dlg.ShowDialog(),
                     Sub(f)
                         dlg.cmbCatalogs.SelectedValue = CInt(cat)
                         dlg.cmbGroups.SelectedValue = CInt(grp)
@@ -98,7 +50,7 @@ Public Class EditorDialogTests
             Dim before As String = Scalar("select count(*) from t_umw_items")
             Dim dlg As New GarlaRen.FTransferCatalogItem(DataSource(), 1, 1, 1)
             Dim result As DialogResult
-            Dim texts = Driving(Sub() result = dlg.ShowDialog(),
+            Dim texts = Driving(Of GarlaRen.FTransferCatalogItem)(Sub() result = dlg.ShowDialog(),
                                 Sub(f)
                                     dlg.cmbCatalogs.SelectedValue = CInt(cat)
                                     dlg.cmdOK.PerformClick()
@@ -116,7 +68,7 @@ Public Class EditorDialogTests
     ''' <summary>Opens FQuittiert as the grids do and clicks "Meinen Eintrag quittieren"; returns the message texts.</summary>
     Private Shared Function Acknowledging(ByVal itemId As Integer, ByVal register As Boolean, ParamArray answers As DialogResult()) As List(Of String)
         Dim dlg As New GarlaRen.FQuittiert(DataSource(), itemId, register)
-        Return Driving(Sub() dlg.ShowDialog(),
+        Return Driving(Of GarlaRen.FQuittiert)(Sub() dlg.ShowDialog(),
                        Sub(f)
                            dlg.cmdQuittieren.PerformClick()
                            dlg.cmdClose.PerformClick()
@@ -187,7 +139,7 @@ Public Class EditorDialogTests
             Dim dlg As New GarlaRen.FLiegItemZuw(DataSource(), item, Nothing, GarlaRen.FLiegItemZuw.TableModes.UmwItems)
             dlg.Text = "Zuweisung Liegenschaften"
             Dim result As DialogResult
-            Driving(Sub() result = dlg.ShowDialog(),
+            Driving(Of GarlaRen.FLiegItemZuw)(Sub() result = dlg.ShowDialog(),
                     Sub(f)
                         ' the tick, then the click that commits it
                         Dim row As Integer = RowIndex(dlg.dgZuw, "colRkvId", "100002")
@@ -203,7 +155,7 @@ Public Class EditorDialogTests
     End Sub
 
     ''' <summary>Opens FSortierung for definition 10 as CatalogRightsGrid.OnClickSortierung does.</summary>
-    Private Shared Function Sorting(ByVal drive As Action(Of Form), ParamArray answers As DialogResult()) As List(Of String)
+    Private Shared Function Sorting(ByVal drive As Action(Of GarlaRen.FSortierung), ParamArray answers As DialogResult()) As List(Of String)
         Dim dlg As New GarlaRen.FSortierung(DataSource(), 10)
         dlg.StartPosition = FormStartPosition.CenterParent
         Return Driving(Sub() dlg.ShowDialog(), drive, answers)
@@ -219,11 +171,11 @@ Public Class EditorDialogTests
         Try
             Dim order As List(Of String) = Nothing
             Dim texts = Sorting(Sub(f)
-                                    Dim grid = DirectCast(f, GarlaRen.FSortierung).dgStammdaten
+                                    Dim grid = f.dgStammdaten
                                     grid.Rows(RowIndex(grid, "colItemID", "100")).Cells("colItemSortierung").Value = "5"
                                     ' leaving the row ends its edit, as a user's click elsewhere does
                                     grid.CurrentCell = grid.Rows(RowIndex(grid, "colItemID", "102")).Cells("colOGrpName")
-                                    DirectCast(f, GarlaRen.FSortierung).cmdSave.PerformClick()
+                                    f.cmdSave.PerformClick()
                                     order = ItemIds(grid)
                                 End Sub, DialogResult.OK)
             Assert.Equal({"Speichern erfolgreich"}, texts)
@@ -240,16 +192,14 @@ Public Class EditorDialogTests
         Try
             Dim group As String = Nothing
             Sorting(Sub(f)
-                        If TypeOf f Is GarlaRen.FSortZuw Then
-                            Dim zuw = DirectCast(f, GarlaRen.FSortZuw)
-                            zuw.cmbObergrp.SelectedValue = 11
-                            zuw.cmdSave.PerformClick()
-                        Else
-                            Dim grid = DirectCast(f, GarlaRen.FSortierung).dgStammdaten
-                            ClickCell(grid, RowIndex(grid, "colItemID", "100"), "colEdit")
-                            group = Convert.ToString(grid.Rows(RowIndex(grid, "colItemID", "100")).Cells("colOGrpName").Value)
-                        End If
-                    End Sub, DialogResult.OK)
+                        Dim grid = f.dgStammdaten
+                        Driving(Of GarlaRen.FSortZuw)(Sub() ClickCell(grid, RowIndex(grid, "colItemID", "100"), "colEdit"),
+                                                      Sub(zuw)
+                                                          zuw.cmbObergrp.SelectedValue = 11
+                                                          zuw.cmdSave.PerformClick()
+                                                      End Sub, DialogResult.OK)
+                        group = Convert.ToString(grid.Rows(RowIndex(grid, "colItemID", "100")).Cells("colOGrpName").Value)
+                    End Sub)
             Assert.Equal("11|21", Scalar("select catalogoid || '|' || cataloguid from t_umw_items where autoid = 100"))
             Assert.Equal("Gefährliche Abfälle", group)
         Finally

@@ -26,49 +26,6 @@ Public Class RegisterCreationTests
         Return Query(sql).Rows.Count
     End Function
 
-    ''' <summary>
-    ''' Runs open, which shows a modal dialog of type T; work fills and closes that dialog. The message boxes
-    ''' on the way are closed with the given answers (then OK); returns their texts.
-    ''' </summary>
-    Private Shared Function Driving(Of T As Form)(ByVal open As Action, ByVal work As Action(Of T), ParamArray answers As DialogResult()) As List(Of String)
-        Dim texts As New List(Of String)
-        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
-        Dim index As Integer = 0
-        Dim boxes As New Timer With {.Interval = 100}
-        AddHandler boxes.Tick,
-            Sub()
-                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                    If known.Contains(f) OrElse Not f.Visible OrElse Not f.Modal OrElse TypeOf f Is T Then Continue For
-                    known.Add(f)
-                    Dim field As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-                    texts.Add(If(field Is Nothing, f.Text, CStr(field.GetValue(f))))
-                    f.DialogResult = If(index < answers.Length, answers(index), DialogResult.OK)
-                    index += 1
-                Next
-            End Sub
-        Dim dialog As New Timer With {.Interval = 100}
-        AddHandler dialog.Tick,
-            Sub()
-                Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso Not known.Contains(x))
-                If f Is Nothing Then Return
-                known.Add(f)
-                dialog.Stop()
-                work(f)
-            End Sub
-        boxes.Start()
-        dialog.Start()
-        Try
-            open()
-            Pump()
-        Finally
-            boxes.Stop()
-            dialog.Stop()
-            boxes.Dispose()
-            dialog.Dispose()
-        End Try
-        Return texts
-    End Function
-
     <Fact>
     Public Sub NewRegisterCreatesTheRegisterWithOneItemPerDefinitionItem()
         Dim form = StartHost()

@@ -44,31 +44,6 @@ Public Class SiteAssignmentTests
         Return Query("select coalesce(" & name & "::text, '') from t_umw_items where " & where & " order by autoid").Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))).ToArray()
     End Function
 
-    ''' <summary>Runs open (which shows a modal dialog of type T) and, once the dialog is shown, work on it.</summary>
-    Private Shared Sub InDialog(Of T As Form)(ByVal open As Action, ByVal work As Action(Of T))
-        Dim failure As Exception = Nothing
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                Dim dialog As T = Application.OpenForms.OfType(Of T)().FirstOrDefault()
-                If dialog Is Nothing OrElse Not dialog.Visible Then Return
-                timer.Stop()
-                Try
-                    work(dialog)
-                Catch ex As Exception
-                    failure = ex
-                    dialog.Close()
-                End Try
-            End Sub
-        timer.Start()
-        Try
-            open()
-        Finally
-            timer.Dispose()
-        End Try
-        If failure IsNot Nothing Then Throw failure
-    End Sub
-
     <Fact>
     Public Sub AssignmentCellShowsTheSiteAndTheItemsWithTheirState()
         Dim form = StartHost()
@@ -147,7 +122,7 @@ Public Class SiteAssignmentTests
         Dim form = StartHost()
         Try
             Dim f = OpenAssignment(form, "100003")
-            InDialog(Of FZuwLiegObjekttyp)(
+            Driving(Of FZuwLiegObjekttyp)(
                 Sub() ClickCell(f.dgZuw, 0, "colObjektzuw"),
                 Sub(d)
                     Assert.Equal({"Amtsgebäude", "Bauhof"}, d.dgZuw.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("colObjekttyp").Value)).ToArray())
@@ -178,7 +153,7 @@ Public Class SiteAssignmentTests
             Press(f.cmdSave)
             Assert.Equal(before, Column("liegid"))
             ' Object types changed, then closed without saving.
-            InDialog(Of FZuwLiegObjekttyp)(
+            Driving(Of FZuwLiegObjekttyp)(
                 Sub() ClickCell(f.dgZuw, 0, "colObjektzuw"),
                 Sub(d)
                     Tick(d.dgZuw, 0, "colCHK")

@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Runtime.ExceptionServices
 
 ''' <summary>
 ''' Starts the plug-in through the host stand-in on a freshly loaded sample database, and answers the
@@ -49,35 +50,68 @@ Public Module TestHost
         Return TORTERIO.XMLStructure.XMLProject.ActiveProject.GetDataSource("DRARALIO_SqlServer").RunQuery(sql)
     End Function
 
+    ''' <summary>The nesting depth of Driving: only the innermost call answers.</summary>
+    Private s_Depth As Integer
+
     ''' <summary>
-    ''' Runs an action that opens modal message boxes or dialogs, closing each with the next of the given
-    ''' results; returns the texts of the message boxes it closed.
+    ''' Runs open, which shows a modal dialog of type T: the first new visible form of that type is handed to work
+    ''' (outside the timer tick, so that the message boxes it opens are still answered) and closed after it; every
+    ''' other new modal form is a message box, closed with the next of the given answers (then OK). Returns the
+    ''' message texts; an exception in work is thrown again once open has returned.
     ''' </summary>
-    Public Function Answering(ByVal action As Action, ParamArray results As DialogResult()) As List(Of String)
-        Dim seen As New List(Of String)
+    Public Function Driving(Of T As Form)(ByVal open As Action, ByVal work As Action(Of T), ParamArray answers As DialogResult()) As List(Of String)
+        Dim texts As New List(Of String)
         Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Dim index As Integer = 0
+        Dim failure As ExceptionDispatchInfo = Nothing
+        s_Depth += 1
+        Dim level As Integer = s_Depth
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick,
             Sub()
+                If level <> s_Depth Then Return
                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                    If Not known.Contains(f) AndAlso f.Visible AndAlso f.Modal Then
+                    If known.Contains(f) OrElse Not f.Visible Then Continue For
+                    If work IsNot Nothing AndAlso TypeOf f Is T Then
                         known.Add(f)
-                        seen.Add(MessageText(f))
-                        f.DialogResult = If(index < results.Length, results(index), DialogResult.OK)
+                        Dim w As Action(Of T) = work
+                        work = Nothing
+                        f.BeginInvoke(Sub()
+                                          Try
+                                              w(DirectCast(f, T))
+                                          Catch ex As Exception
+                                              failure = ExceptionDispatchInfo.Capture(ex)
+                                          Finally
+                                              If f.Visible Then f.Close()
+                                          End Try
+                                      End Sub)
+                    ElseIf f.Modal Then
+                        known.Add(f)
+                        texts.Add(MessageText(f))
+                        f.DialogResult = If(index < answers.Length, answers(index), DialogResult.OK)
                         index += 1
                     End If
                 Next
             End Sub
         timer.Start()
         Try
-            action()
+            open()
             Pump()
         Finally
             timer.Stop()
             timer.Dispose()
+            s_Depth -= 1
         End Try
-        Return seen
+        failure?.Throw()
+        Return texts
+    End Function
+
+    ''' <summary>
+    ''' Runs an action that opens modal message boxes or dialogs, closing each with the next of the given
+    ''' results; returns the texts of the message boxes it closed.
+    ''' </summary>
+    Public Function Answering(ByVal action As Action, ParamArray results As DialogResult()) As List(Of String)
+        Return Driving(Of Form)(action, Nothing, results)
     End Function
 
     Private Function MessageText(ByVal f As Form) As String
