@@ -16,14 +16,6 @@ Namespace TORTERIO.BLL
         Private Const ItemColumns As String = "kriterium, massnahmen, massnahmenjahr, massnahmenfrei, messkriterium, verantwortungsbemerkung, " &
             "verantwortung, terminbemerkung, termin, erinnerung, vorkommnisse, durchgefuehrt"
 
-        Private Shared Function P(ByVal ds As TORTERIODataSource, ParamArray nameValues() As Object) As DbParameter()
-            Dim list As New List(Of DbParameter)
-            For i As Integer = 0 To nameValues.Length - 1 Step 2
-                list.Add(ds.GetNewParameter(CStr(nameValues(i)), nameValues(i + 1)))
-            Next
-            Return list.ToArray()
-        End Function
-
         Private Shared ReadOnly Property UserId As Integer
             Get
                 Return DRARALIOSecurityProvider.CurrentUser.ID

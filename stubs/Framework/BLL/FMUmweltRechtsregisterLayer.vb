@@ -13,14 +13,6 @@ Namespace TORTERIO.BLL
         ' order of groups and items: the sort text, right-aligned, then the id
         Private Const SortKey As String = "lpad(replace(coalesce({0}sortierung, ''), ' ', ''), 10, '0'), {0}autoid"
 
-        Private Shared Function P(ByVal ds As TORTERIODataSource, ByVal ParamArray nameValues() As Object) As DbParameter()
-            Dim list As New List(Of DbParameter)
-            For i As Integer = 0 To nameValues.Length - 1 Step 2
-                list.Add(ds.GetNewParameter(CStr(nameValues(i)), nameValues(i + 1)))
-            Next
-            Return list.ToArray()
-        End Function
-
         Private Shared Function X8(ByVal d As Date?) As Object
             If d.HasValue Then Return d.Value.ToString("yyyyMMdd")
             Return DBNull.Value
