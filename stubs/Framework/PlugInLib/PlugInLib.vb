@@ -82,16 +82,15 @@ Namespace TORTERIO.PlugInLib
         Public ReadOnly Property PlugIns As New Dictionary(Of String, PlugInEntry)
         Public ReadOnly Property SearchProviders As New Dictionary(Of Guid, TORTERIO.Search.SearchProviderBase)
         Public ReadOnly Property SecurityProvider As New DRARALIOSecurityProvider()
-        ''' <summary>The last help address asked for (the host opens its help viewer with it).</summary>
-        Public Property LastHelpUrl As String
 
         Public Sub RegisterPlugIn(ByVal pluginType As Type)
             Dim info = CType(Attribute.GetCustomAttribute(pluginType, GetType(PlugInInfoAttribute)), PlugInInfoAttribute)
             PlugIns(pluginType.FullName) = New PlugInEntry With {.TypeName = pluginType.FullName, .TabName = If(info Is Nothing, pluginType.Name, info.TabName)}
         End Sub
 
+        ''' <summary>Shows the help topic asked for (the host's help file is not to be had: a message names its address).</summary>
         Public Sub ShowHelp(ByVal owner As Control, ByVal url As String)
-            LastHelpUrl = url
+            MessageBox.Show(owner, "Hilfethema:" & vbNewLine & url, "Hilfe", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Sub
     End Class
 End Namespace
