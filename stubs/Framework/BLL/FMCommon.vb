@@ -62,7 +62,7 @@ Namespace TORTERIO.BLL
         ''' Check box cell that shows and toggles numbers (0 / not 0) and "True"/"False" texts as checked or not,
         ''' as .NET's cell does; Mono's cell reads only Boolean values (others show unticked and always tick).
         ''' </summary>
-        Private Class ValueCheckBoxCell
+        Friend Class ValueCheckBoxCell
             Inherits DataGridViewCheckBoxCell
 
             Private Shared Function IsChecked(ByVal value As Object) As Boolean

@@ -14,6 +14,15 @@ Namespace TORTERIO
             MyBase.OnCellFormatting(e)
         End Sub
 
+        ' A check box column shows and toggles 0/1 values as ticked or not, with FMCommon's check box cell.
+        Protected Overrides Sub OnColumnAdded(ByVal e As DataGridViewColumnEventArgs)
+            Dim column As DataGridViewCheckBoxColumn = TryCast(e.Column, DataGridViewCheckBoxColumn)
+            If column IsNot Nothing AndAlso TypeOf column.CellTemplate IsNot BLL.FMCommon.ValueCheckBoxCell Then
+                column.CellTemplate = New BLL.FMCommon.ValueCheckBoxCell With {.ThreeState = column.ThreeState}
+            End If
+            MyBase.OnColumnAdded(e)
+        End Sub
+
         ' When the focus leaves the grid, the current row's edit ends and reaches the bound table, as in .NET
         ' (Mono keeps the current row in edit, so values set on it stay unsaved).
         Protected Overrides Sub OnLeave(ByVal e As EventArgs)
