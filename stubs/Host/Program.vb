@@ -18,6 +18,8 @@ Namespace Host
         Public Sub New(ByVal manager As PlugInManager)
             m_Manager = manager
             Text = "Host"
+            ' Liberation Sans has the metrics of the Windows default font, so the plug-in's views lay out as designed.
+            Font = New Font("Liberation Sans", 8.25F)
             Size = New Size(1100, 700)
             MainMenu.Items.Add("Datei").Enabled = False
             HostBar.Items.Add("Suche...", Nothing, AddressOf OpenSearch)
