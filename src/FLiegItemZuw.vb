@@ -51,8 +51,8 @@ Public Class FLiegItemZuw
     ''' <summary>Every site and every object, ticked where the item's list names it.</summary>
     Private Sub LoadDaten()
         Try
-            m_dt = m_ds.RunQuery("select false as chk, l.liegid as rkv_id, l.wirtschaftskoerper as standort from t_liegenschaft l " &
-                                 "union all select false, o.liegid || '-' || o.objid, l.wirtschaftskoerper || ', ' || coalesce(o.bez, '') " &
+            m_dt = m_ds.RunQuery("select 0 as chk, l.liegid as rkv_id, l.wirtschaftskoerper as standort from t_liegenschaft l " &
+                                 "union all select 0, o.liegid + '-' + o.objid, l.wirtschaftskoerper + ', ' + coalesce(o.bez, '') " &
                                  "from t_objekt o join t_liegenschaft l on l.liegid = o.liegid order by 2")
             Dim liegs As List(Of String) = AssignedIds()
             For Each row As DataRow In m_dt.Rows
