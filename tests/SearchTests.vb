@@ -22,6 +22,9 @@ Public Class SearchTests
             Assert.Equal({201}, Ids(form, "Bearbeiter", "1000004").ToArray())
             Assert.Equal({200, 201, 204}, Ids(form, "Verantwortung", "$PNR$").ToArray())
             Assert.Empty(Ids(form, "Bearbeiter", "4711"))
+            ' A group name is found whatever its case, as SQL Server compares texts.
+            Assert.Equal({204}, Ids(form, "Obergruppe", "Wasserrecht").ToArray())
+            Assert.Equal({204}, Ids(form, "Obergruppe", "wasserrecht").ToArray())
         Finally
             form.Close()
         End Try

@@ -228,6 +228,14 @@ Namespace TORTERIO.Search
                     If CStr(value) = "" Then Continue For
                 End If
 
+                ' SQL Server's default collation compares texts without case.
+                Dim expression As String = p.SQLExpression
+                Dim compared As Func(Of Object, String) = valueText
+                If p.DataType Is GetType(String) Then
+                    expression = "lower(" & expression & ")"
+                    compared = Function(v) "lower(" & valueText(v) & ")"
+                End If
+
                 Dim condition As String
                 If p.SearchType = SearchTypeEnum.CheckBox OrElse TypeOf value Is Boolean Then
                     condition = p.SQLExpression & " " & OperandText(p.SQLOperand) & " " & valueText(If(CBool(value), 1, 0))
@@ -239,12 +247,12 @@ Namespace TORTERIO.Search
                 ElseIf TypeOf value Is String AndAlso CStr(value).Contains("..") Then
                     Dim range As String() = CStr(value).Split(New String() {".."}, 2, StringSplitOptions.None)
                     Dim bounds As New List(Of String)
-                    If range(0).Trim() <> "" Then bounds.Add(p.SQLExpression & " >= " & valueText(range(0).Trim()))
-                    If range(1).Trim() <> "" Then bounds.Add(p.SQLExpression & " <= " & valueText(range(1).Trim()))
+                    If range(0).Trim() <> "" Then bounds.Add(expression & " >= " & compared(range(0).Trim()))
+                    If range(1).Trim() <> "" Then bounds.Add(expression & " <= " & compared(range(1).Trim()))
                     If bounds.Count = 0 Then Continue For
                     condition = String.Join(" and ", bounds)
                 Else
-                    condition = p.SQLExpression & " " & OperandText(p.SQLOperand) & " " & valueText(value)
+                    condition = expression & " " & OperandText(p.SQLOperand) & " " & compared(value)
                 End If
 
                 If p.IsInvertible AndAlso p.Inverted Then condition = "not (" & condition & ")"
