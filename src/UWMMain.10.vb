@@ -70,8 +70,10 @@ Partial Public Class UwmMain
                     " CatalogID=" & catalogid & " and (liegid like '%" & SqlText(LiegID) & "%' or liegid like '%" & SqlText(LiegID) & "%' or objekttyp like '%" & SqlText(Anlage) & "%')" & vbCrLf
                 End If
                 ' UNION without ALL drops duplicate rows. The status filter applies only to the
-                ' items the procedure returned, not to the pattern matches.
-                subsql &= "union select * from t_umw_items where autoid in (" & ls & ")  and (status is null or status <> 'del')"
+                ' items the procedure returned, not to the pattern matches. An empty list is skipped.
+                If ls <> String.Empty Then
+                    subsql &= "union select * from t_umw_items where autoid in (" & ls & ")  and (status is null or status <> 'del')"
+                End If
                 Dim tl2 = m_datasource.RunQuery(subsql)
 
                 Dim personen As New List(Of String)

@@ -161,6 +161,23 @@ Public Class AdminMenuTests
     End Sub
 
     <Fact>
+    Public Sub ObjektverantwortlicheImportWritesThePersonsOfASiteWithoutPlantItems()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' The hidden migration works on definition 1593: site 100002 gets an item there, none from the plant management.
+            Query("insert into t_umw_items (berid, catalogid, catalogidref, nr, verantwortung, bearbeiter, freigegeben, fromanlagen, liegid) values (130, 1593, 1593, '1', '1000002;', '1000003;', 1, 0, '100002')")
+            Mark(uwm, "100002")
+            uwm.ImportToolStripMenuItem.Visible = True
+            uwm.ImportToolStripMenuItem.Enabled = True
+            Assert.Equal({"Objektverantwortliche wurde erfolgreich angelegt"}, Answering(Sub() uwm.ImportToolStripMenuItem.PerformClick()).ToArray())
+            Assert.Equal("Anna,Karl", Value("select string_agg(kategorie, ',' order by kategorie) from t_objekt_verantwortliche where rkvid = '100002'"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PersonenzuweisungenListsLeftPersonsAndReplacesOne()
         Dim form = StartHost()
         Try
