@@ -6,8 +6,12 @@ Imports TORTERIO.XMLStructure
 Namespace TORTERIO.BLL
     ''' <summary>Turns a ";"-separated PNR list ("1000001;1000002;") into the persons' names.</summary>
     Public Class PNRNameConverter
-        ''' <summary>The host's data source in the active project.</summary>
-        Public Const DataSourceName As String = "DRARALIO_SqlServer"
+        ''' <summary>The host's data source in the active project, as the program's settings name it.</summary>
+        Public Shared ReadOnly Property DataSourceName As String
+            Get
+                Return PropertyService.Get("DataSource", "DRARALIO_SqlServer")
+            End Get
+        End Property
         Private ReadOnly m_Names As New Dictionary(Of String, String)
 
         ''' <summary>parameter is the text put between the names (", " when it is not a text).</summary>
