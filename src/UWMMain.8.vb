@@ -32,11 +32,11 @@ Partial Public Class UwmMain
                             ' adds no duplicates.
                             Dim queryitem As String = "select  * from t_umw_items where itemidref=" & rower.Item("itemid") & " and catalogidref=" & rower.Item("catalogid") & " and catalogid=" & dter.Item("autoid")
                             Dim dtitem As DataTable = m_datasource.RunQuery(queryitem)
-                            ' The first six characters of the inventory number are passed on. A
-                            ' number shorter than six characters throws, and the loop stops there.
+                            ' The first six characters of the inventory number (the site number) are
+                            ' passed on; a shorter number is passed on whole.
                             If dtitem.Rows.Count = 0 Then
                                 'INSERT
-                                FMUmweltRechtsregisterLayer.InsertAnlagenZuweisung(m_datasource, rower, dter.Item("autoid"), m_uid, row.Cells(colInventarnr.Name).Value.ToString.Substring(0, 6))
+                                FMUmweltRechtsregisterLayer.InsertAnlagenZuweisung(m_datasource, rower, dter.Item("autoid"), m_uid, Strings.Left(row.Cells(colInventarnr.Name).Value.ToString, 6))
                             Else
                             End If
 

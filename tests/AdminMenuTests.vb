@@ -155,6 +155,13 @@ Public Class AdminMenuTests
             ' Definition item 102 comes from the plant management and names no site; the second run adds nothing.
             Assert.Equal("100,102", Value("select string_agg(itemidref::text, ',' order by itemidref) from t_umw_items where berid = 230 and catalogid = 21"))
             Assert.Equal("100002|§ 4 AVV|1", Value("select liegid || '|' || paragraph || '|' || fromanlagen from t_umw_items where catalogid = 21 and itemidref = 102"))
+            ' A site whose number is shorter than six characters keeps its whole number.
+            Query("insert into t_liegenschaft (liegid, wirtschaftskoerper) values ('10005', 'Depot Ried'); " &
+                  "insert into t_umw_definitionen (autoid, berid, name, catalogidref, liegid) values (23, 200, 'Rechtsregister Abfall - 2024', 10, '10005')")
+            uwm.chkAnzeige.Checked = Not uwm.chkAnzeige.Checked
+            Mark(uwm, "10005")
+            Assert.Equal("Umweltdaten synchronisiert (Anlagenmanagement)", Answering(Sub() uwm.cmnuAnlagenSynch.PerformClick(), DialogResult.Yes, DialogResult.OK).Last())
+            Assert.Equal("10005", Value("select liegid from t_umw_items where catalogid = 23 and itemidref = 102"))
         Finally
             form.Close()
         End Try
