@@ -88,8 +88,11 @@ Partial Public Class UwmMain
         Dim xmlStream As New FileStream(FileName, FileMode.Open)
         Dim Person As Object
 
-        Person = y.Deserialize(xmlStream)
-        xmlStream.Close()
+        Try
+            Person = y.Deserialize(xmlStream)
+        Finally
+            xmlStream.Close()
+        End Try
 
         Return Person
 
@@ -119,6 +122,10 @@ Partial Public Class UwmMain
                 End If
 
             Else        'Datenquelle existiert nicht
+                Me.tabMain.Enabled = False
+                Me.panNoDataSource.Visible = True
+                dgInv.Visible = False
+                m_datasource = Nothing
             End If
 
         End If
@@ -177,7 +184,7 @@ Partial Public Class UwmMain
         TORTERIO.RKVView.CommonUIControls.Tools.DataGridViewServiceProvider.Register(dgInv)
 
         tabMain.Visible = False
-        panNoDataSource.Visible = False
+        panNoDataSource.Visible = m_datasource Is Nothing
         panMain.Controls.Add(Me.panNoDataSource)
         panMain.Controls.Add(Me.panList)
         panList.Dock = DockStyle.Fill
@@ -260,6 +267,7 @@ Partial Public Class UwmMain
 
         g.Dispose()
         bmp.Dispose()
+        fn.Dispose()
         Return sf
     End Function
 
