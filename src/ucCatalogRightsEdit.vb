@@ -82,8 +82,8 @@ Public Class ucCatalogRightsEdit
 
         m_GridContainer.txtHeaderLine1.Text = UwmMain.p_Rechtsregister + "(" + RechtsregisterDescr + ")"
         m_GridContainer.txtHeaderLine2.Text = liegDescription
-        ' Writing needs write rights and a group level of at most 500. The mode branches below
-        ' override this for the new-group link.
+        ' Writing needs write rights and a group level of at most 500. The instance branch below
+        ' hides the new-group link regardless.
         m_GridContainer.lnkNewOG.Visibility = CByte(IIf(m_SecPol.AllowWrite And m_SecPol.GroupLevel <= 500, Windows.Visibility.Visible, Windows.Visibility.Collapsed))
         m_GridContainer.lnkDoc.Visibility = m_GridContainer.lnkNewOG.Visibility
         m_GridContainer.txtFooter.DataContext = m_CatalogRightsRef
@@ -128,7 +128,7 @@ Public Class ucCatalogRightsEdit
             m_GridContainer.tbGueltigBis.Text = "gültig bis: " + m_CatalogRightsRef.gueltigBis
             m_GridContainer.tbLastCheck.Visibility = Windows.Visibility.Collapsed
             m_GridContainer.tbNextCheck.Visibility = Windows.Visibility.Collapsed
-            m_GridContainer.lnkNewOG.Visibility = Windows.Visibility.Visible
+            If m_SecPol.AllowWrite And m_SecPol.GroupLevel <= 500 Then m_GridContainer.lnkNewOG.Visibility = Windows.Visibility.Visible
             ' The documents link is shown only in instance mode, where m_RkvID is set.
             m_GridContainer.lnkDoc.Visibility = Windows.Visibility.Collapsed
             m_GridContainer.chkOnlyQuitt.Visibility = Windows.Visibility.Collapsed

@@ -192,9 +192,9 @@ Public Class ucCatalogRightsEditWPF
             m_GridContainer.tbNextCheck.Visibility = System.Windows.Visibility.Collapsed
 
 
-            ' In reference mode the link is shown regardless of the rights check above. The
+            ' In reference mode the link is shown only with the rights checked above. The
             ' documents link is hidden, so OnShowDocuments is reachable only in instance mode.
-            m_GridContainer.lnkNewOG.Visibility = Visibility.Visible
+            If m_SecPol.AllowWrite And (m_SecPol.GroupLevel <= 500) Then m_GridContainer.lnkNewOG.Visibility = Visibility.Visible
             m_GridContainer.lnkDoc.Visibility = Visibility.Collapsed
             m_GridContainer.chkOnlyQuitt.Visibility = Visibility.Collapsed
             m_GridContainer.chkOnlyNOTQuitt.Visibility = Visibility.Collapsed
