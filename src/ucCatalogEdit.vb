@@ -115,9 +115,11 @@ Public Class ucCatalogEdit
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
-        ' Closed is raised even if the save stops on a validation message or an error.
+        ' If the save stops on a validation message or an error, the save button stays enabled
+        ' and the control stays open.
         If cmdSave.Enabled AndAlso MsgBox("Wollen Sie die Änderungen speichern?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "Speichern...") = MsgBoxResult.Yes Then
             cmdSave.PerformClick()
+            If cmdSave.Enabled Then Exit Sub
         End If
         RaiseEvent Closed(Me, EventArgs.Empty)
     End Sub

@@ -326,10 +326,11 @@ Public Class ucCatalogRightsEdit
         If cmdSave.Enabled Then
             If MsgBox("Wollen Sie die Änderungen speichern?", vbYesNo + vbQuestion, "Speichern...") = MsgBoxResult.Yes Then
                 cmdSave.PerformClick()
+                ' cmdSave_Click catches its own errors; a failed save leaves the button enabled,
+                ' and the control stays open.
+                If cmdSave.Enabled Then Exit Sub
             End If
         End If
-        ' Closed is raised whether or not the save succeeded, because cmdSave_Click catches its
-        ' own errors.
         RaiseEvent Closed(Me, EventArgs.Empty)
     End Sub
 

@@ -401,9 +401,11 @@ Public Class ucCatalogRightsEditWPF
 
         '' Speichern falls notwendig
         If cmdSave.IsEnabled Then
-            ' Choosing No discards the pending changes; the control closes either way.
+            ' Choosing No discards the pending changes. A failed save leaves the save button
+            ' enabled, and the control stays open.
             If MsgBox("Wollen Sie die Änderungen speichern?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Speichern...") = MsgBoxResult.Yes Then
                 cmdSave_Click(Me, e)
+                If cmdSave.IsEnabled Then Return
             End If
         End If
 
