@@ -254,9 +254,9 @@ Public Class ucCatalogRightsEdit
     End Sub
     Private Sub OnNewItemClicked(ByVal sender As Object, ByVal e As NewItemEventArgs)
         ' The new entry takes the next number from the layer and the value selected in the editor
-        ' combo.
+        ' combo; & "" turns the missing PNR of the "show all" row into an empty string.
         Dim NewItemNummer As Integer = FMUmweltRechtsregisterLayer.GetNextItemNumberRights(e.CatalogId, e.CatalogGroupId, e.CatalogUGroupId, m_ds)
-        FMUmweltRechtsregisterLayer.InsertItemRights(e.CatalogId, e.CatalogGroupId, e.CatalogUGroupId, CStr(m_GridContainer.cmbBearbeiter.SelectedValue), _
+        FMUmweltRechtsregisterLayer.InsertItemRights(e.CatalogId, e.CatalogGroupId, e.CatalogUGroupId, CStr(m_GridContainer.cmbBearbeiter.SelectedValue & ""), _
                                                      New CatalogItemRightsRef(NewItemNummer, "", "Neuer Eintrag", "", "", "", "", "", "", "", "", "", "", "", ""), m_ds)
 
     End Sub

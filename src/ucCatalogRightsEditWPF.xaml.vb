@@ -330,12 +330,13 @@ Public Class ucCatalogRightsEditWPF
 
     Private Sub OnNewItemClicked(ByVal sender As Object, ByVal e As NewItemEventArgs)
         ' The number is taken before the insert. In instance mode the fourth argument is the
-        ' selected editor; in reference mode the combo carries a site id instead.
+        ' selected editor; in reference mode the combo carries a site id instead. & "" turns the
+        ' missing PNR of the "show all" row into an empty string before CStr.
         Dim iid As Integer = FMUmweltRechtsregisterLayer.GetNextItemNumberRights(e.CatalogId, e.CatalogGroupId, e.CatalogUGroupId, m_ds)
         FMUmweltRechtsregisterLayer.InsertItemRights(e.CatalogId,
                                                      e.CatalogGroupId,
                                                      e.CatalogUGroupId,
-                                                     CStr(m_GridContainer.cmbBearbeiter.SelectedValue),
+                                                     CStr(m_GridContainer.cmbBearbeiter.SelectedValue & ""),
                                                      New CatalogItemRightsRef _
                                                        (iid, "", "Neuer Eintrag", "", "", "", "", "", "", "", "", "", "", "", ""), m_ds)
 
