@@ -214,8 +214,9 @@ Public Class ucCatalogEdit
                 ' The pattern needs exactly three characters after the dot, so a name like
                 ' logoright.jpeg is ignored; if several match, the last one wins.
                 If filename.ToLower Like "logoright.???" Then
-                    Dim img As Drawing.Image = Drawing.Image.FromFile(image)
-                    tGridContainer.imgRight.Source = ImageUtil.FromImage(img)
+                    Using img As Drawing.Image = Drawing.Image.FromFile(image)
+                        tGridContainer.imgRight.Source = ImageUtil.FromImage(img)
+                    End Using
                 End If
             Next
         End If

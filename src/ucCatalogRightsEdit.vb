@@ -450,8 +450,9 @@ Public Class ucCatalogRightsEdit
                 ' The name is lower-cased, so matching ignores case. Any three-character extension
                 ' matches, and when several files match, the last one listed wins.
                 If sName.ToLower Like "logoright.???" Then
-                    Dim orgLogo As System.Drawing.Image = System.Drawing.Image.FromFile(sDatei)
-                    tGridContainer.imgRight.Source = TORTERIO.Wpf.Common.ImageUtil.FromImage(orgLogo)
+                    Using orgLogo As System.Drawing.Image = System.Drawing.Image.FromFile(sDatei)
+                        tGridContainer.imgRight.Source = TORTERIO.Wpf.Common.ImageUtil.FromImage(orgLogo)
+                    End Using
                 End If
             Next
         End If

@@ -579,8 +579,9 @@ Public Class ucCatalogRightsEditWPF
                 ' several files match, the last one processed sets the image.
                 If Name.ToLower Like "logoright.???" Then
 
-                    Dim img As System.Drawing.Image = System.Drawing.Image.FromFile(file)
-                    tGridContainer.imgRight.Source = ImageUtil.FromImage(img)
+                    Using img As System.Drawing.Image = System.Drawing.Image.FromFile(file)
+                        tGridContainer.imgRight.Source = ImageUtil.FromImage(img)
+                    End Using
 
                 End If
             Next
