@@ -359,10 +359,12 @@ Public Class ucCatalogRightsEditWPF
     ''' Speichern-Button für alle aktivieren, wenn sich Daten geändert haben.
     ''' </summary>
     Private Sub OnDirtyChanged(ByVal sender As Object, ByVal e As EventArgs)
+        m_Dirty = True
         cmdSave.IsEnabled = True
     End Sub
 
     Private Sub OnFooterChanged(sender As Object, e As System.ComponentModel.PropertyChangedEventArgs)
+        m_Dirty = True
         cmdSave.IsEnabled = True
     End Sub
 
