@@ -417,7 +417,7 @@ Public Class ucCatalogRightsEditWPF
 
     ''' <summary>
     ''' This acts only in instance mode, and only when the grid has no pending changed items. Items
-    ''' whose dates fail DatuemerPruefen are skipped without a message.
+    ''' whose dates fail DatuemerPruefen are skipped without a message. Only then is success reported.
     ''' </summary>
     Private Sub cmdSaveAll_Click(sender As Object, e As EventArgs) Handles cmdSaveAll.Click
         Try
@@ -437,12 +437,11 @@ Public Class ucCatalogRightsEditWPF
                                 FMUmweltRechtsregisterLayer.UpdateItemRightsLieg(itmIns, m_UID, m_ds)
                             End If
                         Next
-
+                        MsgBox("Speichern der Daten war erfolgreich!", MsgBoxStyle.Information, "Speichern...")
                     End If
                 End If
 
             End If
-            MsgBox("Speichern der Daten war erfolgreich!", MsgBoxStyle.Information, "Speichern...")
         Catch ex As Exception
             MsgBox("Fehler beim Speichern. " & ex.Message, MsgBoxStyle.Critical)
             MsgBox(ex.ToString)
