@@ -115,9 +115,11 @@ Public Class ucCatalogEdit
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
-        ' Closed is raised even if the save stops on a validation message or an error.
+        ' If the save stops on a validation message or an error, the save button stays enabled
+        ' and the control stays open.
         If cmdSave.Enabled AndAlso MsgBox("Wollen Sie die Änderungen speichern?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "Speichern...") = MsgBoxResult.Yes Then
             cmdSave.PerformClick()
+            If cmdSave.Enabled Then Exit Sub
         End If
         RaiseEvent Closed(Me, EventArgs.Empty)
     End Sub
@@ -212,8 +214,9 @@ Public Class ucCatalogEdit
                 ' The pattern needs exactly three characters after the dot, so a name like
                 ' logoright.jpeg is ignored; if several match, the last one wins.
                 If filename.ToLower Like "logoright.???" Then
-                    Dim img As Drawing.Image = Drawing.Image.FromFile(image)
-                    tGridContainer.imgRight.Source = ImageUtil.FromImage(img)
+                    Using img As Drawing.Image = Drawing.Image.FromFile(image)
+                        tGridContainer.imgRight.Source = ImageUtil.FromImage(img)
+                    End Using
                 End If
             Next
         End If

@@ -82,8 +82,8 @@ Public Class ucCatalogRightsEdit
 
         m_GridContainer.txtHeaderLine1.Text = UwmMain.p_Rechtsregister + "(" + RechtsregisterDescr + ")"
         m_GridContainer.txtHeaderLine2.Text = liegDescription
-        ' Writing needs write rights and a group level of at most 500. The mode branches below
-        ' override this for the new-group link.
+        ' Writing needs write rights and a group level of at most 500. The instance branch below
+        ' hides the new-group link regardless.
         m_GridContainer.lnkNewOG.Visibility = CByte(IIf(m_SecPol.AllowWrite And m_SecPol.GroupLevel <= 500, Windows.Visibility.Visible, Windows.Visibility.Collapsed))
         m_GridContainer.lnkDoc.Visibility = m_GridContainer.lnkNewOG.Visibility
         m_GridContainer.txtFooter.DataContext = m_CatalogRightsRef
@@ -128,7 +128,7 @@ Public Class ucCatalogRightsEdit
             m_GridContainer.tbGueltigBis.Text = "gültig bis: " + m_CatalogRightsRef.gueltigBis
             m_GridContainer.tbLastCheck.Visibility = Windows.Visibility.Collapsed
             m_GridContainer.tbNextCheck.Visibility = Windows.Visibility.Collapsed
-            m_GridContainer.lnkNewOG.Visibility = Windows.Visibility.Visible
+            If m_SecPol.AllowWrite And m_SecPol.GroupLevel <= 500 Then m_GridContainer.lnkNewOG.Visibility = Windows.Visibility.Visible
             ' The documents link is shown only in instance mode, where m_RkvID is set.
             m_GridContainer.lnkDoc.Visibility = Windows.Visibility.Collapsed
             m_GridContainer.chkOnlyQuitt.Visibility = Windows.Visibility.Collapsed
@@ -254,9 +254,9 @@ Public Class ucCatalogRightsEdit
     End Sub
     Private Sub OnNewItemClicked(ByVal sender As Object, ByVal e As NewItemEventArgs)
         ' The new entry takes the next number from the layer and the value selected in the editor
-        ' combo.
+        ' combo; & "" turns the missing PNR of the "show all" row into an empty string.
         Dim NewItemNummer As Integer = FMUmweltRechtsregisterLayer.GetNextItemNumberRights(e.CatalogId, e.CatalogGroupId, e.CatalogUGroupId, m_ds)
-        FMUmweltRechtsregisterLayer.InsertItemRights(e.CatalogId, e.CatalogGroupId, e.CatalogUGroupId, CStr(m_GridContainer.cmbBearbeiter.SelectedValue), _
+        FMUmweltRechtsregisterLayer.InsertItemRights(e.CatalogId, e.CatalogGroupId, e.CatalogUGroupId, CStr(m_GridContainer.cmbBearbeiter.SelectedValue & ""), _
                                                      New CatalogItemRightsRef(NewItemNummer, "", "Neuer Eintrag", "", "", "", "", "", "", "", "", "", "", "", ""), m_ds)
 
     End Sub
@@ -326,10 +326,11 @@ Public Class ucCatalogRightsEdit
         If cmdSave.Enabled Then
             If MsgBox("Wollen Sie die Änderungen speichern?", vbYesNo + vbQuestion, "Speichern...") = MsgBoxResult.Yes Then
                 cmdSave.PerformClick()
+                ' cmdSave_Click catches its own errors; a failed save leaves the button enabled,
+                ' and the control stays open.
+                If cmdSave.Enabled Then Exit Sub
             End If
         End If
-        ' Closed is raised whether or not the save succeeded, because cmdSave_Click catches its
-        ' own errors.
         RaiseEvent Closed(Me, EventArgs.Empty)
     End Sub
 
@@ -449,8 +450,9 @@ Public Class ucCatalogRightsEdit
                 ' The name is lower-cased, so matching ignores case. Any three-character extension
                 ' matches, and when several files match, the last one listed wins.
                 If sName.ToLower Like "logoright.???" Then
-                    Dim orgLogo As System.Drawing.Image = System.Drawing.Image.FromFile(sDatei)
-                    tGridContainer.imgRight.Source = TORTERIO.Wpf.Common.ImageUtil.FromImage(orgLogo)
+                    Using orgLogo As System.Drawing.Image = System.Drawing.Image.FromFile(sDatei)
+                        tGridContainer.imgRight.Source = TORTERIO.Wpf.Common.ImageUtil.FromImage(orgLogo)
+                    End Using
                 End If
             Next
         End If

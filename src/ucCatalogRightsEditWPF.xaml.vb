@@ -192,9 +192,9 @@ Public Class ucCatalogRightsEditWPF
             m_GridContainer.tbNextCheck.Visibility = System.Windows.Visibility.Collapsed
 
 
-            ' In reference mode the link is shown regardless of the rights check above. The
+            ' In reference mode the link is shown only with the rights checked above. The
             ' documents link is hidden, so OnShowDocuments is reachable only in instance mode.
-            m_GridContainer.lnkNewOG.Visibility = Visibility.Visible
+            If m_SecPol.AllowWrite And (m_SecPol.GroupLevel <= 500) Then m_GridContainer.lnkNewOG.Visibility = Visibility.Visible
             m_GridContainer.lnkDoc.Visibility = Visibility.Collapsed
             m_GridContainer.chkOnlyQuitt.Visibility = Visibility.Collapsed
             m_GridContainer.chkOnlyNOTQuitt.Visibility = Visibility.Collapsed
@@ -330,12 +330,13 @@ Public Class ucCatalogRightsEditWPF
 
     Private Sub OnNewItemClicked(ByVal sender As Object, ByVal e As NewItemEventArgs)
         ' The number is taken before the insert. In instance mode the fourth argument is the
-        ' selected editor; in reference mode the combo carries a site id instead.
+        ' selected editor; in reference mode the combo carries a site id instead. & "" turns the
+        ' missing PNR of the "show all" row into an empty string before CStr.
         Dim iid As Integer = FMUmweltRechtsregisterLayer.GetNextItemNumberRights(e.CatalogId, e.CatalogGroupId, e.CatalogUGroupId, m_ds)
         FMUmweltRechtsregisterLayer.InsertItemRights(e.CatalogId,
                                                      e.CatalogGroupId,
                                                      e.CatalogUGroupId,
-                                                     CStr(m_GridContainer.cmbBearbeiter.SelectedValue),
+                                                     CStr(m_GridContainer.cmbBearbeiter.SelectedValue & ""),
                                                      New CatalogItemRightsRef _
                                                        (iid, "", "Neuer Eintrag", "", "", "", "", "", "", "", "", "", "", "", ""), m_ds)
 
@@ -358,10 +359,12 @@ Public Class ucCatalogRightsEditWPF
     ''' Speichern-Button für alle aktivieren, wenn sich Daten geändert haben.
     ''' </summary>
     Private Sub OnDirtyChanged(ByVal sender As Object, ByVal e As EventArgs)
+        m_Dirty = True
         cmdSave.IsEnabled = True
     End Sub
 
     Private Sub OnFooterChanged(sender As Object, e As System.ComponentModel.PropertyChangedEventArgs)
+        m_Dirty = True
         cmdSave.IsEnabled = True
     End Sub
 
@@ -401,9 +404,11 @@ Public Class ucCatalogRightsEditWPF
 
         '' Speichern falls notwendig
         If cmdSave.IsEnabled Then
-            ' Choosing No discards the pending changes; the control closes either way.
+            ' Choosing No discards the pending changes. A failed save leaves the save button
+            ' enabled, and the control stays open.
             If MsgBox("Wollen Sie die Änderungen speichern?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Speichern...") = MsgBoxResult.Yes Then
                 cmdSave_Click(Me, e)
+                If cmdSave.IsEnabled Then Return
             End If
         End If
 
@@ -412,7 +417,7 @@ Public Class ucCatalogRightsEditWPF
 
     ''' <summary>
     ''' This acts only in instance mode, and only when the grid has no pending changed items. Items
-    ''' whose dates fail DatuemerPruefen are skipped without a message.
+    ''' whose dates fail DatuemerPruefen are skipped without a message. Only then is success reported.
     ''' </summary>
     Private Sub cmdSaveAll_Click(sender As Object, e As EventArgs) Handles cmdSaveAll.Click
         Try
@@ -432,12 +437,11 @@ Public Class ucCatalogRightsEditWPF
                                 FMUmweltRechtsregisterLayer.UpdateItemRightsLieg(itmIns, m_UID, m_ds)
                             End If
                         Next
-
+                        MsgBox("Speichern der Daten war erfolgreich!", MsgBoxStyle.Information, "Speichern...")
                     End If
                 End If
 
             End If
-            MsgBox("Speichern der Daten war erfolgreich!", MsgBoxStyle.Information, "Speichern...")
         Catch ex As Exception
             MsgBox("Fehler beim Speichern. " & ex.Message, MsgBoxStyle.Critical)
             MsgBox(ex.ToString)
@@ -576,8 +580,9 @@ Public Class ucCatalogRightsEditWPF
                 ' several files match, the last one processed sets the image.
                 If Name.ToLower Like "logoright.???" Then
 
-                    Dim img As System.Drawing.Image = System.Drawing.Image.FromFile(file)
-                    tGridContainer.imgRight.Source = ImageUtil.FromImage(img)
+                    Using img As System.Drawing.Image = System.Drawing.Image.FromFile(file)
+                        tGridContainer.imgRight.Source = ImageUtil.FromImage(img)
+                    End Using
 
                 End If
             Next
