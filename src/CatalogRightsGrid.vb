@@ -1171,6 +1171,7 @@ Public Class CatalogRightsGrid
                         grd.Children.Add(chk)
                         chk.Margin = New Thickness(4, 4, 4, 4)
                         chk.Tag = tItem
+                        chk.IsEnabled = AllowWrite()
 
                         ' Attached after the binding for the same reason. Every later toggle
                         ' writes straight to the database, outside the SaveData path.
