@@ -103,6 +103,8 @@ Public Class CatalogGrid
 
         'Alle momentanen Eintraege im grid entfernen
         Me.Children.Clear()
+        ' Only the header row 0 stays; groups and items add their rows again below it.
+        Me.RowDefinitions.RemoveRange(1, Me.RowDefinitions.Count - 1)
 
         'Gruppenliste löschen um cache zu vermeiden
         m_OGroups.Clear()
