@@ -355,7 +355,7 @@ Public Class CatalogGrid
                             Dim tmpRow As DataRow = dt.NewRow()
                             tmpRow("ident") = FMPerson.PNRs2Names(m_ds, (verantwortungSplit(i) + ";"), ";")
                             If tableVerantwortung.Rows.Count > 0 Then
-                                If i = tableVerantwortung.Rows.Count - 1 Then 'immer letzte Eintrag
+                                If VerantwortungInput.Text = String.Empty Then 'erster Eintrag ohne Zeilenumbruch
                                     ' The query is ordered by crdat, so Rows(0) is the earliest
                                     ' acknowledgement of this person.
                                     VerantwortungInput.Text = tmpRow("ident").ToString() + Format(tableVerantwortung.Rows(0)("crdat"), "dd.MM.yyyy")
