@@ -27,6 +27,7 @@ Public Class CatalogGrid
     ''' value.
     ''' </summary>
     Private m_ColOffset As Integer = 2 'Offset: 2 wenn Schreibrechte vorhanden
+    Private Declare Function DestroyIcon Lib "user32.dll" (hIcon As IntPtr) As Boolean
     Public Event NewItem(sender As Object, e As NewItemEventArgs)
     Public Event DirtyStateChanged(sender As Object, e As EventArgs)
 
@@ -498,10 +499,13 @@ Public Class CatalogGrid
         Dim dockpannel As DockPanel = DirectCast(quitButton.Parent, DockPanel)
 
         Dim selDlg As FQuittiert = New FQuittiert(m_ds, itemId, False)
-        selDlg.Icon = Icon.FromHandle(My.Resources.Resources.PlugInIcon.GetHicon)
+        Dim hIcon As IntPtr = My.Resources.Resources.PlugInIcon.GetHicon
+        selDlg.Icon = Icon.FromHandle(hIcon)
         selDlg.StartPosition = Windows.Forms.FormStartPosition.CenterParent
 
         selDlg.ShowDialog()
+        selDlg.Dispose()
+        DestroyIcon(hIcon)
         ' The full refresh shows the acknowledgement just stored by the dialog.
         Refresh()
     End Sub

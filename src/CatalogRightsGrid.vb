@@ -177,6 +177,7 @@ Public Class CatalogRightsGrid
     Private m_ColOffset As Integer = 2
     Private m_ItemsRenumbering As Boolean = False
     Private m_userid As Integer
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
 
     ''' <summary>
@@ -1402,7 +1403,8 @@ Public Class CatalogRightsGrid
         Dim DP As DockPanel = btn.Parent
 
         Dim FQ As New FQuittiert(m_ds, ItemId, True)
-        FQ.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+        Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
+        FQ.Icon = System.Drawing.Icon.FromHandle(hIcon)
         FQ.StartPosition = Forms.FormStartPosition.CenterParent
 
         ' The dictionaries are cleared first because Fill only clears Children.
@@ -1413,6 +1415,8 @@ Public Class CatalogRightsGrid
             Fill(m_CatalogID, m_ds)
 
         End If
+        FQ.Dispose()
+        DestroyIcon(hIcon)
 
     End Sub
 
