@@ -483,8 +483,8 @@ Public Class CatalogRightsGrid
     End Sub
 
     ''' <summary>
-    ''' Pass False when row 0 still exists, as after a sort reload, which clears Children but keeps
-    ''' RowDefinitions.
+    ''' Pass False when row 0 still exists, as after a sort reload, which clears Children and keeps
+    ''' only row 0 of RowDefinitions.
     ''' </summary>
     Private Sub CreateColumnHeader(Optional ByVal Firstrow As Boolean = True)
 
@@ -1742,6 +1742,7 @@ Public Class CatalogRightsGrid
             m_ItemsDomain.Clear()
             m_UGroupsDomain.Clear() : m_ItemsByOGroup.Clear() : m_ItemsByUGroup.Clear()
             Me.Children.Clear()
+            Me.RowDefinitions.RemoveRange(1, Me.RowDefinitions.Count - 1)
             ' With m_OGroups empty, Refresh adds every group again through AddOGroup.
             CreateColumnHeader(False)
             Refresh()
