@@ -27,6 +27,7 @@ Public Class CatalogGrid
     ''' value.
     ''' </summary>
     Private m_ColOffset As Integer = 2 'Offset: 2 wenn Schreibrechte vorhanden
+    Private Declare Function DestroyIcon Lib "user32.dll" (hIcon As IntPtr) As Boolean
     Public Event NewItem(sender As Object, e As NewItemEventArgs)
     Public Event DirtyStateChanged(sender As Object, e As EventArgs)
 
@@ -103,6 +104,8 @@ Public Class CatalogGrid
 
         'Alle momentanen Eintraege im grid entfernen
         Me.Children.Clear()
+        ' Only the header row 0 stays; groups and items add their rows again below it.
+        Me.RowDefinitions.RemoveRange(1, Me.RowDefinitions.Count - 1)
 
         'Gruppenliste löschen um cache zu vermeiden
         m_OGroups.Clear()
@@ -353,7 +356,7 @@ Public Class CatalogGrid
                             Dim tmpRow As DataRow = dt.NewRow()
                             tmpRow("ident") = FMPerson.PNRs2Names(m_ds, (verantwortungSplit(i) + ";"), ";")
                             If tableVerantwortung.Rows.Count > 0 Then
-                                If i = tableVerantwortung.Rows.Count - 1 Then 'immer letzte Eintrag
+                                If VerantwortungInput.Text = String.Empty Then 'erster Eintrag ohne Zeilenumbruch
                                     ' The query is ordered by crdat, so Rows(0) is the earliest
                                     ' acknowledgement of this person.
                                     VerantwortungInput.Text = tmpRow("ident").ToString() + Format(tableVerantwortung.Rows(0)("crdat"), "dd.MM.yyyy")
@@ -496,10 +499,13 @@ Public Class CatalogGrid
         Dim dockpannel As DockPanel = DirectCast(quitButton.Parent, DockPanel)
 
         Dim selDlg As FQuittiert = New FQuittiert(m_ds, itemId, False)
-        selDlg.Icon = Icon.FromHandle(My.Resources.Resources.PlugInIcon.GetHicon)
+        Dim hIcon As IntPtr = My.Resources.Resources.PlugInIcon.GetHicon
+        selDlg.Icon = Icon.FromHandle(hIcon)
         selDlg.StartPosition = Windows.Forms.FormStartPosition.CenterParent
 
         selDlg.ShowDialog()
+        selDlg.Dispose()
+        DestroyIcon(hIcon)
         ' The full refresh shows the acknowledgement just stored by the dialog.
         Refresh()
     End Sub

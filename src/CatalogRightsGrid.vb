@@ -177,6 +177,7 @@ Public Class CatalogRightsGrid
     Private m_ColOffset As Integer = 2
     Private m_ItemsRenumbering As Boolean = False
     Private m_userid As Integer
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
 
     ''' <summary>
@@ -482,8 +483,8 @@ Public Class CatalogRightsGrid
     End Sub
 
     ''' <summary>
-    ''' Pass False when row 0 still exists, as after a sort reload, which clears Children but keeps
-    ''' RowDefinitions.
+    ''' Pass False when row 0 still exists, as after a sort reload, which clears Children and keeps
+    ''' only row 0 of RowDefinitions.
     ''' </summary>
     Private Sub CreateColumnHeader(Optional ByVal Firstrow As Boolean = True)
 
@@ -1171,6 +1172,7 @@ Public Class CatalogRightsGrid
                         grd.Children.Add(chk)
                         chk.Margin = New Thickness(4, 4, 4, 4)
                         chk.Tag = tItem
+                        chk.IsEnabled = AllowWrite()
 
                         ' Attached after the binding for the same reason. Every later toggle
                         ' writes straight to the database, outside the SaveData path.
@@ -1401,7 +1403,8 @@ Public Class CatalogRightsGrid
         Dim DP As DockPanel = btn.Parent
 
         Dim FQ As New FQuittiert(m_ds, ItemId, True)
-        FQ.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+        Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
+        FQ.Icon = System.Drawing.Icon.FromHandle(hIcon)
         FQ.StartPosition = Forms.FormStartPosition.CenterParent
 
         ' The dictionaries are cleared first because Fill only clears Children.
@@ -1412,6 +1415,8 @@ Public Class CatalogRightsGrid
             Fill(m_CatalogID, m_ds)
 
         End If
+        FQ.Dispose()
+        DestroyIcon(hIcon)
 
     End Sub
 
@@ -1737,6 +1742,7 @@ Public Class CatalogRightsGrid
             m_ItemsDomain.Clear()
             m_UGroupsDomain.Clear() : m_ItemsByOGroup.Clear() : m_ItemsByUGroup.Clear()
             Me.Children.Clear()
+            Me.RowDefinitions.RemoveRange(1, Me.RowDefinitions.Count - 1)
             ' With m_OGroups empty, Refresh adds every group again through AddOGroup.
             CreateColumnHeader(False)
             Refresh()
