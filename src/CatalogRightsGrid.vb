@@ -327,7 +327,7 @@ Public Class CatalogRightsGrid
                                                                                                                       m_ShowOnlyNOTQuitt,
                                                                                                                       m_Textfilter)
                             ItemsDT = New List(Of CatalogItemRightsRef)
-                            Dim ObjektTyp As String = m_ds.GetValue("select objekttyp from t_liegenschaft where liegid=@liegid", New System.Data.Common.DbParameter() {m_ds.GetNewParameter("@liegid", m_drREGIns("idt").ToString.Substring(0, 6))})
+                            Dim ObjektTyp As String = m_ds.GetValue("select objekttyp from t_liegenschaft where liegid=@liegid", New System.Data.Common.DbParameter() {m_ds.GetNewParameter("@liegid", Strings.Left(m_drREGIns("idt").ToString, 6))})
                             For Each it As CatalogItemRightsRef In lItems
                                 If IsShownInInstance(it, ObjektTyp) Then ItemsDT.Add(it)
                             Next
@@ -664,7 +664,7 @@ Public Class CatalogRightsGrid
             If m_Mode = REGMode.Instance Then
                 ' Requires idt to be at least six characters long; otherwise Substring throws and
                 ' the Catch below reports it. Example: idt "ABCDEF12" queries liegid "ABCDEF".
-                ObjektTyp = m_ds.GetValue("select objekttyp from t_liegenschaft where liegid='" & m_drREGIns("idt").ToString.Substring(0, 6).Replace("'", "''") & "'")
+                ObjektTyp = m_ds.GetValue("select objekttyp from t_liegenschaft where liegid='" & Strings.Left(m_drREGIns("idt").ToString, 6).Replace("'", "''") & "'")
             End If
 
             If Not dt Is Nothing Then
@@ -703,7 +703,7 @@ Public Class CatalogRightsGrid
             If Lieg = m_drREGIns("idt") Then
                 vON = True
             Else
-                If Lieg = m_drREGIns("idt").ToString.Substring(0, 6) Then
+                If Lieg = Strings.Left(m_drREGIns("idt").ToString, 6) Then
                     vON = True
                 Else
                     'wenn item global hinzugefügt wird dann in instanz immer anzeigen!
