@@ -293,7 +293,7 @@ Public Class FZuwLieg
                             m_ds.ExcecuteNonQuery(sql)
                             row("liegid") = newliegid.ToString.TrimEnd(",")
                         Else 'Zuweisen
-                            If CBool(row("chk")) = True Then
+                            If CBool(row("chk")) = True AndAlso Not row("liegid").ToString.Split(",").Contains(m_rkvid) Then
                                 Dim newliegid As String = ""
                                 If row("liegid").ToString = String.Empty Then
                                     newliegid = m_rkvid

@@ -118,6 +118,22 @@ Public Class SiteAssignmentTests
     End Sub
 
     <Fact>
+    Public Sub SavingAfterTheReleaseOrTickMenuListsTheSiteOnce()
+        Dim form = StartHost()
+        Try
+            Dim f = OpenAssignment(form, "100002")
+            Use(f.dgZuw, f.cmsFAlle)
+            Press(f.cmdSave)
+            Assert.Equal({"100001,100002", "100001", "", "100001-001", ""}, Column("liegid"))
+            Use(f.dgZuw, f.cmnAlle)
+            Press(f.cmdSave)
+            Assert.Equal({"100001,100002", "100001,100002", "100002", "100001-001", ""}, Column("liegid"))
+        Finally
+            CloseAll(form)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ObjectTypesOfAnItemAreChangedAndSaved()
         Dim form = StartHost()
         Try
