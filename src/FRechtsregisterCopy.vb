@@ -47,7 +47,7 @@ Public Class FRechtsregisterCopy
             End If
 
         Catch ex As Exception
-
+            TORTERIO.LogHandler.ShowError(GetType(FRechtsregisterCopy), "Fehler beim Befüllen der Auswahlbox " & ex.Message, ex)
         End Try
     End Sub
 
@@ -63,12 +63,12 @@ Public Class FRechtsregisterCopy
 
     Private Sub cmdSave_Click(sender As System.Object, e As System.EventArgs) Handles cmdSave.Click
         Try
-            ' Closes only if saving returns normally; on an exception the dialog stays open with
-            ' no message.
+            ' Closes only if saving returns normally; on an exception the error is shown and the
+            ' dialog stays open.
             speichern()
             Schliessen()
         Catch ex As Exception
-
+            TORTERIO.LogHandler.ShowError(GetType(FRechtsregisterCopy), "Fehler beim Kopieren " & ex.Message, ex)
         End Try
     End Sub
 

@@ -123,6 +123,31 @@ Public Class RegisterCreationTests
     End Sub
 
     <Fact>
+    Public Sub CopyDefinitionThatTheDatabaseRefusesShowsTheErrorAndStaysOpen()
+        Dim form = StartHost()
+        Try
+            ' A database that refuses a second definition of the same name.
+            Query("create unique index on t_umw_definitionen (name) where berid = 100")
+            Dim view = DefinitionView(Plugin(form))
+            TORTERIO.LogHandler.ShowMessages = True
+            Dim open As Boolean
+            Dim texts = Driving(Of GarlaRen.FRechtsregisterCopy)(
+                Sub() view.cmdCopy.PerformClick(),
+                Sub(f)
+                    f.cbRegister.SelectedValue = 10
+                    f.tbRegisterNeu.Text = "Rechtsregister Wasser"
+                    f.cmdSave.PerformClick()
+                    open = f.Visible
+                End Sub)
+            Assert.True(open)
+            Assert.StartsWith("Fehler beim Kopieren", texts.Single())
+        Finally
+            TORTERIO.LogHandler.ShowMessages = False
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CopiedCatalogRefreshesTheViewAndClosingReloadsTheMainList()
         Dim form = StartHost()
         Try
