@@ -66,7 +66,7 @@ Public Class FTransferCatalogItem
       Next
 
     Catch ex As Exception
-
+      TORTERIO.LogHandler.ShowError(GetType(FTransferCatalogItem), "Fehler beim Laden der Kataloge " & ex.Message, ex)
     End Try
   End Sub
 
@@ -96,7 +96,10 @@ Public Class FTransferCatalogItem
       Me.cmdOK.Enabled = Me.cmbGroups.Enabled
 
     Catch ex As Exception
-
+      Me.cmbGroups.Enabled = False
+      Me.cmbGroups.DataSource = Nothing
+      Me.cmdOK.Enabled = False
+      TORTERIO.LogHandler.ShowError(GetType(FTransferCatalogItem), "Fehler beim Laden der Gruppen " & ex.Message, ex)
     End Try
   End Sub
 

@@ -65,6 +65,34 @@ Public Class EditorDialogTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TransferOffersNoGroupWhenTheChosenCatalogsGroupsCannotBeLoaded()
+        Dim form = StartHost()
+        Try
+            Dim cat As String = Scalar("insert into t_umw_definitionen (berid, name, liegid, oeffentlich) values (2, 'Eigener Katalog', '100001', 0) returning autoid")
+            Query("insert into t_umw_gruppen (berid, catalogid, name, sortierung) values (3, " & cat & ", 'Eigene Gruppe', '1')")
+            Dim other As String = Scalar("insert into t_umw_definitionen (berid, name, liegid, oeffentlich) values (2, 'Zweiter Katalog', '100001', 0) returning autoid")
+            Dim dlg As New GarlaRen.FTransferCatalogItem(DataSource(), 1, 1, 1)
+            TORTERIO.LogHandler.ShowMessages = True
+            Dim enabled As Boolean
+            Dim texts = Driving(Of GarlaRen.FTransferCatalogItem)(Sub() dlg.ShowDialog(),
+                                Sub(f)
+                                    dlg.cmbCatalogs.SelectedValue = CInt(cat)
+                                    ' the database fails while the next catalog's groups are loaded
+                                    Query("alter table t_umw_gruppen rename to t_umw_gruppen_weg")
+                                    dlg.cmbCatalogs.SelectedValue = CInt(other)
+                                    Query("alter table t_umw_gruppen_weg rename to t_umw_gruppen")
+                                    enabled = dlg.cmdOK.Enabled
+                                    dlg.cmdCancel.PerformClick()
+                                End Sub)
+            Assert.False(enabled)
+            Assert.StartsWith("Fehler beim Laden der Gruppen", texts.Single())
+        Finally
+            TORTERIO.LogHandler.ShowMessages = False
+            form.Close()
+        End Try
+    End Sub
+
     ''' <summary>Opens FQuittiert as the grids do and clicks "Meinen Eintrag quittieren"; returns the message texts.</summary>
     Private Shared Function Acknowledging(ByVal itemId As Integer, ByVal register As Boolean, ParamArray answers As DialogResult()) As List(Of String)
         Dim dlg As New GarlaRen.FQuittiert(DataSource(), itemId, register)
