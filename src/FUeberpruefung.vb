@@ -84,7 +84,7 @@ Public Class FUeberpruefung
             cmbRegNach.ValueMember = "autoid"
             cmbRegNach.DataSource = dt2
         Catch ex As Exception
-            TORTERIO.LogHandler.ShowError(GetType(FAktivePersonen), "Fehler beim Befüllen der Auswahlbox " + vbNewLine + ex.Message, ex)
+            TORTERIO.LogHandler.ShowError(GetType(FUeberpruefung), "Fehler beim Befüllen der Auswahlbox " + vbNewLine + ex.Message, ex)
         End Try
     End Sub
 
