@@ -70,6 +70,7 @@ Partial Class FZuwLieg
         Me.dgZuw.AllowUserToDeleteRows = False
         Me.dgZuw.AllowUserToResizeRows = False
         DataGridViewCellStyle1.BackColor = System.Drawing.Color.Cornsilk
+        Me.dgZuw.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle1
         Me.dgZuw.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
@@ -82,6 +83,7 @@ Partial Class FZuwLieg
         DataGridViewCellStyle2.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(252, Byte), Integer), CType(CType(185, Byte), Integer), CType(CType(151, Byte), Integer))
         DataGridViewCellStyle2.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgZuw.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle2
         Me.dgZuw.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.dgZuw.ContextMenuStrip = Me.cms
         DataGridViewCellStyle3.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
@@ -91,6 +93,7 @@ Partial Class FZuwLieg
         DataGridViewCellStyle3.SelectionBackColor = System.Drawing.Color.White
         DataGridViewCellStyle3.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle3.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.dgZuw.DefaultCellStyle = DataGridViewCellStyle3
         Me.dgZuw.EnableHeadersVisualStyles = False
         Me.dgZuw.Location = New System.Drawing.Point(12, 129)
         Me.dgZuw.Margin = New System.Windows.Forms.Padding(0)
@@ -103,6 +106,7 @@ Partial Class FZuwLieg
         DataGridViewCellStyle4.SelectionBackColor = System.Drawing.SystemColors.Highlight
         DataGridViewCellStyle4.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle4.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgZuw.RowHeadersDefaultCellStyle = DataGridViewCellStyle4
         Me.dgZuw.RowHeadersVisible = False
         Me.dgZuw.RowHeadersWidth = 25
         Me.dgZuw.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect
