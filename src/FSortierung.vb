@@ -153,6 +153,7 @@ Public Class FSortierung
                     Dim frm As New FSortZuw(m_ds, CInt(Me.dgStammdaten.Rows(e.RowIndex).Cells("colCatalogID").Value), CInt(Me.dgStammdaten.Rows(e.RowIndex).Cells("colItemID").Value))
                     frm.StartPosition = FormStartPosition.CenterParent
                     frm.ShowDialog()
+                    frm.Dispose()
                     ' Reloads after the assignment dialog closes, whatever its result.
                     LoadDaten()
                 End If

@@ -235,6 +235,7 @@ Public Class FZuwLieg
                 Dim frm As New FZuwLiegObjekttyp(m_ds, CInt(rv("itemid")))
                 frm.StartPosition = FormStartPosition.CenterParent
                 frm.ShowDialog()
+                frm.Dispose()
                 ' The objekttyp assignment can change which rows are info rows. The reload
                 ' replaces m_dt and drops any unsaved ticks.
                 LoadDaten()
