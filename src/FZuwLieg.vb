@@ -235,6 +235,7 @@ Public Class FZuwLieg
                 Dim frm As New FZuwLiegObjekttyp(m_ds, CInt(rv("itemid")))
                 frm.StartPosition = FormStartPosition.CenterParent
                 frm.ShowDialog()
+                frm.Dispose()
                 ' The objekttyp assignment can change which rows are info rows. The reload
                 ' replaces m_dt and drops any unsaved ticks.
                 LoadDaten()
@@ -293,7 +294,7 @@ Public Class FZuwLieg
                             m_ds.ExcecuteNonQuery(sql)
                             row("liegid") = newliegid.ToString.TrimEnd(",")
                         Else 'Zuweisen
-                            If CBool(row("chk")) = True Then
+                            If CBool(row("chk")) = True AndAlso Not row("liegid").ToString.Split(",").Contains(m_rkvid) Then
                                 Dim newliegid As String = ""
                                 If row("liegid").ToString = String.Empty Then
                                     newliegid = m_rkvid
