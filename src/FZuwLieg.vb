@@ -20,7 +20,7 @@ Public Class FZuwLieg
         LoadComboCatalog()
         ' The lookup and label use only the first six characters of m_rkvid, so an id shorter than
         ' six characters throws here.
-        Me.lbLiegenschaft.Text = "Zuweisungen zur Liegenschaft: " + FMLiegenschaftsLayer.GetLiegDaten(m_ds, m_rkvid.Substring(0, 6), True, False) + "(" + m_rkvid + ")"
+        Me.lbLiegenschaft.Text = "Zuweisungen zur Liegenschaft: " + FMLiegenschaftsLayer.GetLiegDaten(m_ds, Strings.Left(m_rkvid, 6), True, False) + "(" + m_rkvid + ")"
     End Sub
 
 #Region "private"
@@ -145,7 +145,7 @@ Public Class FZuwLieg
                         End If
                         If Not ischeckt Then
                             If strLieg.Length = 6 Then
-                                If strLieg = m_rkvid.ToString.Substring(0, 6) Then
+                                If strLieg = Strings.Left(m_rkvid.ToString, 6) Then
                                     row("CHK") = 1
                                 End If
                             End If
