@@ -391,29 +391,29 @@ Public Class FAktivePersonen
                 If MsgBox("Wollen Sie die Personenzuweisung ändern", MsgBoxStyle.Information + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     Dim sqlBear As String = "update t_umw_items set "
                     If cmbPerstyp.Text = "Beide" Then
-                        ' With no replacement chosen, "pnr;" is deleted together with its
+                        ' With no replacement chosen, the pnr is deleted together with its
                         ' separator. Example: "12;34;" with 12 removed becomes "34;".
                         If tbErsetzenDurch.Text.ToString = String.Empty Then
-                            sqlBear = sqlBear & " verantwortung= replace(verantwortung,'" & SqlText(cmbVorh.SelectedValue) & ";','') ," & vbCrLf
-                            sqlBear = sqlBear & " bearbeiter= replace(bearbeiter,'" & SqlText(cmbVorh.SelectedValue) & ";','') "
+                            sqlBear = sqlBear & " verantwortung= " & ListReplace("verantwortung", cmbVorh.SelectedValue, "") & " ," & vbCrLf
+                            sqlBear = sqlBear & " bearbeiter= " & ListReplace("bearbeiter", cmbVorh.SelectedValue, "") & " "
                         Else
-                            ' The ';' is stripped from the new value because the old pnr's
-                            ' separator stays in place. Example: "12;34;" with 12 replaced by Tag
+                            ' The ';' is stripped from the new value because ListReplace puts the
+                            ' separators around it. Example: "12;34;" with 12 replaced by Tag
                             ' "56;" becomes "56;34;".
-                            sqlBear = sqlBear & " verantwortung= replace(verantwortung,'" & SqlText(cmbVorh.SelectedValue) & "','" & SqlText(tbErsetzenDurch.Tag.ToString.Replace(";", "")) & "') ," & vbCrLf
-                            sqlBear = sqlBear & " bearbeiter= replace(bearbeiter,'" & SqlText(cmbVorh.SelectedValue) & "','" & SqlText(tbErsetzenDurch.Tag.ToString.Replace(";", "")) & "') "
+                            sqlBear = sqlBear & " verantwortung= " & ListReplace("verantwortung", cmbVorh.SelectedValue, tbErsetzenDurch.Tag.ToString.Replace(";", "")) & " ," & vbCrLf
+                            sqlBear = sqlBear & " bearbeiter= " & ListReplace("bearbeiter", cmbVorh.SelectedValue, tbErsetzenDurch.Tag.ToString.Replace(";", "")) & " "
                         End If
                     ElseIf cmbPerstyp.Text = "Verantwortung" Then
                         If tbErsetzenDurch.Text.ToString = String.Empty Then
-                            sqlBear = sqlBear & " verantwortung= replace(verantwortung,'" & SqlText(cmbVorh.SelectedValue) & ";','') " & vbCrLf
+                            sqlBear = sqlBear & " verantwortung= " & ListReplace("verantwortung", cmbVorh.SelectedValue, "") & " " & vbCrLf
                         Else
-                            sqlBear = sqlBear & " verantwortung= replace(verantwortung,'" & SqlText(cmbVorh.SelectedValue) & "','" & SqlText(tbErsetzenDurch.Tag.ToString.Replace(";", "")) & "') " & vbCrLf
+                            sqlBear = sqlBear & " verantwortung= " & ListReplace("verantwortung", cmbVorh.SelectedValue, tbErsetzenDurch.Tag.ToString.Replace(";", "")) & " " & vbCrLf
                         End If
                     ElseIf cmbPerstyp.Text = "Bearbeiter" Then
                         If tbErsetzenDurch.Text.ToString = String.Empty Then
-                            sqlBear = sqlBear & " bearbeiter= replace(bearbeiter,'" & SqlText(cmbVorh.SelectedValue) & ";','') "
+                            sqlBear = sqlBear & " bearbeiter= " & ListReplace("bearbeiter", cmbVorh.SelectedValue, "") & " "
                         Else
-                            sqlBear = sqlBear & " bearbeiter= replace(bearbeiter,'" & SqlText(cmbVorh.SelectedValue) & "','" & SqlText(tbErsetzenDurch.Tag.ToString.Replace(";", "")) & "') "
+                            sqlBear = sqlBear & " bearbeiter= " & ListReplace("bearbeiter", cmbVorh.SelectedValue, tbErsetzenDurch.Tag.ToString.Replace(";", "")) & " "
                         End If
                     End If
 
@@ -494,5 +494,16 @@ Public Class FAktivePersonen
     Private Function SqlText(ByVal value As Object) As String
         If value Is Nothing OrElse IsDBNull(value) Then Return ""
         Return value.ToString().Replace("'", "''")
+    End Function
+
+    ''' <summary>
+    ''' SQL for the ';'-separated list in column with the whole entry oldPnr replaced by newPnr, or
+    ''' removed when newPnr is empty. Both ends get a ';' (a trailing ";;" collapses), so an entry
+    ''' matches only as ";pnr;" and an empty oldPnr matches none. Example: "12;123" with 12 replaced
+    ''' by 56 becomes "56;123;".
+    ''' </summary>
+    Private Function ListReplace(ByVal column As String, ByVal oldPnr As Object, ByVal newPnr As String) As String
+        Dim list As String = "replace(replace(';' + " & column & " + ';', ';;', ';'), ';" & SqlText(oldPnr) & ";', ';" & SqlText(newPnr) & If(newPnr = "", "", ";") & "')"
+        Return "substring(" & list & ", 2, len(" & list & "))"
     End Function
 End Class

@@ -213,6 +213,54 @@ Public Class AdminMenuTests
     End Sub
 
     <Fact>
+    Public Sub PersonenzuweisungenReplacesOnlyTheWholeNumber()
+        Dim form = StartHost()
+        Try
+            Query("update t_umw_items set verantwortung = '11000004;' where autoid = 200")
+            Dim fa = OpenAktivePersonen(Plugin(form))
+            fa.cmdAuswertung.PerformClick()
+            PickingPerson("1000003", Sub() fa.cmdObjManInt.PerformClick())
+            Answering(Sub() fa.cmdZuweisungDurchfuehren.PerformClick(), DialogResult.Yes, DialogResult.OK)
+            Assert.Equal("11000004;", Value("select verantwortung from t_umw_items where autoid = 200"))
+            Assert.Equal("1000002;1000003;", Value("select bearbeiter from t_umw_items where autoid = 201"))
+            fa.Close()
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PersonenzuweisungenRemovesOnlyTheWholeNumberAlsoAtTheEndWithoutSeparator()
+        Dim form = StartHost()
+        Try
+            Query("update t_umw_items set verantwortung = '21000004;', bearbeiter = '1000001;1000004' where autoid = 200")
+            Dim fa = OpenAktivePersonen(Plugin(form))
+            fa.cmdAuswertung.PerformClick()
+            Answering(Sub() fa.cmdZuweisungDurchfuehren.PerformClick(), DialogResult.Yes, DialogResult.OK)
+            Assert.Equal("21000004;|1000001;", Value("select verantwortung || '|' || bearbeiter from t_umw_items where autoid = 200"))
+            Assert.Equal("1000001;|1000002;", Value("select verantwortung || '|' || bearbeiter from t_umw_items where autoid = 201"))
+            fa.Close()
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PersonenzuweisungenWithoutAPersonToReplaceChangesNothing()
+        Dim form = StartHost()
+        Try
+            ' No evaluation yet, so no person is chosen in "vorh. Personen".
+            Dim fa = OpenAktivePersonen(Plugin(form))
+            Dim before = Snapshot()
+            Answering(Sub() fa.cmdZuweisungDurchfuehren.PerformClick(), DialogResult.Yes, DialogResult.OK)
+            Assert.Equal(before, Snapshot())
+            fa.Close()
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PersonenzuweisungenFillsItemsWithoutPersonsOfTheChosenSite()
         Dim form = StartHost()
         Try
