@@ -258,12 +258,12 @@ Public Class FAktivePersonen
                     sql = sql & "where item.CatalogIDRef =" & cmbRechtsregdef.SelectedValue & vbCrLf
                     sql = sql & "and item.berid=230 and " & vbCrLf
                     If row("typ") = "Bearbeiter" Then
-                        ' LIKE with wildcards on both sides searches for the pnr as a substring of
-                        ' the ';'-separated list.
-                        sql = sql & " item.Bearbeiter like '%" & SqlText(row("pnr")) & "%'" & vbCrLf
+                        ' The list gets a ';' at both ends, so LIKE finds the pnr only as a whole
+                        ' entry of the ';'-separated list.
+                        sql = sql & " ';' + item.Bearbeiter + ';' like '%;" & SqlText(row("pnr")) & ";%'" & vbCrLf
 
                     ElseIf row("typ") = "Verantwortung" Then
-                        sql = sql & " item.Verantwortung like '%" & SqlText(row("pnr")) & "%'" & vbCrLf
+                        sql = sql & " ';' + item.Verantwortung + ';' like '%;" & SqlText(row("pnr")) & ";%'" & vbCrLf
                     End If
                     sql = sql & "and def.name is not null and def.status is null" & vbCrLf
                     Dim dtEinheiten = m_ds.RunQuery(sql)
