@@ -161,7 +161,7 @@ Public Class FQuittiert
                 For Each rDP As Object In dtPerson.Rows
                     Dim aryPerson As String() = rDP("bearbeiter").ToString.Split(";".ToCharArray, StringSplitOptions.RemoveEmptyEntries)
                     'ist Quittierer im dtPerson in autoid
-                    If rDP("bearbeiter").ToString.Contains(pnr) Then
+                    If Array.IndexOf(aryPerson, pnr) >= 0 Then
                         'Nachsehen ob er schon vorher quittiert hat
                         Dim SqlGetQuittiert As String = "select * from t_umw_items_quittiert where itemautoid  =" & rDP("autoid") & " and pnr='" & pnr.Replace("'", "''") & "'"
                         Dim dtGetQuitiert As DataTable = m_ds.RunQuery(SqlGetQuittiert)

@@ -109,6 +109,20 @@ Public Class EditorDialogTests
     End Sub
 
     <Fact>
+    Public Sub AcknowledgingIsRefusedWhenTheUsersPnrIsOnlyPartOfAListedPnr()
+        Dim form = StartHost()
+        Try
+            ' Catalog item 2 names only 11000001, which contains the user's 1000001.
+            Query("update t_umw_items set verantwortung = '11000001;' where autoid = 2")
+            Dim texts = Acknowledging(2, False, DialogResult.Yes, DialogResult.OK)
+            Assert.Equal("Sie sind kein Bearbeiter/Verantwortung von diesen Datensätzen.", texts.Last())
+            Assert.Equal("0", Scalar("select count(*) from t_umw_items_quittiert where itemautoid = 2"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AcknowledgingARegisterItemClosesItOnceAllEditorsHaveAcknowledged()
         Dim form = StartHost()
         Try
