@@ -48,7 +48,7 @@ Public Class FItemFaerbung
             LoadDgZuweisung()
 
         Catch ex As Exception
-
+            TORTERIO.LogHandler.ShowError(GetType(FItemFaerbung), "Fehler beim Laden " & ex.Message, ex)
         End Try
 
     End Sub

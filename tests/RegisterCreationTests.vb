@@ -255,6 +255,8 @@ Public Class RegisterCreationTests
     Public Sub ItemColourAndKeywordAreSaved()
         Dim form = StartHost()
         Try
+            ' An item whose id is that of the sub group row "AWG 2002" (20) in the grid.
+            Query("insert into t_umw_items (autoid, berid, catalogid, itemcolor, schlagwort) values (20, 4, 2, -65536, 'Wichtig')")
             Dim view = DefinitionView(Plugin(form))
             Dim texts = Driving(Of GarlaRen.FItemFaerbung)(
                 Sub() view.cmdFaerbung.PerformClick(),
@@ -272,6 +274,7 @@ Public Class RegisterCreationTests
             Dim items = Query("select autoid, itemcolor, coalesce(schlagwort, '') from t_umw_items where autoid in (100, 101) order by autoid")
             Assert.Equal({"100|" & Drawing.Color.Black.ToArgb() & "|Prüfen", "101|-256|"},
                          items.Rows.Cast(Of DataRow)().Select(Function(x) String.Join("|", x.ItemArray)).ToArray())
+            Assert.Equal("-65536|Wichtig", String.Join("|", Query("select itemcolor, schlagwort from t_umw_items where autoid = 20").Rows(0).ItemArray))
         Finally
             form.Close()
         End Try
