@@ -89,12 +89,10 @@ Partial Public Class UwmMain
                             sqlSelect = "select * from t_umw_items where berid=230 and catalogid=" & rowcat("autoid") & " and sortierung="
                             sqlSelect &= row("sortierung")
                             Dim dtMultiRows As DataTable = m_datasource.RunQuery(sqlSelect)
-                            ' If the previous register has no item with this sortierung, Rows(0)
-                            ' throws and the catch below ends the whole run. Registers and items
-                            ' inserted up to then remain, because nothing in this method rolls
-                            ' them back.
-                            Dim termin As String = dtMultiRows.Rows(0).Item("termin").ToString.Replace("2011", "2012")
-                            Dim erinnerung As String = dtMultiRows.Rows(0).Item("erinnerung").ToString.Replace("2011", "2012")
+                            ' The previous register may have no item with this sortierung; the
+                            ' item is then copied without carried-over persons.
+                            Dim termin As String = If(dtMultiRows.Rows.Count > 0, dtMultiRows.Rows(0).Item("termin").ToString.Replace("2011", "2012"), "")
+                            Dim erinnerung As String = If(dtMultiRows.Rows.Count > 0, dtMultiRows.Rows(0).Item("erinnerung").ToString.Replace("2011", "2012"), "")
                             termin = "20121231"
                             erinnerung = "20121031"
                             Dim verantwortung As String = ""

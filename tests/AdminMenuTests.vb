@@ -177,6 +177,29 @@ Public Class AdminMenuTests
         End Try
     End Sub
 
+    ''' <summary>Turns on a hidden menu item and clicks it.</summary>
+    Private Shared Function Run(ByVal item As ToolStripMenuItem, ParamArray answers As DialogResult()) As List(Of String)
+        item.Visible = True
+        item.Enabled = True
+        Return Answering(Sub() item.PerformClick(), answers)
+    End Function
+
+    <Fact>
+    Public Sub Import2012CopiesATemplateItemThePreviousRegisterLacks()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' Register 30 (catalog 262) has no item with the template item's sortierung.
+            Query("insert into t_umw_gruppen (autoid, berid, catalogid, ogrpid, name) values (1097, 110, 413, null, 'Abfall'), (1098, 120, 413, 1097, 'AWG')")
+            Query("insert into t_umw_items (berid, catalogid, catalogidref, catalogoid, cataloguid, nr, sortierung, freigegeben) values (130, 413, 413, 1097, 1098, '1', '1', 1)")
+            Query("insert into t_umw_definitionen (autoid, berid, name, catalogidref, liegid) values (30, 200, 'Abfall 2011', 262, '100001')")
+            Assert.Equal({"durch"}, Run(uwm.cmsImportRechtsreg2012).ToArray())
+            Assert.Equal("100001|1|20121231", Value("select d.liegid || '|' || i.sortierung || '|' || i.termin from t_umw_items i join t_umw_definitionen d on d.autoid = i.catalogid where i.berid = 230 and d.catalogidref = 413"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub PersonenzuweisungenListsLeftPersonsAndReplacesOne()
         Dim form = StartHost()
