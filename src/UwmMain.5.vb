@@ -87,8 +87,8 @@ Partial Public Class UwmMain
                             ' sortierung, not by id, so renumbering sortierung in the template
                             ' breaks the match.
                             sqlSelect = "select * from t_umw_items where berid=230 and catalogid=" & rowcat("autoid") & " and sortierung="
-                            sqlSelect &= row("sortierung")
-                            Dim dtMultiRows As DataTable = m_datasource.RunQuery(sqlSelect)
+                            sqlSelect &= "@sortierung"
+                            Dim dtMultiRows As DataTable = m_datasource.RunQuery(sqlSelect, {m_datasource.GetNewParameter("@sortierung", row("sortierung").ToString)})
                             ' The previous register may have no item with this sortierung; the
                             ' item is then copied without carried-over persons.
                             Dim termin As String = If(dtMultiRows.Rows.Count > 0, dtMultiRows.Rows(0).Item("termin").ToString.Replace("2011", "2012"), "")
@@ -178,8 +178,7 @@ Partial Public Class UwmMain
 
     ''' <summary>
     ''' Same procedure as the 2012 import, one year on. Source registers come from catalog 413,
-    ''' templates from catalog 808 with group 1134. Sortierung is compared without spaces, and fixed
-    ''' 2013 deadlines are used.
+    ''' templates from catalog 808 with group 1134. Fixed 2013 deadlines are used.
     ''' </summary>
     Private Sub cmnuImportRechtsregister2013_Click(sender As System.Object, e As System.EventArgs) Handles cmnuImportRechtsregister2013.Click
         Try
@@ -243,10 +242,9 @@ Partial Public Class UwmMain
                             insItem.AddDataParameter("verpflichtungWie", row("verpflichtungWie"))
                             insItem.AddDataParameter("verantwortungsbemerkung", row("verantwortungsbemerkung"))
                             sqlSelect = "select * from t_umw_items where berid=230 and catalogid=" & rowcat("autoid") & " and sortierung="
-                            ' Spaces are removed because sortierung goes unquoted into the SQL
-                            ' text.
-                            sqlSelect &= row("sortierung").ToString.Replace(" ", "")
-                            Dim dtMultiRows As DataTable = m_datasource.RunQuery(sqlSelect)
+                            ' sortierung goes in as a parameter, unchanged, as the copies store it.
+                            sqlSelect &= "@sortierung"
+                            Dim dtMultiRows As DataTable = m_datasource.RunQuery(sqlSelect, {m_datasource.GetNewParameter("@sortierung", row("sortierung").ToString)})
                             ' Every 2013 item gets the same deadline, 31 Dec 2013, and reminder,
                             ' 31 Oct 2013, regardless of the previous year's values.
                             Dim termin As String = "20131231"

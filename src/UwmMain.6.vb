@@ -107,10 +107,9 @@ Partial Public Class UwmMain
 
                                 ' Finds the items already copied (berid 230) under the previous
                                 ' year's definition (row autoid) that have the same sortierung.
-                                ' The value is inlined as a SQL literal with spaces removed and
-                                ' quotes doubled, so "1 a" is searched as '1a' and O'x as 'O''x'.
-                                Dim sSQLDoubles As String = "select * from t_umw_items where berid=230 and catalogid=" & row.Item("autoid") & " and sortierung='" & subItemRow.Item("sortierung").ToString.Replace(" ", "").Replace("'", "''") & "'"
-                                Dim dtDoubles As DataTable = m_datasource.RunQuery(sSQLDoubles)
+                                ' The value goes in as a parameter, unchanged, as the copies store it.
+                                Dim sSQLDoubles As String = "select * from t_umw_items where berid=230 and catalogid=" & row.Item("autoid") & " and sortierung=@sortierung"
+                                Dim dtDoubles As DataTable = m_datasource.RunQuery(sSQLDoubles, {m_datasource.GetNewParameter("@sortierung", subItemRow.Item("sortierung").ToString)})
 
                                 ' termin and erinnerung are yyyyMMdd strings: the deadline is 30
                                 ' Nov and the reminder 30 Sep of the new year, two months earlier.
@@ -287,8 +286,8 @@ Partial Public Class UwmMain
                                 newitemManagerKat.AddDataParameter("verpflichtungWie", subItemRow.Item("verpflichtungWie"))
                                 newitemManagerKat.AddDataParameter("verantwortungsbemerkung", subItemRow.Item("verantwortungsbemerkung"))
 
-                                Dim sSQLDoubles As String = "select * from t_umw_items where berid=230 and catalogid=" & row.Item("autoid") & " and sortierung='" & subItemRow.Item("sortierung").ToString.Replace(" ", "").Replace("'", "''") & "'"
-                                Dim dtDoubles As DataTable = m_datasource.RunQuery(sSQLDoubles)
+                                Dim sSQLDoubles As String = "select * from t_umw_items where berid=230 and catalogid=" & row.Item("autoid") & " and sortierung=@sortierung"
+                                Dim dtDoubles As DataTable = m_datasource.RunQuery(sSQLDoubles, {m_datasource.GetNewParameter("@sortierung", subItemRow.Item("sortierung").ToString)})
 
                                 ' 2015 deadline and reminder, in yyyyMMdd like the 2014 handler.
                                 Dim termin As String = "20151130"

@@ -98,8 +98,8 @@ Partial Public Class UwmMain
                                 itemsInsert.AddDataParameter("verantwortungsbemerkung", itemAlt.Item("verantwortungsbemerkung"))
 
                                 'auch bemerkungen ermitteln
-                                sql = "select * from t_umw_items where berid=230 and catalogid=" & liegenschaftRecht.Item("autoid") & " and sortierung=" & itemAlt.Item("sortierung").ToString.Replace(" ", "")
-                                Dim hasibeachten As DataTable = m_datasource.RunQuery(sql)
+                                sql = "select * from t_umw_items where berid=230 and catalogid=" & liegenschaftRecht.Item("autoid") & " and sortierung=@sortierung"
+                                Dim hasibeachten As DataTable = m_datasource.RunQuery(sql, {m_datasource.GetNewParameter("@sortierung", itemAlt.Item("sortierung").ToString)})
                                 ' Dates are written as eight-digit yyyyMMdd strings.
                                 ' cmnProzesseNeu restarts reminders only for items whose Termin
                                 ' and Erinnerung have exactly this form.

@@ -111,11 +111,10 @@ Partial Public Class UwmMain
                                 umwItemIns.AddDataParameter("verantwortungsbemerkung", rowItems("verantwortungsbemerkung"))
 
                                 ' This finds the earlier content items of the same site definition
-                                ' that have the same sortierung. The value goes into the SQL
-                                ' unquoted, so spaces are stripped, and what is left must read as
-                                ' a number for the query to run.
-                                Dim sql_chk As String = "select * from t_umw_items where berid=230 and catalogid=" & rowDef("autoid") & " and sortierung=" & rowItems("sortierung").ToString.Replace(" ", "")
-                                Dim t_umw_check_sor As DataTable = m_datasource.RunQuery(sql_chk)
+                                ' that have the same sortierung. The value goes in as a parameter,
+                                ' unchanged, as the copies store it.
+                                Dim sql_chk As String = "select * from t_umw_items where berid=230 and catalogid=" & rowDef("autoid") & " and sortierung=@sortierung"
+                                Dim t_umw_check_sor As DataTable = m_datasource.RunQuery(sql_chk, {m_datasource.GetNewParameter("@sortierung", rowItems("sortierung").ToString)})
 
                                 ' Deadlines are fixed yyyyMMdd strings: the due date is 30
                                 ' November and the reminder is 30 September of the register year.
@@ -284,8 +283,8 @@ Partial Public Class UwmMain
                                 umwItemIns.AddDataParameter("verpflichtungWie", rowItems("verpflichtungWie"))
                                 umwItemIns.AddDataParameter("verantwortungsbemerkung", rowItems("verantwortungsbemerkung"))
 
-                                Dim sql_chk As String = "select * from t_umw_items where berid=230 and catalogid=" & rowDef("autoid") & " and sortierung=" & rowItems("sortierung").ToString.Replace(" ", "")
-                                Dim t_umw_check_sor As DataTable = m_datasource.RunQuery(sql_chk)
+                                Dim sql_chk As String = "select * from t_umw_items where berid=230 and catalogid=" & rowDef("autoid") & " and sortierung=@sortierung"
+                                Dim t_umw_check_sor As DataTable = m_datasource.RunQuery(sql_chk, {m_datasource.GetNewParameter("@sortierung", rowItems("sortierung").ToString)})
 
                                 ' With myYear = 2020 these give "20201130" for the due date and
                                 ' "20200930" for the reminder.

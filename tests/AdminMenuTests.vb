@@ -201,6 +201,26 @@ Public Class AdminMenuTests
     End Sub
 
     <Fact>
+    Public Sub Imports2014And2015CarryThePersonsOverForASortierungWithASpace()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' Register 30 (catalog 808) has item "1 a" with its persons; the templates of 966 and 1124 take the site's persons.
+            Query("insert into t_umw_gruppen (autoid, berid, catalogid, ogrpid, name) values (1169, 110, 966, null, 'Abfall'), (1170, 120, 966, 1169, 'AWG'), (1205, 110, 1124, null, 'Abfall'), (1206, 120, 1124, 1205, 'AWG')")
+            Query("insert into t_umw_items (berid, catalogid, catalogidref, catalogoid, cataloguid, nr, sortierung, verantwortungsbemerkung, freigegeben) values " &
+                  "(130, 966, 966, 1169, 1170, '1', '1 a', 'Dienststelle', 1), (130, 1124, 1124, 1205, 1206, '1', '1 a', 'Dienststelle', 1)")
+            Query("insert into t_umw_definitionen (autoid, berid, name, catalogidref, liegid) values (30, 200, 'Abfall 2013', 808, '100001')")
+            Query("insert into t_umw_items (berid, catalogid, catalogidref, nr, sortierung, verantwortung, bearbeiter) values (230, 30, 808, '1', '1 a', '1000003;', '1000002;')")
+            Assert.Equal("durch", Run(uwm.cmnuImportRechtsregister2014, DialogResult.Yes).Last())
+            Assert.Equal("durch", Run(uwm.cmnuImportRechtsregister2015, DialogResult.Yes).Last())
+            Assert.Equal("966|1000003;|1000002;,1124|1000003;|1000002;",
+                         Value("select string_agg(i.catalogidref || '|' || i.verantwortung || '|' || i.bearbeiter, ',' order by i.catalogidref) from t_umw_items i where i.berid = 230 and i.catalogidref in (966, 1124)"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PersonenzuweisungenListsLeftPersonsAndReplacesOne()
         Dim form = StartHost()
         Try
