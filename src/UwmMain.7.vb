@@ -347,9 +347,9 @@ Partial Public Class UwmMain
                         sql &= "update t_pm_evroot set statusnum=200 " & vbNewLine
                         sql &= "where bereich like 'Umwelt%'" & vbNewLine
                         sql &= "and statusnum < 40" & vbNewLine
-                        ' The process is found by the "-C<header autoid>" part of the ZUID built
-                        ' further down.
-                        sql &= "and params.value('(/Termin/ZUIDText)[1]','VARCHAR(max)') like '%-C" & r.Item("autoid") & "%'" & vbNewLine
+                        ' The process is found by the "-C<header autoid>-COG" part of the ZUID
+                        ' built further down.
+                        sql &= "and params.value('(/Termin/ZUIDText)[1]','VARCHAR(max)') like '%-C" & r.Item("autoid") & "-COG%'" & vbNewLine
                         m_datasource.ExcecuteNonQuery(sql)
 
                     Next

@@ -221,6 +221,23 @@ Public Class AdminMenuTests
     End Sub
 
     <Fact>
+    Public Sub ProzesseNeuStopsOnlyTheProcessesOfItsOwnRegisters()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' Register 5 of catalog 413 and a running process of it; "-C5" also begins "-C50", a process of an unrelated register.
+            Query("insert into t_umw_definitionen (autoid, berid, name, catalogidref, liegid) values (5, 200, 'Abfall 2012', 413, '100002')")
+            Query("insert into t_pm_evroot (bereich, subbereich, zuid, zuidtext, statusnum, params) values " &
+                  "('UmweltmanagementRechtsregister', 'UwmErinnerung', 300, '100002-C5-COG10-CUG20-ID100', 10, '<Termin><ZUIDText>100002-C5-COG10-CUG20-ID100</ZUIDText></Termin>'), " &
+                  "('UmweltmanagementRechtsregister', 'UwmErinnerung', 301, '100002-C50-COG10-CUG20-ID100', 10, '<Termin><ZUIDText>100002-C50-COG10-CUG20-ID100</ZUIDText></Termin>')")
+            Assert.Equal("durch", Run(uwm.cmnProzesseNeu, DialogResult.Yes).Last())
+            Assert.Equal("300|200,301|10", Value("select string_agg(zuid || '|' || statusnum, ',' order by zuid) from t_pm_evroot where zuid >= 300"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PersonenzuweisungenListsLeftPersonsAndReplacesOne()
         Dim form = StartHost()
         Try
