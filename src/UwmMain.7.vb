@@ -191,9 +191,10 @@ Partial Public Class UwmMain
 
                 'schauen ob es cat 262 schon in den quittierungen gibt
                 hasibeachten &= "and (quittiert = 0 or quittiert is null)" & vbNewLine
+                hasibeachten &= "and items.autoid not in (select itemautoid from T_UMW_ITEMS_QUITTIERT where pnr=@pnr)" & vbNewLine
 
 
-                Dim Aufgaben As DataTable = m_datasource.RunQuery(hasibeachten)
+                Dim Aufgaben As DataTable = m_datasource.RunQuery(hasibeachten, {m_datasource.GetNewParameter("@pnr", "1090909")})
                 For Each Aufgabeabschließen As DataRow In Aufgaben.Rows
                     Dim userinsert As New InsertUpateManager(m_datasource, "T_UMW_ITEMS_QUITTIERT")
                     userinsert.AddDataParameter("pnr", "1090909")
