@@ -87,14 +87,12 @@ Partial Public Class UwmMain
                             ' sortierung, not by id, so renumbering sortierung in the template
                             ' breaks the match.
                             sqlSelect = "select * from t_umw_items where berid=230 and catalogid=" & rowcat("autoid") & " and sortierung="
-                            sqlSelect &= row("sortierung")
-                            Dim dtMultiRows As DataTable = m_datasource.RunQuery(sqlSelect)
-                            ' If the previous register has no item with this sortierung, Rows(0)
-                            ' throws and the catch below ends the whole run. Registers and items
-                            ' inserted up to then remain, because nothing in this method rolls
-                            ' them back.
-                            Dim termin As String = dtMultiRows.Rows(0).Item("termin").ToString.Replace("2011", "2012")
-                            Dim erinnerung As String = dtMultiRows.Rows(0).Item("erinnerung").ToString.Replace("2011", "2012")
+                            sqlSelect &= "@sortierung"
+                            Dim dtMultiRows As DataTable = m_datasource.RunQuery(sqlSelect, {m_datasource.GetNewParameter("@sortierung", row("sortierung").ToString)})
+                            ' The previous register may have no item with this sortierung; the
+                            ' item is then copied without carried-over persons.
+                            Dim termin As String = If(dtMultiRows.Rows.Count > 0, dtMultiRows.Rows(0).Item("termin").ToString.Replace("2011", "2012"), "")
+                            Dim erinnerung As String = If(dtMultiRows.Rows.Count > 0, dtMultiRows.Rows(0).Item("erinnerung").ToString.Replace("2011", "2012"), "")
                             termin = "20121231"
                             erinnerung = "20121031"
                             Dim verantwortung As String = ""
@@ -180,8 +178,7 @@ Partial Public Class UwmMain
 
     ''' <summary>
     ''' Same procedure as the 2012 import, one year on. Source registers come from catalog 413,
-    ''' templates from catalog 808 with group 1134. Sortierung is compared without spaces, and fixed
-    ''' 2013 deadlines are used.
+    ''' templates from catalog 808 with group 1134. Fixed 2013 deadlines are used.
     ''' </summary>
     Private Sub cmnuImportRechtsregister2013_Click(sender As System.Object, e As System.EventArgs) Handles cmnuImportRechtsregister2013.Click
         Try
@@ -245,10 +242,9 @@ Partial Public Class UwmMain
                             insItem.AddDataParameter("verpflichtungWie", row("verpflichtungWie"))
                             insItem.AddDataParameter("verantwortungsbemerkung", row("verantwortungsbemerkung"))
                             sqlSelect = "select * from t_umw_items where berid=230 and catalogid=" & rowcat("autoid") & " and sortierung="
-                            ' Spaces are removed because sortierung goes unquoted into the SQL
-                            ' text.
-                            sqlSelect &= row("sortierung").ToString.Replace(" ", "")
-                            Dim dtMultiRows As DataTable = m_datasource.RunQuery(sqlSelect)
+                            ' sortierung goes in as a parameter, unchanged, as the copies store it.
+                            sqlSelect &= "@sortierung"
+                            Dim dtMultiRows As DataTable = m_datasource.RunQuery(sqlSelect, {m_datasource.GetNewParameter("@sortierung", row("sortierung").ToString)})
                             ' Every 2013 item gets the same deadline, 31 Dec 2013, and reminder,
                             ' 31 Oct 2013, regardless of the previous year's values.
                             Dim termin As String = "20131231"

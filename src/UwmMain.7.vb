@@ -98,8 +98,8 @@ Partial Public Class UwmMain
                                 itemsInsert.AddDataParameter("verantwortungsbemerkung", itemAlt.Item("verantwortungsbemerkung"))
 
                                 'auch bemerkungen ermitteln
-                                sql = "select * from t_umw_items where berid=230 and catalogid=" & liegenschaftRecht.Item("autoid") & " and sortierung=" & itemAlt.Item("sortierung").ToString.Replace(" ", "")
-                                Dim hasibeachten As DataTable = m_datasource.RunQuery(sql)
+                                sql = "select * from t_umw_items where berid=230 and catalogid=" & liegenschaftRecht.Item("autoid") & " and sortierung=@sortierung"
+                                Dim hasibeachten As DataTable = m_datasource.RunQuery(sql, {m_datasource.GetNewParameter("@sortierung", itemAlt.Item("sortierung").ToString)})
                                 ' Dates are written as eight-digit yyyyMMdd strings.
                                 ' cmnProzesseNeu restarts reminders only for items whose Termin
                                 ' and Erinnerung have exactly this form.
@@ -191,9 +191,10 @@ Partial Public Class UwmMain
 
                 'schauen ob es cat 262 schon in den quittierungen gibt
                 hasibeachten &= "and (quittiert = 0 or quittiert is null)" & vbNewLine
+                hasibeachten &= "and items.autoid not in (select itemautoid from T_UMW_ITEMS_QUITTIERT where pnr=@pnr)" & vbNewLine
 
 
-                Dim Aufgaben As DataTable = m_datasource.RunQuery(hasibeachten)
+                Dim Aufgaben As DataTable = m_datasource.RunQuery(hasibeachten, {m_datasource.GetNewParameter("@pnr", "1090909")})
                 For Each Aufgabeabschließen As DataRow In Aufgaben.Rows
                     Dim userinsert As New InsertUpateManager(m_datasource, "T_UMW_ITEMS_QUITTIERT")
                     userinsert.AddDataParameter("pnr", "1090909")
@@ -347,9 +348,9 @@ Partial Public Class UwmMain
                         sql &= "update t_pm_evroot set statusnum=200 " & vbNewLine
                         sql &= "where bereich like 'Umwelt%'" & vbNewLine
                         sql &= "and statusnum < 40" & vbNewLine
-                        ' The process is found by the "-C<header autoid>" part of the ZUID built
-                        ' further down.
-                        sql &= "and params.value('(/Termin/ZUIDText)[1]','VARCHAR(max)') like '%-C" & r.Item("autoid") & "%'" & vbNewLine
+                        ' The process is found by the "-C<header autoid>-COG" part of the ZUID
+                        ' built further down.
+                        sql &= "and params.value('(/Termin/ZUIDText)[1]','VARCHAR(max)') like '%-C" & r.Item("autoid") & "-COG%'" & vbNewLine
                         m_datasource.ExcecuteNonQuery(sql)
 
                     Next

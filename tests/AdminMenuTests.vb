@@ -184,6 +184,66 @@ Public Class AdminMenuTests
         End Try
     End Sub
 
+    ''' <summary>Turns on a hidden menu item and clicks it.</summary>
+    Private Shared Function Run(ByVal item As ToolStripMenuItem, ParamArray answers As DialogResult()) As List(Of String)
+        item.Visible = True
+        item.Enabled = True
+        Return Answering(Sub() item.PerformClick(), answers)
+    End Function
+
+    <Fact>
+    Public Sub Import2012CopiesATemplateItemThePreviousRegisterLacks()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' Register 30 (catalog 262) has no item with the template item's sortierung.
+            Query("insert into t_umw_gruppen (autoid, berid, catalogid, ogrpid, name) values (1097, 110, 413, null, 'Abfall'), (1098, 120, 413, 1097, 'AWG')")
+            Query("insert into t_umw_items (berid, catalogid, catalogidref, catalogoid, cataloguid, nr, sortierung, freigegeben) values (130, 413, 413, 1097, 1098, '1', '1', 1)")
+            Query("insert into t_umw_definitionen (autoid, berid, name, catalogidref, liegid) values (30, 200, 'Abfall 2011', 262, '100001')")
+            Assert.Equal({"durch"}, Run(uwm.cmsImportRechtsreg2012).ToArray())
+            Assert.Equal("100001|1|20121231", Value("select d.liegid || '|' || i.sortierung || '|' || i.termin from t_umw_items i join t_umw_definitionen d on d.autoid = i.catalogid where i.berid = 230 and d.catalogidref = 413"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Imports2014And2015CarryThePersonsOverForASortierungWithASpace()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' Register 30 (catalog 808) has item "1 a" with its persons; the templates of 966 and 1124 take the site's persons.
+            Query("insert into t_umw_gruppen (autoid, berid, catalogid, ogrpid, name) values (1169, 110, 966, null, 'Abfall'), (1170, 120, 966, 1169, 'AWG'), (1205, 110, 1124, null, 'Abfall'), (1206, 120, 1124, 1205, 'AWG')")
+            Query("insert into t_umw_items (berid, catalogid, catalogidref, catalogoid, cataloguid, nr, sortierung, verantwortungsbemerkung, freigegeben) values " &
+                  "(130, 966, 966, 1169, 1170, '1', '1 a', 'Dienststelle', 1), (130, 1124, 1124, 1205, 1206, '1', '1 a', 'Dienststelle', 1)")
+            Query("insert into t_umw_definitionen (autoid, berid, name, catalogidref, liegid) values (30, 200, 'Abfall 2013', 808, '100001')")
+            Query("insert into t_umw_items (berid, catalogid, catalogidref, nr, sortierung, verantwortung, bearbeiter) values (230, 30, 808, '1', '1 a', '1000003;', '1000002;')")
+            Assert.Equal("durch", Run(uwm.cmnuImportRechtsregister2014, DialogResult.Yes).Last())
+            Assert.Equal("durch", Run(uwm.cmnuImportRechtsregister2015, DialogResult.Yes).Last())
+            Assert.Equal("966|1000003;|1000002;,1124|1000003;|1000002;",
+                         Value("select string_agg(i.catalogidref || '|' || i.verantwortung || '|' || i.bearbeiter, ',' order by i.catalogidref) from t_umw_items i where i.berid = 230 and i.catalogidref in (966, 1124)"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ProzesseNeuStopsOnlyTheProcessesOfItsOwnRegisters()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' Register 5 of catalog 413 and a running process of it; "-C5" also begins "-C50", a process of an unrelated register.
+            Query("insert into t_umw_definitionen (autoid, berid, name, catalogidref, liegid) values (5, 200, 'Abfall 2012', 413, '100002')")
+            Query("insert into t_pm_evroot (bereich, subbereich, zuid, zuidtext, statusnum, params) values " &
+                  "('UmweltmanagementRechtsregister', 'UwmErinnerung', 300, '100002-C5-COG10-CUG20-ID100', 10, '<Termin><ZUIDText>100002-C5-COG10-CUG20-ID100</ZUIDText></Termin>'), " &
+                  "('UmweltmanagementRechtsregister', 'UwmErinnerung', 301, '100002-C50-COG10-CUG20-ID100', 10, '<Termin><ZUIDText>100002-C50-COG10-CUG20-ID100</ZUIDText></Termin>')")
+            Assert.Equal("durch", Run(uwm.cmnProzesseNeu, DialogResult.Yes).Last())
+            Assert.Equal("300|200,301|10", Value("select string_agg(zuid || '|' || statusnum, ',' order by zuid) from t_pm_evroot where zuid >= 300"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub PersonenzuweisungenListsLeftPersonsAndReplacesOne()
         Dim form = StartHost()
