@@ -225,8 +225,8 @@ Partial Public Class UwmMain
                             End If
 
                         Next
-                        Dim term As String = itdtlast.Rows(0)("termin")
-                        Dim erinnerung As String = itdtlast.Rows(0)("erinnerung")
+                        Dim term As String = If(itdtlast.Rows.Count > 0, itdtlast.Rows(0)("termin").ToString, "")
+                        Dim erinnerung As String = If(itdtlast.Rows.Count > 0, itdtlast.Rows(0)("erinnerung").ToString, "")
                         term = "20111231"
                         erinnerung = "20110930"
 

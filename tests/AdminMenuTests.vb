@@ -178,6 +178,27 @@ Public Class AdminMenuTests
     End Sub
 
     <Fact>
+    Public Sub Import2011TakesSourceRegistersWithoutOrWithEmptyPreviousItems()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' The hidden import reads group 1056 with its sub group and the template items of catalog 262.
+            Query("insert into t_umw_gruppen (autoid, berid, catalogid, ogrpid, name, sortierung) values (1056, 110, 262, NULL, 'Abfall', '1'), (1057, 120, 262, 1056, 'AWG', '1')")
+            Query("insert into t_umw_items (autoid, berid, catalogid, catalogidref, catalogoid, cataloguid, nr, sortierung, verantwortung, bearbeiter, freigegeben) values (301, 130, 262, 262, 1056, 1057, '1', '1', '1000001;', '1000002;', 1)")
+            ' Register 30 has no items yet; register 31 has one without deadline and reminder.
+            Query("insert into t_umw_definitionen (autoid, berid, name, catalogidref, sortierung, liegid) values (30, 200, 'Abfall 2010', 71, '1', '100001'), (31, 200, 'Abfall 2010', 71, '1', '100002')")
+            Query("insert into t_umw_items (autoid, berid, catalogid, catalogidref, itemidref, nr, sortierung, verantwortung, bearbeiter, termin, erinnerung) values (302, 230, 31, 71, 1, '1', '1', '1000002;', '1000003;', NULL, NULL)")
+            uwm.cmsImportRechtsreg2011.Visible = True
+            uwm.cmsImportRechtsreg2011.Enabled = True
+            Assert.Equal({"durch"}, Answering(Sub() uwm.cmsImportRechtsreg2011.PerformClick()).ToArray())
+            Assert.Equal("100001|301|20111231;100002|301|20111231",
+                         Value("select string_agg(d.liegid || '|' || i.itemidref || '|' || i.termin, ';' order by d.liegid) from t_umw_definitionen d join t_umw_items i on i.catalogid = d.autoid and i.berid = 230 where d.catalogidref = 262"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PersonenzuweisungenListsLeftPersonsAndReplacesOne()
         Dim form = StartHost()
         Try
