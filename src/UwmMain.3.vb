@@ -97,9 +97,11 @@ Partial Public Class UwmMain
             FillList(txtFilter.Text, True)
         End If
         panList.Visible = True
-        ' Removing the control ends its display here. The handler added when it was opened is not
-        ' removed in this method.
+        ' Removing the control ends its display here; the handler added when it was opened is
+        ' removed and the control disposed.
         panMain.Controls.Remove(CType(sender, Control))
+        RemoveHandler uc.Close, AddressOf SubControlClosed
+        uc.Dispose()
     End Sub
 
     Private Sub mnuSelectAll_Click(sender As Object, e As EventArgs) Handles mnuSelectAll.Click
