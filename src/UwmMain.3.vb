@@ -132,9 +132,11 @@ Partial Public Class UwmMain
                 End If
             End If
         Next
-        ' AcceptChanges also finalizes rows that are marked Deleted. After this,
-        ' mnuUncutLines_Click can no longer restore them.
-        m_ObjList.AcceptChanges()
+        ' Only rows that are not marked Deleted are accepted, so that mnuUncutLines_Click can
+        ' still restore cut rows.
+        For Each dr As DataRow In m_ObjList.Rows
+            If dr.RowState <> DataRowState.Deleted Then dr.AcceptChanges()
+        Next
     End Sub
 
     Private Sub txtFilter_TextChanged(sender As Object, e As EventArgs) Handles txtFilter.TextChanged
@@ -207,8 +209,10 @@ Partial Public Class UwmMain
                     dgInv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 1
                 End If
                 ' The change is committed at once, so toggling a row does not leave it marked as
-                ' modified.
-                m_ObjList.AcceptChanges()
+                ' modified. Rows marked Deleted stay so for mnuUncutLines_Click.
+                For Each dr As DataRow In m_ObjList.Rows
+                    If dr.RowState <> DataRowState.Deleted Then dr.AcceptChanges()
+                Next
             End If
         End If
     End Sub
