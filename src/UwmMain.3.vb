@@ -287,7 +287,10 @@ Partial Public Class UwmMain
             ' One-off conversion: the updates run in a fixed order because each lookup still
             ' matches on the old numbering (sortierung keys, catalog ids 1 to 5) before a later
             ' step overwrites it. An empty lookup result makes Rows(0) throw, which stops the run;
-            ' updates already executed are not undone here.
+            ' the transaction then undoes the updates already executed. Each loop writes its new
+            ' keys negated, so that a later iteration whose old key equals an autoid already
+            ' written does not match the row again; the sign is turned back after the loop.
+            m_datasource.BeginTransaction()
             Dim sqlStr As String = "select * from t_umw_definitionen where berid=200"
             Dim siStr As String = "select * from t_umw_items where berid=130 order by autoid desc"
             Dim SI2 As DataTable = m_datasource.RunQuery(siStr) 'Maßnahmengruppen
@@ -296,7 +299,7 @@ Partial Public Class UwmMain
                 ' catalogid, ogrpid and sortierung.
                 sqlStr = "select * from t_umw_gruppen where berid=120 and catalogid=" & SR("catalogid") & " and ogrpid=" & SR("catalogoid") & " and sortierung=" & SR("catalogUid") & " order by autoid desc"
                 Dim SG As DataTable = m_datasource.RunQuery(sqlStr)
-                Dim updstr As String = "update t_umw_items set catalogUid=" & SG.Rows(0)("autoid") & vbNewLine
+                Dim updstr As String = "update t_umw_items set catalogUid=-" & SG.Rows(0)("autoid") & vbNewLine
                 ' Spaces are stripped from sortierung before it is used as a number in the where
                 ' clause.
                 updstr &= " where catalogid=" & SR("catalogid") & " and catalogoid=" & SR("catalogoid") & " and cataloguid=" & SG.Rows(0)("sortierung").ToString.Replace(" ", "")
@@ -306,9 +309,11 @@ Partial Public Class UwmMain
                 m_datasource.ExcecuteNonQuery(updstr)
 
                 'Itemref updaten
-                updstr = "update t_umw_items set itemidref=" & SR("autoid").ToString & " where berid=230 and catalogidref=" & SR("catalogid") & " and itemidref=" & SR("sortierung")
+                updstr = "update t_umw_items set itemidref=-" & SR("autoid").ToString & " where berid=230 and catalogidref=" & SR("catalogid") & " and itemidref=" & SR("sortierung")
                 m_datasource.ExcecuteNonQuery(updstr)
             Next
+            m_datasource.ExcecuteNonQuery("update t_umw_items set catalogUid=-catalogUid where catalogUid<0 and berid <> 4")
+            m_datasource.ExcecuteNonQuery("update t_umw_items set itemidref=-itemidref where itemidref<0 and berid=230")
 
 
             Dim s As String = "select * from t_umw_items where berid=130 order by autoid desc"
@@ -316,11 +321,12 @@ Partial Public Class UwmMain
             For Each SI As DataRow In SItems.Rows
                 sqlStr = "select * from t_umw_gruppen where catalogid=" & SI("catalogid") & " and berid=110 and sortierung=" & SI("catalogOid") & " order by autoid desc"
                 Dim SG As DataTable = m_datasource.RunQuery(sqlStr)
-                Dim updstr As String = "update t_umw_items set catalogOid = " & SG.Rows(0)("autoid") & vbNewLine
+                Dim updstr As String = "update t_umw_items set catalogOid = -" & SG.Rows(0)("autoid") & vbNewLine
                 updstr &= " where catalogid=" & SI("catalogid") & " and catalogOid=" & SG.Rows(0)("sortierung").ToString.Replace(" ", "") & vbNewLine
                 updstr += " and berid <> 4"
                 m_datasource.ExcecuteNonQuery(updstr)
             Next
+            m_datasource.ExcecuteNonQuery("update t_umw_items set catalogOid=-catalogOid where catalogOid<0 and berid <> 4")
 
             s = "update t_umw_items set catalogidref=70 where catalogid=1 and (berid=130  )"
             m_datasource.RunQuery(s)
@@ -351,9 +357,10 @@ Partial Public Class UwmMain
                 ' Each berid 200 definition replaces the catalogid that equals its sortierung with
                 ' its autoid. This must run before the berid 230 loop, which matches item
                 ' catalogids in the new numbering.
-                sqlStr = "update t_umw_items set catalogid=" & D("autoid") & " where catalogid=" & D("Sortierung") & " and berid <> 4"
+                sqlStr = "update t_umw_items set catalogid=-" & D("autoid") & " where catalogid=" & D("Sortierung") & " and berid <> 4"
                 m_datasource.ExcecuteNonQuery(sqlStr)
             Next
+            m_datasource.ExcecuteNonQuery("update t_umw_items set catalogid=-catalogid where catalogid<0 and berid <> 4")
 
             'Maßnahment Itemref nach definitionen umschreiben
 
@@ -364,13 +371,14 @@ Partial Public Class UwmMain
                 sqlStr = "select * from t_umw_items where berid=130 and catalogid=" & DR("catalogid") & " and sortierung='" & DR("itemidref").ToString.Replace(" ", "").Replace("'", "''") & "' order by autoid desc"
                 Dim SR As DataTable = m_datasource.RunQuery(sqlStr)
                 For Each itemRow As DataRow In SR.Rows
-                    q = "update t_umw_items set itemidref=" & itemRow("autoid") & " where catalogid=" & DR("catalogid") & " and catalogOid=" & DR("catalogoid") & " and itemidref=" & itemRow("sortierung").ToString.Replace(" ", "") & ""
+                    q = "update t_umw_items set itemidref=-" & itemRow("autoid") & " where catalogid=" & DR("catalogid") & " and catalogOid=" & DR("catalogoid") & " and itemidref=" & itemRow("sortierung").ToString.Replace(" ", "") & ""
                     q += " and berid <> 4"
                     itemref &= itemRow("autoid") _
 & " , "
                     m_datasource.ExcecuteNonQuery(q)
                 Next
             Next
+            m_datasource.ExcecuteNonQuery("update t_umw_items set itemidref=-itemidref where itemidref<0 and berid <> 4")
 
 
             itemref = itemref
@@ -382,9 +390,10 @@ Partial Public Class UwmMain
                 ' Sub-groups (berid 120) are relinked to the autoid of their parent group (berid
                 ' 110). This needs the old catalogid, so it runs before the group catalog
                 ' renumbering that follows.
-                q = "update t_umw_gruppen set ogrpid=" & D("autoid") & " where catalogid=" & D("catalogid") & " and berid=120 and ogrpid=" & D("sortierung")
+                q = "update t_umw_gruppen set ogrpid=-" & D("autoid") & " where catalogid=" & D("catalogid") & " and berid=120 and ogrpid=" & D("sortierung")
                 m_datasource.ExcecuteNonQuery(q)
             Next
+            m_datasource.ExcecuteNonQuery("update t_umw_gruppen set ogrpid=-ogrpid where ogrpid<0 and berid=120")
             ' Group catalogs map 1, 2, 3, 4, 5 to 70, 71, 72, 225, 226, the same mapping used for
             ' the items' catalogidref above.
             s = "update t_umw_gruppen set catalogid=70 where catalogid=1 and (berid=110 or berid=120)"
@@ -439,11 +448,14 @@ Partial Public Class UwmMain
             For Each D As DataRow In DefList.Rows
                 ' berid 4 items are relinked from the group sortierung to the group autoid, after
                 ' the group catalogid mapping just above.
-                sqlRef = "update t_umw_items set catalogOid=" & D("autoid") & " where berid=4 and catalogid=" & D("catalogid") & " and catalogOID=" & D("sortierung")
+                sqlRef = "update t_umw_items set catalogOid=-" & D("autoid") & " where berid=4 and catalogid=" & D("catalogid") & " and catalogOID=" & D("sortierung")
                 m_datasource.ExcecuteNonQuery(sqlRef)
             Next
+            m_datasource.ExcecuteNonQuery("update t_umw_items set catalogOid=-catalogOid where catalogOid<0 and berid=4")
+            m_datasource.CommitTransaction()
             MsgBox("durch")
         Catch ex As Exception
+            m_datasource.RollbackTransaction()
             MsgBox("Fehler" & ex.Message)
         End Try
     End Sub

@@ -199,6 +199,42 @@ Public Class AdminMenuTests
     End Sub
 
     <Fact>
+    Public Sub KopierenMusterwerkRemapsEachItemOnceWhenAnAutoidIsAnotherSortierung()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' The hidden conversion: register 21 was number 1 and register 20 number 21, so item 300 of
+            ' number 1 belongs to 21 and item 203 of number 21 to 20. No definition items to relink.
+            Query("delete from t_umw_items where berid = 130")
+            Query("update t_umw_definitionen set sortierung = '21' where autoid = 20")
+            Query("insert into t_umw_items (autoid, berid, catalogid, catalogidref, itemidref, nr, sortierung) values (300, 230, 1, 10, 100, '1', '1')")
+            uwm.cmdCopyJahr.Visible = True
+            Assert.Equal({"durch"}, Answering(Sub() uwm.cmdCopyJahr.PerformClick()).ToArray())
+            Assert.Equal("200|20;203|20;300|21", Value("select string_agg(autoid || '|' || catalogid, ';' order by autoid) from t_umw_items where autoid in (200, 203, 300)"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub KopierenMusterwerkChangesNothingWhenAGroupIsMissing()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' Items 103 and 104 name sub group 22 by its number 5 and are converted first; item 102's
+            ' sub group number 21 has no group.
+            Query("update t_umw_gruppen set sortierung = '5' where autoid = 22")
+            Query("update t_umw_items set cataloguid = 5 where autoid in (103, 104)")
+            uwm.cmdCopyJahr.Visible = True
+            Dim before = Snapshot()
+            Assert.StartsWith("Fehler", Answering(Sub() uwm.cmdCopyJahr.PerformClick()).Single())
+            Assert.Equal(before, Snapshot())
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PersonenzuweisungenListsLeftPersonsAndReplacesOne()
         Dim form = StartHost()
         Try
