@@ -245,6 +245,63 @@ Public Class AdminMenuTests
     End Sub
 
     <Fact>
+    Public Sub Import2011TakesSourceRegistersWithoutOrWithEmptyPreviousItems()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' The hidden import reads group 1056 with its sub group and the template items of catalog 262.
+            Query("insert into t_umw_gruppen (autoid, berid, catalogid, ogrpid, name, sortierung) values (1056, 110, 262, NULL, 'Abfall', '1'), (1057, 120, 262, 1056, 'AWG', '1')")
+            Query("insert into t_umw_items (autoid, berid, catalogid, catalogidref, catalogoid, cataloguid, nr, sortierung, verantwortung, bearbeiter, freigegeben) values (301, 130, 262, 262, 1056, 1057, '1', '1', '1000001;', '1000002;', 1)")
+            ' Register 30 has no items yet; register 31 has one without deadline and reminder.
+            Query("insert into t_umw_definitionen (autoid, berid, name, catalogidref, sortierung, liegid) values (30, 200, 'Abfall 2010', 71, '1', '100001'), (31, 200, 'Abfall 2010', 71, '1', '100002')")
+            Query("insert into t_umw_items (autoid, berid, catalogid, catalogidref, itemidref, nr, sortierung, verantwortung, bearbeiter, termin, erinnerung) values (302, 230, 31, 71, 1, '1', '1', '1000002;', '1000003;', NULL, NULL)")
+            uwm.cmsImportRechtsreg2011.Visible = True
+            uwm.cmsImportRechtsreg2011.Enabled = True
+            Assert.Equal({"durch"}, Answering(Sub() uwm.cmsImportRechtsreg2011.PerformClick()).ToArray())
+            Assert.Equal("100001|301|20111231;100002|301|20111231",
+                         Value("select string_agg(d.liegid || '|' || i.itemidref || '|' || i.termin, ';' order by d.liegid) from t_umw_definitionen d join t_umw_items i on i.catalogid = d.autoid and i.berid = 230 where d.catalogidref = 262"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub KopierenMusterwerkRemapsEachItemOnceWhenAnAutoidIsAnotherSortierung()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' The hidden conversion: register 21 was number 1 and register 20 number 21, so item 300 of
+            ' number 1 belongs to 21 and item 203 of number 21 to 20. No definition items to relink.
+            Query("delete from t_umw_items where berid = 130")
+            Query("update t_umw_definitionen set sortierung = '21' where autoid = 20")
+            Query("insert into t_umw_items (autoid, berid, catalogid, catalogidref, itemidref, nr, sortierung) values (300, 230, 1, 10, 100, '1', '1')")
+            uwm.cmdCopyJahr.Visible = True
+            Assert.Equal({"durch"}, Answering(Sub() uwm.cmdCopyJahr.PerformClick()).ToArray())
+            Assert.Equal("200|20;203|20;300|21", Value("select string_agg(autoid || '|' || catalogid, ';' order by autoid) from t_umw_items where autoid in (200, 203, 300)"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub KopierenMusterwerkChangesNothingWhenAGroupIsMissing()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' Items 103 and 104 name sub group 22 by its number 5 and are converted first; item 102's
+            ' sub group number 21 has no group.
+            Query("update t_umw_gruppen set sortierung = '5' where autoid = 22")
+            Query("update t_umw_items set cataloguid = 5 where autoid in (103, 104)")
+            uwm.cmdCopyJahr.Visible = True
+            Dim before = Snapshot()
+            Assert.StartsWith("Fehler", Answering(Sub() uwm.cmdCopyJahr.PerformClick()).Single())
+            Assert.Equal(before, Snapshot())
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PersonenzuweisungenListsLeftPersonsAndReplacesOne()
         Dim form = StartHost()
         Try
