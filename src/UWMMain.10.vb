@@ -113,8 +113,8 @@ Partial Public Class UwmMain
                     End If
 
                     ' With an object id the officer is also registered under "site-object". The
-                    ' site-level row below is written in every case.
-                    If ObjektID <> String.Empty Then
+                    ' site-level row below is written in every case. Each row is written only once.
+                    If ObjektID <> String.Empty AndAlso ds.RunQuery("select * from T_objekt_verantwortliche where rkvid=@rkvid and kategorie=@kategorie", New DbParameter() {ds.GetNewParameter("@rkvid", LiegID & "-" & ObjektID), ds.GetNewParameter("@kategorie", Name)}).Rows.Count = 0 Then
                         Dim create_objekt_verantwortliche As BLL.InsertUpateManager = New InsertUpateManager(ds, "T_objekt_verantwortliche")
                         If ObjektID <> String.Empty Then
                             create_objekt_verantwortliche.AddDataParameter("rkvid", LiegID & "-" & ObjektID)
@@ -130,13 +130,15 @@ Partial Public Class UwmMain
                         create_objekt_verantwortliche.PerformInsert()
                     End If
 
-                    Dim create_objekt_verantwortliche2 As BLL.InsertUpateManager = New InsertUpateManager(ds, "T_objekt_verantwortliche")
-                    create_objekt_verantwortliche2.AddDataParameter("rkvid", LiegID)
-                    create_objekt_verantwortliche2.AddDataParameter("kategorie", Name)
-                    create_objekt_verantwortliche2.AddDataParameter("beschreibung", Name)
-                    create_objekt_verantwortliche2.AddDataParameter("cruid", 509)
-                    create_objekt_verantwortliche2.AddDataParameter("crdat", Now())
-                    create_objekt_verantwortliche2.PerformInsert()
+                    If ds.RunQuery("select * from T_objekt_verantwortliche where rkvid=@rkvid and kategorie=@kategorie", New DbParameter() {ds.GetNewParameter("@rkvid", LiegID), ds.GetNewParameter("@kategorie", Name)}).Rows.Count = 0 Then
+                        Dim create_objekt_verantwortliche2 As BLL.InsertUpateManager = New InsertUpateManager(ds, "T_objekt_verantwortliche")
+                        create_objekt_verantwortliche2.AddDataParameter("rkvid", LiegID)
+                        create_objekt_verantwortliche2.AddDataParameter("kategorie", Name)
+                        create_objekt_verantwortliche2.AddDataParameter("beschreibung", Name)
+                        create_objekt_verantwortliche2.AddDataParameter("cruid", 509)
+                        create_objekt_verantwortliche2.AddDataParameter("crdat", Now())
+                        create_objekt_verantwortliche2.PerformInsert()
+                    End If
 
                     'UWM KATEGORIEN START
 
@@ -436,6 +438,9 @@ Partial Public Class UwmMain
                     Dim sqlupdate As String = "update t_fms_person set dort='" & SqlText(lieg_id) & "-" & SqlText(obj_id) & "' where pnr='" & SqlText(NewRefPNR) & "'"
                     ds.ExcecuteNonQuery(sqlupdate)
 
+                Else
+                    ' As at site level, the existing person's pnr is read back.
+                    NewRefPNR = ds.RunQuery("select * from t_fms_person where dort=@dort and vnam=@vnam and perstype=" & 11500, New DbParameter() {ds.GetNewParameter("@dort", lieg_id & "-" & obj_id), ds.GetNewParameter("@vnam", Objektverantwortlicher)}).Rows(0)("pnr")
                 End If
 
                 Dim Sql22 = "select * from T_OBJEKT_VERANTWORTLICHE where  rkvid='" & SqlText(tLiegIDRechts) & "-001' and kategorie='" & SqlText(tr2("Kategorie")) & "'"

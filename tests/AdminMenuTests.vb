@@ -178,6 +178,25 @@ Public Class AdminMenuTests
     End Sub
 
     <Fact>
+    Public Sub ObjektverantwortlicheImportRunTwiceWritesEachOfficerOnce()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            Query("insert into t_umw_items (berid, catalogid, catalogidref, nr, verantwortung, bearbeiter, freigegeben, fromanlagen, liegid) values (130, 1593, 1593, '1', '1000002;', '1000003;', 1, 0, '100001-001')")
+            Mark(uwm, "100001-001")
+            uwm.ImportToolStripMenuItem.Visible = True
+            uwm.ImportToolStripMenuItem.Enabled = True
+            For i = 1 To 2
+                Assert.Equal({"Objektverantwortliche wurde erfolgreich angelegt"}, Answering(Sub() uwm.ImportToolStripMenuItem.PerformClick()).ToArray())
+            Next
+            Assert.Equal("100001:Anna,100001:Karl,100001-001:Anna,100001-001:Karl",
+                         Value("select string_agg(rkvid || ':' || kategorie, ',' order by rkvid, kategorie) from t_objekt_verantwortliche where kategorie in ('Anna', 'Karl')"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PersonenzuweisungenListsLeftPersonsAndReplacesOne()
         Dim form = StartHost()
         Try
