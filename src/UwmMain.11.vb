@@ -91,15 +91,16 @@ Partial Public Class UwmMain
                     sqlUpateStr = "update t_umw_items set" & vbCrLf
                     ' Every open item of the catalogue is rewritten for each person number in
                     ' turn, so all items move from pnr to the category person gnr, in both
-                    ' verantwortung and bearbeiter.
-                    sqlUpateStr &= "verantwortung=replace(verantwortung," & pnr & "," & gnr & ")" & vbCrLf
+                    ' verantwortung and bearbeiter. Only whole entries between ";" are replaced:
+                    ' the list is framed with ";" for the replace, and the frame is cut off again.
+                    sqlUpateStr &= "verantwortung=substring(replace(';' + verantwortung + ';', ';' + @pnr + ';', ';' + @gnr + ';'), 2, len(replace(';' + verantwortung + ';', ';' + @pnr + ';', ';' + @gnr + ';')) - 2)" & vbCrLf
                     sqlUpateStr &= "where status is null and " & " catalogid =" & ucatid
-                    m_datasource.ExcecuteNonQuery(sqlUpateStr)
+                    m_datasource.ExcecuteNonQuery(sqlUpateStr, {m_datasource.GetNewParameter("@pnr", pnr), m_datasource.GetNewParameter("@gnr", gnr)})
 
                     sqlUpateStr = "update t_umw_items set" & vbCrLf
-                    sqlUpateStr &= "bearbeiter=replace(bearbeiter," & pnr & "," & gnr & ")" & vbCrLf
+                    sqlUpateStr &= "bearbeiter=substring(replace(';' + bearbeiter + ';', ';' + @pnr + ';', ';' + @gnr + ';'), 2, len(replace(';' + bearbeiter + ';', ';' + @pnr + ';', ';' + @gnr + ';')) - 2)" & vbCrLf
                     sqlUpateStr &= "where status is null and " & " catalogid =" & ucatid
-                    m_datasource.ExcecuteNonQuery(sqlUpateStr)
+                    m_datasource.ExcecuteNonQuery(sqlUpateStr, {m_datasource.GetNewParameter("@pnr", pnr), m_datasource.GetNewParameter("@gnr", gnr)})
 
 
                 End If

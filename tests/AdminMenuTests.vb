@@ -197,6 +197,24 @@ Public Class AdminMenuTests
     End Sub
 
     <Fact>
+    Public Sub UmwandlungVpAufVpaReplacesOnlyTheWholePersonNumber()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' Function number 77 becomes the category person 9000002; 1077 is another person.
+            Query("insert into t_fms_person (pnr, ident, vnam, fnam, perstype) values ('77', 'Funktion Abfall', 'Funktion', 'Abfall', 11000)")
+            Query("insert into t_umw_items (berid, catalogid, catalogidref, nr, verantwortung, bearbeiter) values (230, 1593, 1593, '1', '77;1077;', '1077;77')")
+            uwm.UpdateRechtsregister2018DRARALIOAufVirtuelleAutomAnlageToolStripMenuItem.Visible = True
+            uwm.UpdateRechtsregister2018DRARALIOAufVirtuelleAutomAnlageToolStripMenuItem.Enabled = True
+            Assert.Equal({"Durch"}, Answering(Sub() uwm.UpdateRechtsregister2018DRARALIOAufVirtuelleAutomAnlageToolStripMenuItem.PerformClick()).ToArray())
+            Assert.Equal("Kategorie(Abfall)", Value("select vnam from t_fms_person where pnr = '9000002'"))
+            Assert.Equal("9000002;1077;|1077;9000002", Value("select verantwortung || '|' || bearbeiter from t_umw_items where catalogid = 1593"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PersonenzuweisungenListsLeftPersonsAndReplacesOne()
         Dim form = StartHost()
         Try
