@@ -302,21 +302,25 @@ Partial Public Class UwmMain
                         Dim updateStr As String = ""
                         ' A site ID is appended comma-separated to those already stored, e.g.
                         ' "001431" plus "001651" gives "001431,001651". The item is read again
-                        ' for every row, so several site rows of one obligation add up.
+                        ' for every row, so several site rows of one obligation add up. A site
+                        ' already stored, or none, leaves the item as it is.
                         If Not IsDBNull(row("liegid")) Then
                             If IsDBNull(dt1.Rows(0)("liegid")) Then
                                 updateStr = row("liegid")
-                            Else
+                            ElseIf Not dt1.Rows(0)("liegid").ToString.Split(","c).Contains(row("liegid")) Then
                                 updateStr = dt1.Rows(0)("liegid") & "," & row("liegid")
                             End If
                         Else
                         End If
 
 
-                        Dim im As New InsertUpateManager(m_datasource, "t_umw_items")
-                        im.AddDataParameter("liegid", updateStr)
-                        im.AddWhereParameter("ext_id", row("alt_id"))
-                        im.PerformUpdate()
+                        If updateStr <> String.Empty Then
+                            Dim im As New InsertUpateManager(m_datasource, "t_umw_items")
+                            im.AddDataParameter("liegid", updateStr)
+                            im.AddWhereParameter("ext_id", row("alt_id"))
+                            im.AddWhereParameter("catalogidref", 265)
+                            im.PerformUpdate()
+                        End If
                     End If
                 Next
 

@@ -215,6 +215,27 @@ Public Class AdminMenuTests
     End Sub
 
     <Fact>
+    Public Sub LorvemexImportKeepsTheSitesOfAnObligationOnceAndKeepsThemForAnUnknownSite()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' Groups of catalogue 265 for obligation 1 (SKA Weyer, 001561); obligation 2 names a site that is
+            ' not mapped, and its item already holds a site.
+            Query("insert into t_umw_gruppen (autoid, berid, catalogid, ogrpid, name) values (2650, 110, 265, null, 'Abfallrecht allgemein'), (2651, 120, 265, 2650, 'AWG 2002')")
+            Query("update t_pvadw_reg_pflichten set liegname = 'Unbekannt' where alt_id = 2")
+            Query("insert into t_umw_items (berid, catalogid, catalogidref, nr, ext_id, liegid) values (130, 265, 265, '1', 2, '001431')")
+            uwm.LORVEMEXImportRechtsregisterToolStripMenuItem.Visible = True
+            uwm.LORVEMEXImportRechtsregisterToolStripMenuItem.Enabled = True
+            For i = 1 To 2
+                Assert.Equal("Durch", Answering(Sub() uwm.LORVEMEXImportRechtsregisterToolStripMenuItem.PerformClick(), DialogResult.Yes, DialogResult.OK).Last())
+            Next
+            Assert.Equal("1|001561;2|001431", Value("select string_agg(ext_id || '|' || liegid, ';' order by ext_id) from t_umw_items where catalogidref = 265"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PersonenzuweisungenListsLeftPersonsAndReplacesOne()
         Dim form = StartHost()
         Try
