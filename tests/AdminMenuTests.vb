@@ -143,6 +143,24 @@ Public Class AdminMenuTests
     End Sub
 
     <Fact>
+    Public Sub DatenAktualisierenTakesNoOtherSitesPersonForASiteWithoutAssignment()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' Anna Huber (1000002) stands for the category "Abfallbeauftragter" at 100001-001 only; the
+            ' category has no row without site, and site 100002 has none of its own.
+            Query("delete from t_fms_person_virtuelle_automatische_anlage where autoid = 1")
+            Query("update t_umw_items set verantwortung = '1000002;' where autoid = 100")
+            uwm.cmbKataloge.SelectedIndex = uwm.cmbKataloge.FindStringExact("Rechtsregister Abfall")
+            Mark(uwm, "100002")
+            Answering(Sub() uwm.DatenAktualisierenToolStripMenuItem.PerformClick(), DialogResult.Yes, DialogResult.OK)
+            Assert.Equal("1000002;", Value("select verantwortung from t_umw_items where autoid = 203"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AnlagenSynchronisierenAddsTheMissingPlantItemsToTheMarkedSitesRegister()
         Dim form = StartHost()
         Try
