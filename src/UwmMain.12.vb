@@ -397,9 +397,12 @@ Module M_Shared
       Dim fName As String = ImagePathFromInventarNr(InvNr)
       If fName <> String.Empty Then
         Dim tImg As Image
-        ' Any read or decode error returns Nothing via the handler.
+        ' Any read or decode error returns Nothing via the handler. The image reads from a copy
+        ' in memory, which stays open with it; the file itself is closed.
         Using fStream As New IO.FileStream(fName, IO.FileMode.Open, IO.FileAccess.Read)
-          tImg = Image.FromStream(fStream)
+          Dim mStream As New IO.MemoryStream()
+          fStream.CopyTo(mStream)
+          tImg = Image.FromStream(mStream)
         End Using
         Return tImg
       End If
@@ -524,10 +527,9 @@ Public Class CustomFormatParser
 
   Public Function Parse(val As Object) As Boolean Implements IParser.Parse
     Try
-      ' Nothing fails even with AllowNull, because the ToString below throws and the handler
-      ' returns False. An empty string with AllowNull still has to match the pattern, e.g. "*".
-      If (val Is Nothing OrElse val.ToString = String.Empty) AndAlso Not AllowNull Then
-        Return False
+      ' A missing or empty value passes only with AllowNull.
+      If val Is Nothing OrElse val.ToString = String.Empty Then
+        Return AllowNull
       End If
       Return val.ToString Like m_Format
     Catch ex As Exception
