@@ -235,9 +235,11 @@ Partial Public Class UwmMain
                                     End If
                                 End If
 
-                                ' A resolved value holding several names is added as one entry,
-                                ' and the duplicate check compares the whole text.
-                                If Not bearbeitungsliste.Contains(item) AndAlso item <> "" Then bearbeitungsliste.Add(item)
+                                ' A resolved value holding several names adds each name once, as
+                                ' for the responsible persons above.
+                                For Each persName As String In item.ToString.Split(";"c)
+                                    If Not bearbeitungsliste.Contains(persName) AndAlso persName <> "" Then bearbeitungsliste.Add(persName)
+                                Next
                             End If
                         Next
 

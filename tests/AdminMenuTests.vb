@@ -161,6 +161,22 @@ Public Class AdminMenuTests
     End Sub
 
     <Fact>
+    Public Sub DatenAktualisierenListsEachProcessorOnce()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            uwm.cmbKataloge.SelectedIndex = uwm.cmbKataloge.FindStringExact("Rechtsregister Abfall")
+            Mark(uwm, "100002")
+            Answering(Sub() uwm.DatenAktualisierenToolStripMenuItem.PerformClick(), DialogResult.Yes, DialogResult.OK)
+            ' Anna Huber (1000002) resolves through the category to 1000002 and 1000003; 1000003 also
+            ' acknowledged item 203.
+            Assert.Equal("1000002;1000003;", Value("select bearbeiter from t_umw_items where autoid = 203"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AnlagenSynchronisierenAddsTheMissingPlantItemsToTheMarkedSitesRegister()
         Dim form = StartHost()
         Try
