@@ -404,6 +404,7 @@ Module M_Shared
         Using fStream As New IO.FileStream(fName, IO.FileMode.Open, IO.FileAccess.Read)
           Dim mStream As New IO.MemoryStream()
           fStream.CopyTo(mStream)
+          mStream.Position = 0
           tImg = Image.FromStream(mStream)
         End Using
         Return tImg
