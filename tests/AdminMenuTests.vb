@@ -143,6 +143,40 @@ Public Class AdminMenuTests
     End Sub
 
     <Fact>
+    Public Sub DatenAktualisierenTakesNoOtherSitesPersonForASiteWithoutAssignment()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' Anna Huber (1000002) stands for the category "Abfallbeauftragter" at 100001-001 only; the
+            ' category has no row without site, and site 100002 has none of its own.
+            Query("delete from t_fms_person_virtuelle_automatische_anlage where autoid = 1")
+            Query("update t_umw_items set verantwortung = '1000002;' where autoid = 100")
+            uwm.cmbKataloge.SelectedIndex = uwm.cmbKataloge.FindStringExact("Rechtsregister Abfall")
+            Mark(uwm, "100002")
+            Answering(Sub() uwm.DatenAktualisierenToolStripMenuItem.PerformClick(), DialogResult.Yes, DialogResult.OK)
+            Assert.Equal("1000002;", Value("select verantwortung from t_umw_items where autoid = 203"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DatenAktualisierenListsEachProcessorOnce()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            uwm.cmbKataloge.SelectedIndex = uwm.cmbKataloge.FindStringExact("Rechtsregister Abfall")
+            Mark(uwm, "100002")
+            Answering(Sub() uwm.DatenAktualisierenToolStripMenuItem.PerformClick(), DialogResult.Yes, DialogResult.OK)
+            ' Anna Huber (1000002) resolves through the category to 1000002 and 1000003; 1000003 also
+            ' acknowledged item 203.
+            Assert.Equal("1000002;1000003;", Value("select bearbeiter from t_umw_items where autoid = 203"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AnlagenSynchronisierenAddsTheMissingPlantItemsToTheMarkedSitesRegister()
         Dim form = StartHost()
         Try
@@ -296,6 +330,64 @@ Public Class AdminMenuTests
             Dim before = Snapshot()
             Assert.StartsWith("Fehler", Answering(Sub() uwm.cmdCopyJahr.PerformClick()).Single())
             Assert.Equal(before, Snapshot())
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ObjektverantwortlicheImportRunTwiceWritesEachOfficerOnce()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            Query("insert into t_umw_items (berid, catalogid, catalogidref, nr, verantwortung, bearbeiter, freigegeben, fromanlagen, liegid) values (130, 1593, 1593, '1', '1000002;', '1000003;', 1, 0, '100001-001')")
+            Mark(uwm, "100001-001")
+            uwm.ImportToolStripMenuItem.Visible = True
+            uwm.ImportToolStripMenuItem.Enabled = True
+            For i = 1 To 2
+                Assert.Equal({"Objektverantwortliche wurde erfolgreich angelegt"}, Answering(Sub() uwm.ImportToolStripMenuItem.PerformClick()).ToArray())
+            Next
+            Assert.Equal("100001:Anna,100001:Karl,100001-001:Anna,100001-001:Karl",
+                         Value("select string_agg(rkvid || ':' || kategorie, ',' order by rkvid, kategorie) from t_objekt_verantwortliche where kategorie in ('Anna', 'Karl')"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UmwandlungVpAufVpaReplacesOnlyTheWholePersonNumber()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' Function number 77 becomes the category person 9000002; 1077 is another person.
+            Query("insert into t_fms_person (pnr, ident, vnam, fnam, perstype) values ('77', 'Funktion Abfall', 'Funktion', 'Abfall', 11000)")
+            Query("insert into t_umw_items (berid, catalogid, catalogidref, nr, verantwortung, bearbeiter) values (230, 1593, 1593, '1', '77;1077;', '1077;77')")
+            uwm.UpdateRechtsregister2018DRARALIOAufVirtuelleAutomAnlageToolStripMenuItem.Visible = True
+            uwm.UpdateRechtsregister2018DRARALIOAufVirtuelleAutomAnlageToolStripMenuItem.Enabled = True
+            Assert.Equal({"Durch"}, Answering(Sub() uwm.UpdateRechtsregister2018DRARALIOAufVirtuelleAutomAnlageToolStripMenuItem.PerformClick()).ToArray())
+            Assert.Equal("Kategorie(Abfall)", Value("select vnam from t_fms_person where pnr = '9000002'"))
+            Assert.Equal("9000002;1077;|1077;9000002", Value("select verantwortung || '|' || bearbeiter from t_umw_items where catalogid = 1593"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LorvemexImportKeepsTheSitesOfAnObligationOnceAndKeepsThemForAnUnknownSite()
+        Dim form = StartHost()
+        Try
+            Dim uwm = Plugin(form)
+            ' Groups of catalogue 265 for obligation 1 (SKA Weyer, 001561); obligation 2 names a site that is
+            ' not mapped, and its item already holds a site.
+            Query("insert into t_umw_gruppen (autoid, berid, catalogid, ogrpid, name) values (2650, 110, 265, null, 'Abfallrecht allgemein'), (2651, 120, 265, 2650, 'AWG 2002')")
+            Query("update t_pvadw_reg_pflichten set liegname = 'Unbekannt' where alt_id = 2")
+            Query("insert into t_umw_items (berid, catalogid, catalogidref, nr, ext_id, liegid) values (130, 265, 265, '1', 2, '001431')")
+            uwm.LORVEMEXImportRechtsregisterToolStripMenuItem.Visible = True
+            uwm.LORVEMEXImportRechtsregisterToolStripMenuItem.Enabled = True
+            For i = 1 To 2
+                Assert.Equal("Durch", Answering(Sub() uwm.LORVEMEXImportRechtsregisterToolStripMenuItem.PerformClick(), DialogResult.Yes, DialogResult.OK).Last())
+            Next
+            Assert.Equal("1|001561;2|001431", Value("select string_agg(ext_id || '|' || liegid, ';' order by ext_id) from t_umw_items where catalogidref = 265"))
         Finally
             form.Close()
         End Try
