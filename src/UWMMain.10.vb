@@ -32,9 +32,9 @@ Partial Public Class UwmMain
                 ' Unticked rows are skipped. Since Value is compared loosely, a cell that was
                 ' never set also equals 0 and is skipped.
                 If drgv.Cells("colSelected").Value = 0 Then Continue For
-                ' The first six characters of the inventory number are the site id. Any selected
-                ' row needs at least six characters here.
-                LiegID = drgv.Cells(colInventarnr.Name).Value.ToString.Substring(0, 6)
+                ' The first six characters of the inventory number are the site id; a shorter
+                ' number is taken whole.
+                LiegID = Strings.Left(drgv.Cells(colInventarnr.Name).Value.ToString, 6)
                 ObjektID = String.Empty
                 If drgv.Cells(colInventarnr.Name).Value.ToString.Length > 6 Then
                     ' The character at index 6 is skipped and the next three are the object id.

@@ -40,9 +40,8 @@ Partial Public Class UwmMain
             For Each row As DataGridViewRow In dgInv.Rows
                 ' An unset checkbox cell compares equal to 0, so untouched rows are skipped.
                 If row.Cells("colSelected").Value <> 0 Then
-                    ' Fewer than six characters throws, and the handler below stops all remaining
-                    ' rows.
-                    rkvid = row.Cells(colInventarnr.Name).Value.ToString.Substring(0, 6)
+                    ' A number shorter than six characters is taken whole.
+                    rkvid = Strings.Left(row.Cells(colInventarnr.Name).Value.ToString, 6)
                     If row.Cells(colInventarnr.Name).Value.ToString.Length > 6 Then
                         ' The number is read as six characters, one separator and three more, e.g.
                         ' "123456-001" gives rkvid "123456" and ObjID "001". A length of 7 to 9
