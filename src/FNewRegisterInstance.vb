@@ -30,7 +30,8 @@ Public Class FNewRegisterInstance
             LoadIndividuelleTexte()
 
         Catch ex As Exception
-
+            MsgBox("Fehler beim Laden. " & ex.Message)
+            Me.Close()
         End Try
     End Sub
 

@@ -72,7 +72,8 @@ Public Class FneueRechtsregisterZuweisung100
             End If
 
         Catch ex As Exception
-
+            MsgBox("Fehler beim Laden. " & ex.Message)
+            Me.Close()
         End Try
     End Sub
 

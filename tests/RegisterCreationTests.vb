@@ -72,6 +72,22 @@ Public Class RegisterCreationTests
     End Sub
 
     <Fact>
+    Public Sub NewRegisterDialogsReportAFailedLoad()
+        Dim form = StartHost()
+        Try
+            Dim view = SiteView(Plugin(form), "100002")
+            ' The register definitions cannot be read (a database error).
+            Query("alter table t_umw_definitionen rename column beschreibung to beschreibung_alt")
+            Dim texts = Driving(Of GarlaRen.FNewRegisterInstance)(Sub() view.cmdNewRegister.PerformClick(), Sub(f) f.Close())
+            texts.AddRange(Driving(Of GarlaRen.FneueRechtsregisterZuweisung100)(Sub() view.cmdNewRegisterVergleich.PerformClick(), Sub(f) f.Close()))
+            Assert.Equal(2, texts.Count)
+            Assert.All(texts, Sub(t) Assert.StartsWith("Fehler beim Laden.", t))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ExtendedNewRegisterReplacesPersonsByTheSitesAutomaticPersonsAndAddsNoPlantItemTwice()
         Dim form = StartHost()
         Try
