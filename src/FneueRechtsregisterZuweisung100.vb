@@ -240,25 +240,25 @@ Public Class FneueRechtsregisterZuweisung100
                         '<VerpflichtungWie>61005#</VerpflichtungWie>
                         If Me.cbWie.SelectedValue = 2 Then
 
-                            If Not drRef("verpflichtungWie") = dr("VerpflichtungWie") Then
+                            If Not drRef("verpflichtungWie").ToString = dr("VerpflichtungWie").ToString Then
                                 objInsert1.AddDataParameter("VerpflichtungWie", dr("VerpflichtungWie"))
-                                verpfelichtungWie = dr("verpflichtungWie")
+                                verpfelichtungWie = dr("verpflichtungWie").ToString
                             Else
 
                                 objInsert1.AddDataParameter("VerpflichtungWie", drRef("VerpflichtungWie"))
-                                verpfelichtungWie = drRef("VerpflichtungWie")
+                                verpfelichtungWie = drRef("VerpflichtungWie").ToString
                             End If
 
                         End If
                         If Me.cbBemerkung.SelectedValue = 2 Then
                             'Verantwortungsbemerkung
-                            If Not drRef("Verantwortungsbemerkung") = dr("Verantwortungsbemerkung") Then
+                            If Not drRef("Verantwortungsbemerkung").ToString = dr("Verantwortungsbemerkung").ToString Then
                                 objInsert1.AddDataParameter("Verantwortungsbemerkung", dr("Verantwortungsbemerkung"))
-                                VerantwortungBemerkung = dr("Verantwortungsbemerkung")
+                                VerantwortungBemerkung = dr("Verantwortungsbemerkung").ToString
 
                             Else
                                 objInsert1.AddDataParameter("Verantwortungsbemerkung", drRef("Verantwortungsbemerkung"))
-                                VerantwortungBemerkung = drRef("Verantwortungsbemerkung")
+                                VerantwortungBemerkung = drRef("Verantwortungsbemerkung").ToString
 
                             End If
 
@@ -269,12 +269,12 @@ Public Class FneueRechtsregisterZuweisung100
                         If Me.cbVorgesetzter.SelectedValue = 2 Then
                             'Verantwortung
 
-                            If Not drRef("Verantwortung") = dr("Verantwortung") Then
+                            If Not drRef("Verantwortung").ToString = dr("Verantwortung").ToString Then
                                 objInsert1.AddDataParameter("Verantwortung", dr("Verantwortung"))
-                                Verantwortung1 = dr("verantwortung")
+                                Verantwortung1 = dr("verantwortung").ToString
                             Else
                                 objInsert1.AddDataParameter("Verantwortung", drRef("Verantwortung"))
-                                Verantwortung1 = drRef("verantwortung")
+                                Verantwortung1 = drRef("verantwortung").ToString
                             End If
                         Else
                             'Neu nur reale Personen bei Übernahme
@@ -296,7 +296,7 @@ Public Class FneueRechtsregisterZuweisung100
 
                         If Me.cbBearbeiter.SelectedValue = 2 Then
                             'Bearbeiter
-                            If Not drRef("Bearbeiter") = dr("Bearbeiter") Then
+                            If Not drRef("Bearbeiter").ToString = dr("Bearbeiter").ToString Then
                                 objInsert1.AddDataParameter("Bearbeiter", dr("Bearbeiter"))
                             Else
                                 objInsert1.AddDataParameter("Bearbeiter", drRef("Bearbeiter"))
@@ -322,7 +322,7 @@ Public Class FneueRechtsregisterZuweisung100
                         ' Y+1; AddYears turns a leap day into the 28th. The reminder record gets
                         ' the unshifted date, and an empty deadline is not written.
                         If Me.cbTermin.SelectedValue = 2 Then
-                            If Not drRef("Termin") = dr("Termin") Then
+                            If Not drRef("Termin").ToString = dr("Termin").ToString Then
                                 If Not dr("termin").ToString = String.Empty Then
                                     Dim termin As Date = FMCommon.FromX8Date(dr("termin"))
                                     objInsert1.AddDataParameter("Termin", FMCommon.ToX8Date(termin.AddYears(1)))
@@ -340,7 +340,7 @@ Public Class FneueRechtsregisterZuweisung100
 
                         'Erinnerung
                         If Me.cbErinnerung.SelectedValue = 2 Then
-                            If Not drRef("Erinnerung") = dr("Erinnerung") Then
+                            If Not drRef("Erinnerung").ToString = dr("Erinnerung").ToString Then
                                 If Not dr("Erinnerung").ToString = String.Empty Then
                                     Dim termin As Date = FMCommon.FromX8Date(dr("Erinnerung"))
                                     objInsert1.AddDataParameter("Erinnerung", FMCommon.ToX8Date(termin.AddYears(1)))
@@ -367,9 +367,9 @@ Public Class FneueRechtsregisterZuweisung100
                         FMTerminLayer.HandleTerminEvent(m_datasource, terminparameter, PlugInManager.Instance.SecurityProvider.CurrentUser.ID)
 
                         Dim ErinnerungsDT As Date?
-                        If terminparameter.ErinnerungsDT = String.Empty Then ErinnerungsDT = Nothing
+                        If terminparameter.ErinnerungsDT = String.Empty Then ErinnerungsDT = Nothing Else ErinnerungsDT = CDate(terminparameter.ErinnerungsDT)
                         Dim ErledigungsDT As Date?
-                        If terminparameter.ErledigungsDT = String.Empty Then ErledigungsDT = Nothing
+                        If terminparameter.ErledigungsDT = String.Empty Then ErledigungsDT = Nothing Else ErledigungsDT = CDate(terminparameter.ErledigungsDT)
                         FMTerminLayer.SaveDates(m_datasource, "UmweltmanagementRechtsregister", "UwmErinnerung", terminparameter.ZuID, terminparameter.ZUIDText, ErinnerungsDT, Nothing, ErledigungsDT, -1, TORTERIO.BLL.FMTerminLayer.IntervalEH.none, "UwmErinnerung", drRef("relevanteverpflichtung"))
 
                         'Berechtigung anlegen

@@ -115,6 +115,40 @@ Public Class RegisterCreationTests
     End Sub
 
     <Fact>
+    Public Sub ExtendedNewRegisterCopiesAComparisonItemWithEmptyFieldsAndPointsItsReminderAtIt()
+        Dim form = StartHost()
+        Try
+            ' The comparison item and its definition item have a deadline, no reminder and no responsibility remark.
+            Query("update t_umw_items set erinnerung = null where autoid in (103, 204)")
+            Dim view = SiteView(Plugin(form), "100001-001")
+            Dim jahr As Integer = Date.Now.Year
+            Driving(Of GarlaRen.FneueRechtsregisterZuweisung100)(
+                Sub() view.cmdNewRegisterVergleich.PerformClick(),
+                Sub(f)
+                    f.cbRechtsregisterdef.SelectedValue = 11
+                    f.cmbVergleichsregister.SelectedValue = 22
+                    f.numJahr.Value = jahr
+                    f.cbBemerkung.SelectedIndex = 1
+                    f.cbTermin.SelectedIndex = 1
+                    f.cbErinnerung.SelectedIndex = 1
+                    f.cmdSave.PerformClick()
+                    f.cmdExit.PerformClick()
+                End Sub)
+            Dim items = Query("select i.autoid, i.itemidref, i.termin, coalesce(i.erinnerung, '-'), coalesce(i.verantwortungsbemerkung, '-') from t_umw_items i " &
+                              "join t_umw_definitionen d on d.autoid = i.catalogid where i.berid = 230 and d.liegid = '100001-001' and d.name = 'Rechtsregister Wasser - " & jahr & "'")
+            Assert.Equal(1, items.Rows.Count)
+            Dim id As Integer = CInt(items.Rows(0)(0))
+            Assert.Equal("103|20251031|-|-", String.Join("|", items.Rows(0).ItemArray.Skip(1)))
+            ' The deadline's reminder belongs to the new item.
+            Dim ev = Query("select erledigung from t_pm_evroot where bereich = 'UmweltmanagementRechtsregister' and statusnum < 40 and zuid = " & id)
+            Assert.Equal(1, ev.Rows.Count)
+            Assert.Equal(New Date(2024, 10, 31), CDate(ev.Rows(0)(0)))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CopyDefinitionCopiesGroupsAndItemsWithoutPlantItems()
         Dim form = StartHost()
         Try
