@@ -56,6 +56,7 @@ Public Class RegisterCreationTests
         Try
             Dim view = SiteView(Plugin(form), "100002")
             Dim before = Count("select 1 from t_umw_definitionen where berid = 200")
+            Dim items = Count("select 1 from t_umw_items")
             Dim texts = Driving(Of GarlaRen.FNewRegisterInstance)(
                 Sub() view.cmdNewRegister.PerformClick(),
                 Sub(f)
@@ -66,6 +67,35 @@ Public Class RegisterCreationTests
             Assert.Single(texts)
             Assert.StartsWith("Eintrag für dieses Jahr bereits vorhanden", texts(0))
             Assert.Equal(before, Count("select 1 from t_umw_definitionen where berid = 200"))
+            Assert.Equal(items, Count("select 1 from t_umw_items"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExtendedNewRegisterForAYearThatHasOneAsksAndNoCreatesNothing()
+        Dim form = StartHost()
+        Try
+            Dim view = SiteView(Plugin(form), "100002")
+            Dim before = Count("select 1 from t_umw_definitionen where berid = 200")
+            Dim items = Count("select 1 from t_umw_items")
+            Dim texts = Driving(Of GarlaRen.FneueRechtsregisterZuweisung100)(
+                Sub() view.cmdNewRegisterVergleich.PerformClick(),
+                Sub(f)
+                    f.cbRechtsregisterdef.SelectedValue = 10
+                    f.numJahr.Value = 2024
+                    f.chkAnlagen.Checked = True
+                    f.cmbVergleichsregister.SelectedValue = -1
+                    f.cmdSave.PerformClick()
+                    f.cmbVergleichsregister.SelectedValue = 21
+                    f.cmdSave.PerformClick()
+                    f.cmdExit.PerformClick()
+                End Sub, DialogResult.No, DialogResult.No)
+            Assert.Equal(2, texts.Count)
+            Assert.All(texts, Sub(t) Assert.StartsWith("Eintrag für dieses Jahr bereits vorhanden", t))
+            Assert.Equal(before, Count("select 1 from t_umw_definitionen where berid = 200"))
+            Assert.Equal(items, Count("select 1 from t_umw_items"))
         Finally
             form.Close()
         End Try
