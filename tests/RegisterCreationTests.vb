@@ -56,6 +56,7 @@ Public Class RegisterCreationTests
         Try
             Dim view = SiteView(Plugin(form), "100002")
             Dim before = Count("select 1 from t_umw_definitionen where berid = 200")
+            Dim items = Count("select 1 from t_umw_items")
             Dim texts = Driving(Of GarlaRen.FNewRegisterInstance)(
                 Sub() view.cmdNewRegister.PerformClick(),
                 Sub(f)
@@ -66,6 +67,51 @@ Public Class RegisterCreationTests
             Assert.Single(texts)
             Assert.StartsWith("Eintrag für dieses Jahr bereits vorhanden", texts(0))
             Assert.Equal(before, Count("select 1 from t_umw_definitionen where berid = 200"))
+            Assert.Equal(items, Count("select 1 from t_umw_items"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExtendedNewRegisterForAYearThatHasOneAsksAndNoCreatesNothing()
+        Dim form = StartHost()
+        Try
+            Dim view = SiteView(Plugin(form), "100002")
+            Dim before = Count("select 1 from t_umw_definitionen where berid = 200")
+            Dim items = Count("select 1 from t_umw_items")
+            Dim texts = Driving(Of GarlaRen.FneueRechtsregisterZuweisung100)(
+                Sub() view.cmdNewRegisterVergleich.PerformClick(),
+                Sub(f)
+                    f.cbRechtsregisterdef.SelectedValue = 10
+                    f.numJahr.Value = 2024
+                    f.chkAnlagen.Checked = True
+                    f.cmbVergleichsregister.SelectedValue = -1
+                    f.cmdSave.PerformClick()
+                    f.cmbVergleichsregister.SelectedValue = 21
+                    f.cmdSave.PerformClick()
+                    f.cmdExit.PerformClick()
+                End Sub, DialogResult.No, DialogResult.No)
+            Assert.Equal(2, texts.Count)
+            Assert.All(texts, Sub(t) Assert.StartsWith("Eintrag für dieses Jahr bereits vorhanden", t))
+            Assert.Equal(before, Count("select 1 from t_umw_definitionen where berid = 200"))
+            Assert.Equal(items, Count("select 1 from t_umw_items"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NewRegisterDialogsReportAFailedLoad()
+        Dim form = StartHost()
+        Try
+            Dim view = SiteView(Plugin(form), "100002")
+            ' The register definitions cannot be read (a database error).
+            Query("alter table t_umw_definitionen rename column beschreibung to beschreibung_alt")
+            Dim texts = Driving(Of GarlaRen.FNewRegisterInstance)(Sub() view.cmdNewRegister.PerformClick(), Sub(f) f.Close())
+            texts.AddRange(Driving(Of GarlaRen.FneueRechtsregisterZuweisung100)(Sub() view.cmdNewRegisterVergleich.PerformClick(), Sub(f) f.Close()))
+            Assert.Equal(2, texts.Count)
+            Assert.All(texts, Sub(t) Assert.StartsWith("Fehler beim Laden.", t))
         Finally
             form.Close()
         End Try
@@ -93,6 +139,40 @@ Public Class RegisterCreationTests
             ' 1000002 and the virtual 9000001 are the category "Abfallbeauftragter", which the site gives to 1000003.
             Assert.Equal({"100|1000001;|1000003;", "101|1000001;|1000001;1000003;", "102|1000003;|1000003;"},
                          items.Rows.Cast(Of DataRow)().Select(Function(r) String.Join("|", r.ItemArray)).ToArray())
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExtendedNewRegisterCopiesAComparisonItemWithEmptyFieldsAndPointsItsReminderAtIt()
+        Dim form = StartHost()
+        Try
+            ' The comparison item and its definition item have a deadline, no reminder and no responsibility remark.
+            Query("update t_umw_items set erinnerung = null where autoid in (103, 204)")
+            Dim view = SiteView(Plugin(form), "100001-001")
+            Dim jahr As Integer = Date.Now.Year
+            Driving(Of GarlaRen.FneueRechtsregisterZuweisung100)(
+                Sub() view.cmdNewRegisterVergleich.PerformClick(),
+                Sub(f)
+                    f.cbRechtsregisterdef.SelectedValue = 11
+                    f.cmbVergleichsregister.SelectedValue = 22
+                    f.numJahr.Value = jahr
+                    f.cbBemerkung.SelectedIndex = 1
+                    f.cbTermin.SelectedIndex = 1
+                    f.cbErinnerung.SelectedIndex = 1
+                    f.cmdSave.PerformClick()
+                    f.cmdExit.PerformClick()
+                End Sub)
+            Dim items = Query("select i.autoid, i.itemidref, i.termin, coalesce(i.erinnerung, '-'), coalesce(i.verantwortungsbemerkung, '-') from t_umw_items i " &
+                              "join t_umw_definitionen d on d.autoid = i.catalogid where i.berid = 230 and d.liegid = '100001-001' and d.name = 'Rechtsregister Wasser - " & jahr & "'")
+            Assert.Equal(1, items.Rows.Count)
+            Dim id As Integer = CInt(items.Rows(0)(0))
+            Assert.Equal("103|20251031|-|-", String.Join("|", items.Rows(0).ItemArray.Skip(1)))
+            ' The deadline's reminder belongs to the new item.
+            Dim ev = Query("select erledigung from t_pm_evroot where bereich = 'UmweltmanagementRechtsregister' and statusnum < 40 and zuid = " & id)
+            Assert.Equal(1, ev.Rows.Count)
+            Assert.Equal(New Date(2024, 10, 31), CDate(ev.Rows(0)(0)))
         Finally
             form.Close()
         End Try
