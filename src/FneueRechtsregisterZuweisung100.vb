@@ -432,7 +432,7 @@ Public Class FneueRechtsregisterZuweisung100
                                 Else
 
                                     sqlpnrs = "select  dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.ToString().Replace(";", "").Replace("'", "''") & "')" & vbNewLine
-                                    sqlpnrs &= "And lieg_id='" & Me.m_rkvID.ToString().Substring(0, 6).Replace("'", "''") & "' and obj_id is null"
+                                    sqlpnrs &= "And lieg_id='" & Strings.Left(Me.m_rkvID.ToString(), 6).Replace("'", "''") & "' and obj_id is null"
 
 
                                     Dim dt_VirtuellePersonData As DataTable = Me.m_datasource.RunQuery(sqlpnrs)
@@ -512,7 +512,7 @@ Public Class FneueRechtsregisterZuweisung100
                                 Else
 
                                     sqlpnrs = "select  dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.ToString().Replace(";", "").Replace("'", "''") & "')" & vbNewLine
-                                    sqlpnrs &= "And lieg_id='" & Me.m_rkvID.ToString().Substring(0, 6).Replace("'", "''") & "' and obj_id is null"
+                                    sqlpnrs &= "And lieg_id='" & Strings.Left(Me.m_rkvID.ToString(), 6).Replace("'", "''") & "' and obj_id is null"
                                     Dim dt_VirtuellePersonData As DataTable = Me.m_datasource.RunQuery(sqlpnrs)
                                     If (dt_VirtuellePersonData.Rows.Count > 0) AndAlso (dt_VirtuellePersonData.Rows(0)("PNR") <> String.Empty) Then
                                         sValue = dt_VirtuellePersonData.Rows(0)("PNR")
