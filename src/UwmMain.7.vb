@@ -303,7 +303,7 @@ Partial Public Class UwmMain
                     If bearbeiterit.Rows.Count > 0 Then
 
                         'nur wenn kein bearbeiter
-                        If bearbeiterit.Rows(0).Item("bearbeiter").ToString.Contains(quit.Item("pnr")) Then
+                        If Array.IndexOf(bearbeiterit.Rows(0).Item("bearbeiter").ToString.Split(";"c), quit.Item("pnr").ToString) >= 0 Then
                             'hier passts
                         Else
                             'wennn nicht dann löschen

@@ -100,10 +100,11 @@ Public Class AdminMenuTests
         Dim form = StartHost()
         Try
             Dim uwm = Plugin(form)
-            Query("insert into t_umw_items_quittiert (itemautoid, pnr, cruid, crdat) values (201, '1000003', 1, '2024-05-01 08:00'), (201, '1000004', 1, '2024-05-01 08:00')")
+            Query("insert into t_umw_items_quittiert (itemautoid, pnr, cruid, crdat) values (201, '1000003', 1, '2024-05-01 08:00'), (201, '1000004', 1, '2024-05-01 08:00'), (201, '100000', 1, '2024-05-01 08:00')")
             Answering(Sub() uwm.cmnBearbeiterBereinigen.PerformClick(), DialogResult.Yes)
+            ' 100000 is only a part of the editor 1000004, not an editor itself.
             Assert.Equal("200|1000002;201|1000004;203|1000003", Value("select string_agg(itemautoid || '|' || pnr, ';' order by itemautoid) from t_umw_items_quittiert"))
-            Assert.Equal("1", Value("select count(*) from t_log_sql where beschreibung = 'quittierung wird korrigiert'"))
+            Assert.Equal("2", Value("select count(*) from t_log_sql where beschreibung = 'quittierung wird korrigiert'"))
         Finally
             form.Close()
         End Try
