@@ -1461,7 +1461,7 @@ Public Class CatalogRightsGrid
                 '  dbo.T_UMW_ITEMS_QUITTIERT
                 '  Strukut objektid, Liegenschaft, gueltig ab, gueltig bis
 
-                sql = "select * from t_umw_items where bearbeiter like '%" & dr_quitt("pnr").ToString.Replace("'", "''") & ";%'" & vbNewLine
+                sql = "select * from t_umw_items where ';' + bearbeiter like '%;" & dr_quitt("pnr").ToString.Replace("'", "''") & ";%'" & vbNewLine
                 sql &= " and berid=230 and itemidref=" & catalogitemid.ItemIdRef & vbNewLine
                 sql &= " and catalogidref=" & catalogitemid.CatalogIdRef
                 ISH.BLL.FMUmweltLayer.InsertLogSQL(m_ds, "Umweltmanagement", "", "OnQuittiertSelectAdmin auslesen aller punkte", sql)
@@ -1507,7 +1507,7 @@ Public Class CatalogRightsGrid
                         ' day padded to two digits, so month 3 becomes 03). The update hits every
                         ' row with the same item reference, register reference and catalog id on
                         ' which the current user is a processor.
-                        sql = "update t_umw_items set quittiert=1,UeberpruefungAbgeschlossen='Ja', Durchgefuehrt='" & jetzt & "' where bearbeiter like '%" & dr_quitt("pnr").ToString.Replace("'", "''") & ";%'" & vbNewLine
+                        sql = "update t_umw_items set quittiert=1,UeberpruefungAbgeschlossen='Ja', Durchgefuehrt='" & jetzt & "' where ';' + bearbeiter like '%;" & dr_quitt("pnr").ToString.Replace("'", "''") & ";%'" & vbNewLine
                         sql &= " and berid=230 and itemidref=" & catalogitemid.ItemIdRef & vbNewLine
                         sql &= " and catalogidref=" & catalogitemid.CatalogIdRef
                         sql &= " and catalogid=" & drItem("catalogid")
