@@ -418,11 +418,14 @@ Public Class AdminMenuTests
         Dim form = StartHost()
         Try
             Query("update t_umw_items set verantwortung = '1000004;1000001;' where autoid = 200")
+            ' Only the whole number goes: not the tail of a longer one, and also when it is last without ';'.
+            Query("update t_umw_items set verantwortung = '21000004;', bearbeiter = '1000001;1000004' where autoid = 202")
             Dim fa = OpenAktivePersonen(Plugin(form))
             fa.cmdAuswertung.PerformClick()
             Answering(Sub() fa.cmdZuweisungDurchfuehren.PerformClick(), DialogResult.Yes, DialogResult.OK)
             Assert.Equal("1000001;|1000001;1000002;", Value("select verantwortung || '|' || bearbeiter from t_umw_items where autoid = 200"))
             Assert.Equal("1000001;|1000002;", Value("select verantwortung || '|' || bearbeiter from t_umw_items where autoid = 201"))
+            Assert.Equal("21000004;|1000001;", Value("select verantwortung || '|' || bearbeiter from t_umw_items where autoid = 202"))
             fa.Close()
         Finally
             form.Close()
@@ -440,22 +443,6 @@ Public Class AdminMenuTests
             Answering(Sub() fa.cmdZuweisungDurchfuehren.PerformClick(), DialogResult.Yes, DialogResult.OK)
             Assert.Equal("11000004;", Value("select verantwortung from t_umw_items where autoid = 200"))
             Assert.Equal("1000002;1000003;", Value("select bearbeiter from t_umw_items where autoid = 201"))
-            fa.Close()
-        Finally
-            form.Close()
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub PersonenzuweisungenRemovesOnlyTheWholeNumberAlsoAtTheEndWithoutSeparator()
-        Dim form = StartHost()
-        Try
-            Query("update t_umw_items set verantwortung = '21000004;', bearbeiter = '1000001;1000004' where autoid = 200")
-            Dim fa = OpenAktivePersonen(Plugin(form))
-            fa.cmdAuswertung.PerformClick()
-            Answering(Sub() fa.cmdZuweisungDurchfuehren.PerformClick(), DialogResult.Yes, DialogResult.OK)
-            Assert.Equal("21000004;|1000001;", Value("select verantwortung || '|' || bearbeiter from t_umw_items where autoid = 200"))
-            Assert.Equal("1000001;|1000002;", Value("select verantwortung || '|' || bearbeiter from t_umw_items where autoid = 201"))
             fa.Close()
         Finally
             form.Close()
