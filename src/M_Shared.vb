@@ -44,8 +44,7 @@ Module M_Shared
         ts = ts.Insert(10, " ")
         ts = ts.Insert(13, ":")
         Dim tDate As Date = CDate(ts)
-        Dim tstr = tDate.ToString(NFormat)
-        Return tstr
+        Return tDate.ToString(NFormat)
       Catch ex As Exception
         Return ""
       End Try
@@ -63,8 +62,7 @@ Module M_Shared
         Return String.Empty
       End If
       Dim tDate As Date = CDate(ndate)
-      Dim retStr As String = Format(tDate, nformat)
-      Return retStr
+      Return Format(tDate, nformat)
 
     Catch ex As Exception
       ' Text that is not a date is passed on unchanged.
