@@ -176,7 +176,7 @@ Partial Public Class UwmMain
                     'UWM KATEGORIEN ENDE
 
                     'UWM ELEMENTE RECHTS AUTOMATISCH ANGELEGT START
-                    Dim SqlRechts As String = "select * from t_fms_person where perstype=" & 11500 & _
+                    Dim SqlRechts As String = "select * from t_fms_person where perstype=" & PersonenTyp.GEMEINDE_RECHT_ORGANISATION & _
                                        " and vnam='" & SqlText(Name) & "' and dort='" & SqlText(LiegID) & "'"
                     Dim DataRechts As DataTable = ds.RunQuery(SqlRechts)
                     ' The site must have data, because its Wirtschaftskoerper goes into the
@@ -184,13 +184,13 @@ Partial Public Class UwmMain
                     Dim DataAdresse As DataTable = BLL.FMLiegenschaftsLayer.GetLiegDatenByLIEGID(ds, LiegID)
                     ' A number is drawn even when an existing person is reused. In that case the
                     ' existing pnr below replaces it.
-                    Dim NewAdressPNR As String = BLL.FMPerson.GetNextPNR(ds, True, 11500)
+                    Dim NewAdressPNR As String = BLL.FMPerson.GetNextPNR(ds, True, PersonenTyp.GEMEINDE_RECHT_ORGANISATION)
                     If DataRechts.Rows.Count() = 0 Then
                         ISH.BLL.FMPerson.InsertPerson(ds, NewAdressPNR,
                                                           Name, _
                                                           DataAdresse.Rows(0)("Wirtschaftskoerper") & " - " & ObjektverantwortlicherText, _
                                                          1,
-                                                          True, 11500)
+                                                          True, PersonenTyp.GEMEINDE_RECHT_ORGANISATION)
                         ' The person lookup above matches on dort, and InsertPerson is not given
                         ' it, so dort is set here. Without it the next run would not find this
                         ' person and would create another one.
@@ -245,17 +245,17 @@ Partial Public Class UwmMain
                     If ObjektID <> String.Empty Then
                         ' Object-level virtual person, identified by dort "site-object". Its
                         ' description also carries the object name.
-                        Dim SqlRechts2 As String = "select * from t_fms_person where perstype=" & 11500 & _
+                        Dim SqlRechts2 As String = "select * from t_fms_person where perstype=" & PersonenTyp.GEMEINDE_RECHT_ORGANISATION & _
                                            " and vnam='" & SqlText(Name) & "' and dort='" & SqlText(LiegID) & "-" & SqlText(ObjektID) & "'"
                         Dim DataRechts2 As DataTable = ds.RunQuery(SqlRechts2)
                         Dim Objektname As String = ISH.BLL.FMObjektLayer.GetObjektDaten(ds, LiegID & "-" & ObjektID, False)
-                        Dim NewAdressPNR2 As String = BLL.FMPerson.GetNextPNR(ds, True, 11500)
+                        Dim NewAdressPNR2 As String = BLL.FMPerson.GetNextPNR(ds, True, PersonenTyp.GEMEINDE_RECHT_ORGANISATION)
                         If DataRechts2.Rows.Count() = 0 Then
                             ISH.BLL.FMPerson.InsertPerson(ds, NewAdressPNR2,
                                                                Name, _
                                                                DataAdresse.Rows(0)("Wirtschaftskoerper") & " - " & Objektname & " - " & ObjektverantwortlicherText, _
                                                               1,
-                                                               True, 11500)
+                                                               True, PersonenTyp.GEMEINDE_RECHT_ORGANISATION)
 
                             ' Same reason as at site level: the lookup depends on dort.
                             Dim sqlupdate As String = "update t_fms_person set dort='" & SqlText(LiegID) & "-" & SqlText(ObjektID) & "' where pnr='" & SqlText(NewAdressPNR2) & "'"
@@ -344,9 +344,9 @@ Partial Public Class UwmMain
             Dim tl = ds.RunQuery(Sql)
             For Each tr2 As DataRow In tl.Rows
                 Dim Objektverantwortlicher As String = "Kategorie(" & tr2("Kategorie") & ")"
-                If ISH.BLL.FMPerson.FMSPersonExists(ds, ObjektverantwortlicherText, Objektverantwortlicher, 11500) = False Then
-                    Dim NewRefPNR As String = ISH.BLL.FMPerson.GetNextPNR(ds, True, 11500)
-                    ISH.BLL.FMPerson.InsertPerson(ds, NewRefPNR, Objektverantwortlicher, ObjektverantwortlicherText, 1, True, 11500)
+                If ISH.BLL.FMPerson.FMSPersonExists(ds, ObjektverantwortlicherText, Objektverantwortlicher, PersonenTyp.GEMEINDE_RECHT_ORGANISATION) = False Then
+                    Dim NewRefPNR As String = ISH.BLL.FMPerson.GetNextPNR(ds, True, PersonenTyp.GEMEINDE_RECHT_ORGANISATION)
+                    ISH.BLL.FMPerson.InsertPerson(ds, NewRefPNR, Objektverantwortlicher, ObjektverantwortlicherText, 1, True, PersonenTyp.GEMEINDE_RECHT_ORGANISATION)
 
                 End If
             Next
@@ -362,7 +362,7 @@ Partial Public Class UwmMain
                 Dim lieg_id As String = tr2("Lieg_id")
                 Dim theData As DataTable = FMLiegenschaftsLayer.GetLiegDatenByLIEGID(ds, lieg_id)
 
-                Dim NewRefPNR As String = ISH.BLL.FMPerson.GetNextPNR(ds, True, 11500)
+                Dim NewRefPNR As String = ISH.BLL.FMPerson.GetNextPNR(ds, True, PersonenTyp.GEMEINDE_RECHT_ORGANISATION)
 
 
                 If Me.FMSPersonExistsVirtuelleAutomAnlage(ds, lieg_id, Objektverantwortlicher) = False Then
@@ -371,7 +371,7 @@ Partial Public Class UwmMain
                                                       Objektverantwortlicher, _
                                                       theData.Rows(0)("Wirtschaftskoerper") & " - " & ObjektverantwortlicherText, _
                                                      1,
-                                                      True, 11500)
+                                                      True, PersonenTyp.GEMEINDE_RECHT_ORGANISATION)
                     Dim sqlupdate As String = "update t_fms_person set dort='" & SqlText(lieg_id) & "' where pnr='" & SqlText(NewRefPNR) & "'"
                     ds.ExcecuteNonQuery(sqlupdate)
 
@@ -381,7 +381,7 @@ Partial Public Class UwmMain
                     Dim Sql2 As String = "select * from t_fms_person" & vbCrLf
                     Sql2 += "where dort = '" & SqlText(lieg_id) & "'" & vbCrLf
                     Sql2 += "and vnam='" & SqlText(Objektverantwortlicher) & "'" & vbCrLf
-                    Sql2 += "and perstype=" & 11500
+                    Sql2 += "and perstype=" & PersonenTyp.GEMEINDE_RECHT_ORGANISATION
                     Dim tl3 = ds.RunQuery(Sql2)
                     NewRefPNR = tl3.Rows(0)("pnr")
                 End If
@@ -425,7 +425,7 @@ Partial Public Class UwmMain
 
                 Dim theData As DataTable = FMLiegenschaftsLayer.GetLiegDatenByLIEGID(ds, lieg_id)
                 Dim theData2 As String = FMObjektLayer.GetObjektDaten(ds, lieg_id & "-" & obj_id, False)
-                Dim NewRefPNR As String = ISH.BLL.FMPerson.GetNextPNR(ds, True, 11500)
+                Dim NewRefPNR As String = ISH.BLL.FMPerson.GetNextPNR(ds, True, PersonenTyp.GEMEINDE_RECHT_ORGANISATION)
 
 
                 If Me.FMSPersonExistsVirtuelleAutomAnlage(ds, lieg_id & "-" & obj_id, Objektverantwortlicher) = False Then
@@ -434,13 +434,13 @@ Partial Public Class UwmMain
                                                       Objektverantwortlicher, _
                                                       theData.Rows(0)("Wirtschaftskoerper") & " - " & theData2 & " - " & ObjektverantwortlicherText, _
                                                      1,
-                                                      True, 11500)
+                                                      True, PersonenTyp.GEMEINDE_RECHT_ORGANISATION)
                     Dim sqlupdate As String = "update t_fms_person set dort='" & SqlText(lieg_id) & "-" & SqlText(obj_id) & "' where pnr='" & SqlText(NewRefPNR) & "'"
                     ds.ExcecuteNonQuery(sqlupdate)
 
                 Else
                     ' As at site level, the existing person's pnr is read back.
-                    NewRefPNR = ds.RunQuery("select * from t_fms_person where dort=@dort and vnam=@vnam and perstype=" & 11500, New DbParameter() {ds.GetNewParameter("@dort", lieg_id & "-" & obj_id), ds.GetNewParameter("@vnam", Objektverantwortlicher)}).Rows(0)("pnr")
+                    NewRefPNR = ds.RunQuery("select * from t_fms_person where dort=@dort and vnam=@vnam and perstype=" & PersonenTyp.GEMEINDE_RECHT_ORGANISATION, New DbParameter() {ds.GetNewParameter("@dort", lieg_id & "-" & obj_id), ds.GetNewParameter("@vnam", Objektverantwortlicher)}).Rows(0)("pnr")
                 End If
 
                 Dim Sql22 = "select * from T_OBJEKT_VERANTWORTLICHE where  rkvid='" & SqlText(tLiegIDRechts) & "-001' and kategorie='" & SqlText(tr2("Kategorie")) & "'"
@@ -481,7 +481,7 @@ Partial Public Class UwmMain
         Dim Sql2 As String = "select * from t_fms_person" & vbCrLf
         Sql2 += "where dort = '" & SqlText(rkvid) & "'" & vbCrLf
         Sql2 += "and vnam='" & SqlText(Kategorie) & "'" & vbCrLf
-        Sql2 += "and perstype=" & 11500
+        Sql2 += "and perstype=" & PersonenTyp.GEMEINDE_RECHT_ORGANISATION
         Dim tl3 = ds.RunQuery(Sql2)
         If tl3.Rows.Count = 0 Then
             Return False
