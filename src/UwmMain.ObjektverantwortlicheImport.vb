@@ -56,7 +56,6 @@ Partial Public Class UwmMain
                     ls &= tr("itemid") & ","
                 Next
 
-                Dim t2 As String = "union select * from t_umw_items where autoid in (" & ls & ")  and (status is null or status <> 'del')"
                 ' Trimmed so the IN list in the union query below has no trailing comma.
                 ls = ls.TrimEnd(",")
                 Dim subsql As String = ""
@@ -312,8 +311,6 @@ Partial Public Class UwmMain
 
             Next
 
-
-            Dim msg As String = ""
 
             ' Shown only when every selected row went through. Any exception skips this and
             ' reports through the log handler.
