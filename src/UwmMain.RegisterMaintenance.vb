@@ -167,7 +167,7 @@ Partial Public Class UwmMain
     Private Sub uberpruefungDoppelterEintraegeBearbeiterUndVerantwortungToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UeberpruefungDoppelterEintraegeBearbeiterUndVerantwortungToolStripMenuItem.Click
         Try
             If MsgBox("Wollen Sie die Daten überprüfgen(mehrfache Einträge beim Bearbeiter/Verantwortung)", vbYesNo + vbQuestion) = vbYes Then
-                Dim sqlItemstr As String = ""
+                Dim reportText As String = ""
                 Dim sqlstr As String = "select * from t_umw_definitionen where status is null and berid=200"
                 Dim dt As DataTable = m_datasource.RunQuery(sqlstr)
                 For Each row As DataRow In dt.Rows
@@ -175,7 +175,7 @@ Partial Public Class UwmMain
                     Dim dtItem As DataTable = m_datasource.RunQuery(itemQuery)
                     ' A header line is written for every catalogue, even one without
                     ' duplicates.
-                    sqlItemstr &= "Katalogid: " & row("autoid") & vbCrLf
+                    reportText &= "Katalogid: " & row("autoid") & vbCrLf
 
                     For Each itemRow As DataRow In dtItem.Rows
                         Dim pnrs() As String = itemRow("bearbeiter").ToString.Split(";")
@@ -185,7 +185,7 @@ Partial Public Class UwmMain
                             ' entry that appears twice is also reported. "5;5;" reports 5
                             ' once.
                             If pnrlist.Contains(pnr) Then
-                                sqlItemstr &= "ItemBerarbeiter " & itemRow("autoid") & " PNR:doppelt " & pnr & vbCrLf
+                                reportText &= "ItemBerarbeiter " & itemRow("autoid") & " PNR:doppelt " & pnr & vbCrLf
                             Else
                                 pnrlist.Add(pnr)
                             End If
@@ -196,7 +196,7 @@ Partial Public Class UwmMain
                         Dim vpnrlist As New List(Of String)
                         For Each vpnr In vpnrs
                             If vpnrlist.Contains(vpnr) Then
-                                sqlItemstr &= "ItemVerantwortung " & itemRow("autoid") & " PNR:doppelt " & vpnr & vbCrLf
+                                reportText &= "ItemVerantwortung " & itemRow("autoid") & " PNR:doppelt " & vpnr & vbCrLf
                             Else
                                 vpnrlist.Add(vpnr)
                             End If
@@ -204,7 +204,7 @@ Partial Public Class UwmMain
                         Next
                     Next
                 Next
-                SetText(sqlItemstr)
+                SetText(reportText)
                 MsgBox("Daten wurden in die Zwischenablage gespeichert")
             End If
 
@@ -234,14 +234,14 @@ Partial Public Class UwmMain
                 sqlstr &= "order by  ogrp.AutoID" & vbCrLf
 
                 Dim sort As Integer = 1
-                Dim laufName As Integer = 0
+                Dim lastOgrpid As Integer = 0
                 Dim dt As DataTable = m_datasource.RunQuery(sqlstr)
                 For Each row As DataRow In dt.Rows
 
-                    ' laufName starts at 0, so the first row always resets sort. Sort counts
+                    ' lastOgrpid starts at 0, so the first row always resets sort. Sort counts
                     ' 1, 2, 3 within an upper group and restarts at 1 for the next, e.g.
                     ' groups A, A, B give 1, 2, 1.
-                    If laufName <> row("ogrpid") Then
+                    If lastOgrpid <> row("ogrpid") Then
                         sort = 1
                     End If
 
@@ -266,7 +266,7 @@ Partial Public Class UwmMain
                     im.AddDataParameter("crdat", Now)
                     im.PerformInsert()
                     sort = sort + 1
-                    laufName = row("ogrpid")
+                    lastOgrpid = row("ogrpid")
                 Next
 
                 ' The table variable maps each site name to its site ID; obligations whose
