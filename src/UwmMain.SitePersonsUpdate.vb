@@ -34,7 +34,7 @@ Partial Public Class UwmMain
             Dim ds As TORTERIODataSource = m_datasource
             Dim rkvid As String = ""
             Dim ObjID As String = ""
-            Dim liegid As String = ""
+            Dim anlage As String = ""
             Dim strLiegID As String = ""
 
             For Each row As DataGridViewRow In dgInv.Rows
@@ -50,7 +50,7 @@ Partial Public Class UwmMain
                     Else
                         ObjID = ""
                     End If
-                    liegid = CStr(row.Cells(colAnlage.Name).Value)
+                    anlage = CStr(row.Cells(colAnlage.Name).Value)
                     ' Without an object this becomes "123456-". The TrimEnd("-"c) in the updates
                     ' turns it back into "123456".
                     strLiegID = rkvid & "-" & ObjID
@@ -67,7 +67,7 @@ Partial Public Class UwmMain
                     ' Builds the IN list, e.g. item ids 12 and 15 give "12,15".
                     Items = Items.TrimEnd(","c)
 
-                    Dim strsql = "select * from t_umw_items where berid =130 and   CatalogID=" & catID & " and (liegid like '%" & SqlText(rkvid) & "%' or liegid like '%" & SqlText(rkvid) & "-" & SqlText(ObjID) & "%' or objekttyp like '%" & SqlText(liegid) & "%')" & vbCrLf
+                    Dim strsql = "select * from t_umw_items where berid =130 and   CatalogID=" & catID & " and (liegid like '%" & SqlText(rkvid) & "%' or liegid like '%" & SqlText(rkvid) & "-" & SqlText(ObjID) & "%' or objekttyp like '%" & SqlText(anlage) & "%')" & vbCrLf
                     ' Without this check an empty list would produce "in ()", which is not valid
                     ' SQL.
                     If Items <> String.Empty Then
