@@ -99,7 +99,7 @@ Partial Public Class UwmMain
 
                                 'auch bemerkungen ermitteln
                                 sql = "select * from t_umw_items where berid=230 and catalogid=" & liegenschaftRecht.Item("autoid") & " and sortierung=@sortierung"
-                                Dim hasibeachten As DataTable = m_datasource.RunQuery(sql, {m_datasource.GetNewParameter("@sortierung", itemAlt.Item("sortierung").ToString)})
+                                Dim propertyItems As DataTable = m_datasource.RunQuery(sql, {m_datasource.GetNewParameter("@sortierung", itemAlt.Item("sortierung").ToString)})
                                 ' Dates are written as eight-digit yyyyMMdd strings.
                                 ' cmnProzesseNeu restarts reminders only for items whose Termin
                                 ' and Erinnerung have exactly this form.
@@ -109,7 +109,7 @@ Partial Public Class UwmMain
                                 Dim bearbeiter As String = ""
                                 ' The first non-empty value that contains neither listed number
                                 ' wins. Later matching rows never overwrite it.
-                                For Each iL As DataRow In hasibeachten.Rows
+                                For Each iL As DataRow In propertyItems.Rows
                                     If verantwortung = String.Empty AndAlso iL.Item("verantwortung").ToString <> String.Empty _
                                         AndAlso Not iL.Item("verantwortung").ToString.Contains("0480819") _
                                         AndAlso Not iL.Item("verantwortung").ToString.Contains("0333557") Then
@@ -183,18 +183,18 @@ Partial Public Class UwmMain
     Private Sub cmnuAbschließendeNamen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuAbschließendeNamen.Click
         Try
             If MsgBox("Alle abschließen wo Mustermann als Bearbeiter drinnensteht wo er noch nicht quittiert hat", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
-                Dim hasibeachten As String = ""
-                hasibeachten &= " select items.*,items.autoid as itemautoid from t_umw_items  items" & vbNewLine
+                Dim sql As String = ""
+                sql &= " select items.*,items.autoid as itemautoid from t_umw_items  items" & vbNewLine
                 ' Matches the number only when a semicolon follows it.
-                hasibeachten &= " where berid=230  and items.catalogIDRef=262 and bearbeiter like '%1090909;%'" & vbNewLine
+                sql &= " where berid=230  and items.catalogIDRef=262 and bearbeiter like '%1090909;%'" & vbNewLine
 
 
                 'schauen ob es cat 262 schon in den quittierungen gibt
-                hasibeachten &= "and (quittiert = 0 or quittiert is null)" & vbNewLine
-                hasibeachten &= "and items.autoid not in (select itemautoid from T_UMW_ITEMS_QUITTIERT where pnr=@pnr)" & vbNewLine
+                sql &= "and (quittiert = 0 or quittiert is null)" & vbNewLine
+                sql &= "and items.autoid not in (select itemautoid from T_UMW_ITEMS_QUITTIERT where pnr=@pnr)" & vbNewLine
 
 
-                Dim Aufgaben As DataTable = m_datasource.RunQuery(hasibeachten, {m_datasource.GetNewParameter("@pnr", "1090909")})
+                Dim Aufgaben As DataTable = m_datasource.RunQuery(sql, {m_datasource.GetNewParameter("@pnr", "1090909")})
                 For Each Aufgabeabschließen As DataRow In Aufgaben.Rows
                     Dim userinsert As New InsertUpateManager(m_datasource, "T_UMW_ITEMS_QUITTIERT")
                     userinsert.AddDataParameter("pnr", "1090909")
