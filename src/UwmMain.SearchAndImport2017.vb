@@ -216,17 +216,17 @@ Partial Public Class UwmMain
             If MsgBox("Wollen Sie den Import starten", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 ' These fixed IDs decide where definitions, groups and items are read from and
                 ' which catalogidref the copies get.
-                Dim cat1ID As Integer = 1430
-                Dim cat2ID As Integer = 1308
-                query = "select * from t_umw_gruppen where  autoid=" & cat2ID
+                Dim newCatalogidref As Integer = 1430
+                Dim groupid As Integer = 1308
+                query = "select * from t_umw_gruppen where  autoid=" & groupid
                 Dim dt2 As DataTable = m_datasource.RunQuery(query)
-                query = "select * from t_umw_gruppen where ogrpid=" & cat2ID
+                query = "select * from t_umw_gruppen where ogrpid=" & groupid
                 Dim dtg As DataTable = m_datasource.RunQuery(query)
 
-                Dim cat1catID As Integer = 1291
+                Dim oldCatalogidref As Integer = 1291
                 ' Only source definitions with a NULL status are copied. Each gets one new
                 ' definition with fixed check dates.
-                query = "select * from t_umw_definitionen where status is null and berid=200 and  catalogidref = " & cat1catID
+                query = "select * from t_umw_definitionen where status is null and berid=200 and  catalogidref = " & oldCatalogidref
 
 
                 Dim dt1 As DataTable = m_datasource.RunQuery(query)
@@ -236,7 +236,7 @@ Partial Public Class UwmMain
                     idm.AddDataParameter("berid", 200)
                     idm.AddDataParameter("name", "Allg. ABFALL-Rechtsregister - 2017 ")
                     idm.AddDataParameter("beschreibung", "Abfall-Rechtsregister - 2017")
-                    idm.AddDataParameter("catalogidref", cat1ID)
+                    idm.AddDataParameter("catalogidref", newCatalogidref)
                     idm.AddDataParameter("sortierung", row.Item("sortierung"))
                     idm.AddDataParameter("liegid", row.Item("liegid"))
                     idm.AddDataParameter("oeffentlich", row.Item("oeffentlich"))
@@ -255,12 +255,12 @@ Partial Public Class UwmMain
                     Dim dtcatid As DataTable = m_datasource.RunQuery(query)
                     Dim newCat As Integer = dtcatid.Rows(0)("newcatid")
 
-                    ' dt2 holds only the group cat2ID and dtg its subgroups. Each pair selects the
+                    ' dt2 holds only the group groupid and dtg its subgroups. Each pair selects the
                     ' berid 130 source items filed under that group and subgroup.
                     For Each rowd1 As DataRow In dt2.Rows
                         For Each rowd2 As DataRow In dtg.Rows
 
-                            query = "select * from t_umw_items where berid=130 and catalogid=" & cat1ID & vbNewLine
+                            query = "select * from t_umw_items where berid=130 and catalogid=" & newCatalogidref & vbNewLine
                             query &= "and catalogOid=" & rowd1.Item("autoid") & " and cataloguid= " & rowd2.Item("autoid")
                             Dim dtitems As DataTable = m_datasource.RunQuery(query)
                             For Each rowitem As DataRow In dtitems.Rows
@@ -275,7 +275,7 @@ Partial Public Class UwmMain
                                 item.AddDataParameter("liegid", rowitem.Item("liegid"))
                                 item.AddDataParameter("sortierung", rowitem.Item("sortierung"))
                                 item.AddDataParameter("itemidref", rowitem.Item("autoid"))
-                                item.AddDataParameter("catalogidref", cat1ID)
+                                item.AddDataParameter("catalogidref", newCatalogidref)
                                 item.AddDataParameter("paragraph", rowitem.Item("paragraph"))
                                 item.AddDataParameter("relevanteVerpflichtung", rowitem.Item("relevanteVerpflichtung"))
                                 item.AddDataParameter("nr", rowitem.Item("nr"))
@@ -357,11 +357,11 @@ Partial Public Class UwmMain
                         Next
 
                     Next
-                    query = "select * from t_umw_items where berid=130 and catalogidref=" & cat1ID
+                    query = "select * from t_umw_items where berid=130 and catalogidref=" & newCatalogidref
                     Dim dtcatlast As DataTable = m_datasource.RunQuery(query)
                     ' Rights for the new catalog are updated entry by entry with m_uid. Nothing is
                     ' done when Nothing is returned.
-                    Dim newlist = TORTERIO.BLL.FMUmweltRechtsregisterLayer.SelectItemsLieg(cat1ID, newCat, Me.m_datasource)
+                    Dim newlist = TORTERIO.BLL.FMUmweltRechtsregisterLayer.SelectItemsLieg(newCatalogidref, newCat, Me.m_datasource)
                     If newlist IsNot Nothing Then
                         Dim cat As TORTERIO.BLL.Uwm.CatalogItemRightsIns
 
