@@ -421,7 +421,7 @@ Partial Public Class UwmMain
                 Dim obj_id As String = tr2("obj_id")
 
                 Dim theData As DataTable = FMLiegenschaftsLayer.GetLiegDatenByLIEGID(ds, lieg_id)
-                Dim theData2 As String = FMObjektLayer.GetObjektDaten(ds, lieg_id & "-" & obj_id, False)
+                Dim Objektname As String = FMObjektLayer.GetObjektDaten(ds, lieg_id & "-" & obj_id, False)
                 Dim NewRefPNR As String = ISH.BLL.FMPerson.GetNextPNR(ds, True, PersonenTyp.GEMEINDE_RECHT_ORGANISATION)
 
 
@@ -429,7 +429,7 @@ Partial Public Class UwmMain
 
                     ISH.BLL.FMPerson.InsertPerson(ds, NewRefPNR,
                                                       Objektverantwortlicher, _
-                                                      theData.Rows(0)("Wirtschaftskoerper") & " - " & theData2 & " - " & ObjektverantwortlicherText, _
+                                                      theData.Rows(0)("Wirtschaftskoerper") & " - " & Objektname & " - " & ObjektverantwortlicherText, _
                                                      1,
                                                       True, PersonenTyp.GEMEINDE_RECHT_ORGANISATION)
                     Dim sqlupdate As String = "update t_fms_person set dort='" & SqlText(lieg_id) & "-" & SqlText(obj_id) & "' where pnr='" & SqlText(NewRefPNR) & "'"
