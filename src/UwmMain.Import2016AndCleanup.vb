@@ -24,13 +24,13 @@ Partial Public Class UwmMain
                 ' The new catalog receives the copied headers and items. The group structure is
                 ' read from catalog 1273.
                 Dim newCatalogidref As Integer = 1291
-                Dim CatalogidrefAlt As Integer = 1273
-                sql = "select * from t_umw_gruppen where  autoid=" & CatalogidrefAlt
+                Dim groupid As Integer = 1273
+                sql = "select * from t_umw_gruppen where  autoid=" & groupid
                 Dim headergroups As DataTable = m_datasource.RunQuery(sql)
 
                 ' Item groups are the children of 1273. Each item group is paired with the header
                 ' group when the template items are selected.
-                sql = "select * from t_umw_gruppen where ogrpid=" & CatalogidrefAlt
+                sql = "select * from t_umw_gruppen where ogrpid=" & groupid
                 Dim itemgroups As DataTable = m_datasource.RunQuery(sql)
 
                 Dim oldcatalogid As Integer = 1124
