@@ -58,7 +58,7 @@ Public Class ucCatalogRightsEdit
             m_CatalogInsRow = FMUmweltRechtsregisterLayer.SelectRechtsregisterIns(CatalogIdIns, m_ds)
             m_RkvID = CStr(m_CatalogInsRow("IDT"))
             RechtsregisterDescr = CStr(m_CatalogInsRow("Description"))
-            liegDescription = FMLiegenschaftsLayer.GetLiegDaten(m_ds, CStr(m_RkvID), True, True)
+            liegDescription = FMLiegenschaftsLayer.GetLiegDaten(m_ds, m_RkvID, True, True)
 
             m_CatalogRightsIns = New Rechtsregister(CInt(m_CatalogInsRow("IDN")), CStr(m_CatalogInsRow("CatalogIdRef")), CStr(m_CatalogInsRow("Name")), _
                                               CStr(m_CatalogInsRow("Description")), m_CatalogInsRow("Administrators").ToString(), m_CatalogInsRow("Responsibles").ToString(), m_CatalogInsRow("LastCheck").ToString(), m_CatalogInsRow("NextCheck").ToString(), _
@@ -84,7 +84,7 @@ Public Class ucCatalogRightsEdit
         m_GridContainer.txtHeaderLine2.Text = liegDescription
         ' Writing needs write rights and a group level of at most 500. The instance branch below
         ' hides the new-group link regardless.
-        m_GridContainer.lnkNewOG.Visibility = CByte(IIf(m_SecPol.AllowWrite And m_SecPol.GroupLevel <= 500, Windows.Visibility.Visible, Windows.Visibility.Collapsed))
+        m_GridContainer.lnkNewOG.Visibility = IIf(m_SecPol.AllowWrite And m_SecPol.GroupLevel <= 500, Windows.Visibility.Visible, Windows.Visibility.Collapsed)
         m_GridContainer.lnkDoc.Visibility = m_GridContainer.lnkNewOG.Visibility
         m_GridContainer.txtFooter.DataContext = m_CatalogRightsRef
         AddHandler m_CatalogRightsRef.PropertyChanged, AddressOf OnFooterChanged
@@ -378,17 +378,17 @@ Public Class ucCatalogRightsEdit
                     Dim sql As String
 
                     For Each ir As CatalogItemRightsIns In m_CatalogRightsGridLieg.ItemsDomain.Values
-                        sql = "select bearbeiter from t_umw_items where autoid=" & DirectCast(ir, TORTERIO.BLL.Uwm.CatalogItemRightsRef).DbId
+                        sql = "select bearbeiter from t_umw_items where autoid=" & ir.DbId
                         Dim dt As DataTable = m_ds.RunQuery(sql)
                         FMUmweltRechtsregisterLayer.UpdateItemRightsLieg(ir, m_UID, m_ds)
                         If dt.Rows.Count > 0 Then
                             If dt.Rows(0).Item("Bearbeiter").ToString() <> ir.Bearbeiter Then
                                 'bearbeiter wurde geändert
-                                FMCommon.InsertIntoHistory(m_ds, "Umweltmanagement", "Rechtsregister", "Bearbeiter wurde geändert", "Der Bearbeiter wurde geändert --> die Quittierung beim Rechtsregister wurde rückgesetzt. ItemAutoid:" & DirectCast(ir, TORTERIO.BLL.Uwm.CatalogItemRightsRef).DbId, m_UID)
+                                FMCommon.InsertIntoHistory(m_ds, "Umweltmanagement", "Rechtsregister", "Bearbeiter wurde geändert", "Der Bearbeiter wurde geändert --> die Quittierung beim Rechtsregister wurde rückgesetzt. ItemAutoid:" & ir.DbId, m_UID)
                                 ' The current editor is read before UpdateItemRightsLieg writes
                                 ' the new one; reversed, the stored value would already match and
                                 ' the acknowledgement reset below would never run.
-                                sql = "update t_umw_items set quittiert=0,ueberpruefungabgeschlossen='',durchgefuehrt = NULL where autoid =" & DirectCast(ir, TORTERIO.BLL.Uwm.CatalogItemRightsRef).DbId
+                                sql = "update t_umw_items set quittiert=0,ueberpruefungabgeschlossen='',durchgefuehrt = NULL where autoid =" & ir.DbId
                                 FMUmweltLayer.InsertLogSQL(m_ds, "Umweltmanagement", "", "bearbeiter wurde geändert-quittierung wurde rückgesetzt ", sql)
                                 m_ds.ExcecuteNonQuery(sql)
                             End If

@@ -323,7 +323,7 @@ Public Class ucCatalogRightsEditWPF
         f.DocServerTimeOut = DocServerLib.DocServer.SettingDocServerTimeOut
         f.DocServerVerifyPath = DocServerLib.DocServer.SettingDocServerVerifyPath
         f.DocServerUse = DocServerLib.DocServer.SettingUseDocServer
-        If CType(f, Forms.Form).ShowDialog = Forms.DialogResult.OK Then
+        If f.ShowDialog = Forms.DialogResult.OK Then
 
         End If
     End Sub
