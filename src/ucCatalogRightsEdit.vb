@@ -226,7 +226,7 @@ Public Class ucCatalogRightsEdit
             If f.Value.Trim = String.Empty Then
                 MsgBox("Name der Gruppe darf nicht leer sein!", vbExclamation, "Gruppe anlegen...")
             Else
-                Dim OGNewNummer As Integer = FMUmweltRechtsregisterLayer.InsertOGroup(m_CatalogIdRef, f.Value, m_ds)
+                FMUmweltRechtsregisterLayer.InsertOGroup(m_CatalogIdRef, f.Value, m_ds)
                 m_CatalogRightsGrid.Refresh()
             End If
         End If

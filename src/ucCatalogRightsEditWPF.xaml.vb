@@ -302,7 +302,7 @@ Public Class ucCatalogRightsEditWPF
             End If
 
             '' Gruppe anlegen
-            Dim i As Integer = FMUmweltRechtsregisterLayer.InsertOGroup(m_CatalogIdRef, FInput1.Value, m_ds)
+            FMUmweltRechtsregisterLayer.InsertOGroup(m_CatalogIdRef, FInput1.Value, m_ds)
             m_CatalogRightsGrid.Refresh()
 
         End If
