@@ -195,7 +195,7 @@ Public Class ucCatalogEdit
         End Try
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs)
+    Private Sub OnPrintClicked(sender As Object, e As EventArgs)
         Dim dlg = New System.Windows.Controls.PrintDialog()
 
         If dlg.ShowDialog() Then
