@@ -13,16 +13,10 @@ Partial Public Class ucCatalogHeader
 
     End Sub
 
-    Private Sub ucREGHeader_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
+    Private Sub ucCatalogHeader_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
 
         ' Expansion is set only on Loaded, so footer text assigned later changes nothing until
         ' the control loads again.
-        expFooter.IsExpanded = txtFooter.Text.Length > 0
-
-    End Sub
-
-    Private Sub ucCatalogHeader_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
-
         expFooter.IsExpanded = txtFooter.Text.Length > 0
 
     End Sub
