@@ -395,9 +395,9 @@ Public Class ucCatalogRightsEdit
                         End If
 
                     Next
-                    ' Before the reset query runs, acknowledged is set to 0, the completed-check
-                    ' text is emptied and the done date is set to NULL, and a history entry and an
-                    ' SQL log entry are written.
+                    ' For each item whose editor changed, a history entry and an SQL log entry were
+                    ' written before the reset query set acknowledged to 0, emptied the completed-check
+                    ' text and set the done date to NULL.
                     m_CatalogRightsGridLieg.ChangedItems.Clear()
                 End If
             Else
