@@ -1,4 +1,3 @@
-Imports PMRuntime.CatalogUI
 Imports System.Windows
 
 ''' <summary>
