@@ -302,7 +302,7 @@ Public Class ucCatalogRightsEditWPF
             End If
 
             '' Gruppe anlegen
-            Dim i As Integer = FMUmweltRechtsregisterLayer.InsertOGroup(m_CatalogIdRef, FInput1.Value, m_ds)
+            FMUmweltRechtsregisterLayer.InsertOGroup(m_CatalogIdRef, FInput1.Value, m_ds)
             m_CatalogRightsGrid.Refresh()
 
         End If
@@ -323,7 +323,7 @@ Public Class ucCatalogRightsEditWPF
         f.DocServerTimeOut = DocServerLib.DocServer.SettingDocServerTimeOut
         f.DocServerVerifyPath = DocServerLib.DocServer.SettingDocServerVerifyPath
         f.DocServerUse = DocServerLib.DocServer.SettingUseDocServer
-        If CType(f, Forms.Form).ShowDialog = Forms.DialogResult.OK Then
+        If f.ShowDialog = Forms.DialogResult.OK Then
 
         End If
     End Sub
