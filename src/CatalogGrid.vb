@@ -371,7 +371,6 @@ Public Class CatalogGrid
                     End If
                 Case "quittieren"
                     Dim ButtonPanel As DockPanel = New DockPanel()
-                    Dim Grid1 As Grid = New Grid()
                     Dim QuittierButton As Button = New Button()
                     QuittierButton.Width = 20
                     QuittierButton.Height = 20
@@ -496,7 +495,6 @@ Public Class CatalogGrid
     Private Sub OnQuittiertSelect(sender As Object, e As RoutedEventArgs)
         Dim quitButton As Button = DirectCast(sender, Button)
         Dim itemId As Integer = DirectCast(quitButton.DataContext, Uwm.CatalogItem).DbId
-        Dim dockpannel As DockPanel = DirectCast(quitButton.Parent, DockPanel)
 
         Dim selDlg As FQuittiert = New FQuittiert(m_ds, itemId, False)
         Dim hIcon As IntPtr = My.Resources.Resources.PlugInIcon.GetHicon

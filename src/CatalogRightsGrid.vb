@@ -1400,7 +1400,6 @@ Public Class CatalogRightsGrid
     Private Sub OnQuittiertSelect(ByVal sender As Object, ByVal e As RoutedEventArgs)
         Dim btn As Button = CType(sender, Button)
         Dim ItemId As Integer = CType(btn.DataContext, CatalogItemRightsIns).DbId
-        Dim DP As DockPanel = btn.Parent
 
         Dim FQ As New FQuittiert(m_ds, ItemId, True)
         Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
@@ -1427,8 +1426,6 @@ Public Class CatalogRightsGrid
 
             Dim btn As Button = CType(sender, Button)
             Dim catalogitemid As CatalogItemRightsIns = btn.DataContext
-            Dim ItemId As Integer = CType(btn.DataContext, CatalogItemRightsIns).DbId
-            Dim DP As DockPanel = btn.Parent
 
 
             ' Sequence: confirm, read the current user's PNR, pass every item of this instance
@@ -1709,9 +1706,6 @@ Public Class CatalogRightsGrid
     Private Sub OnLiegZuw(ByVal sender As Object, ByVal e As RoutedEventArgs)
         Try
             Dim tItem As CatalogItemRightsRef = CType(CType(sender, Button).Tag, CatalogItemRightsRef)
-
-            Dim bDeleted As Boolean = False
-            Dim bHasReferences As Boolean = False
 
             Dim frmLiegItemZuw As New FLiegItemZuw(m_ds, tItem, Nothing, FLiegItemZuw.TableModes.UmwItems)
             frmLiegItemZuw.Text = "Zuweisung Liegenschaften"
