@@ -304,10 +304,10 @@ Public Class CatalogRightsGrid
 
                     Else
 
-                        Dim ItemsDT As List(Of CatalogItemRightsRef)
+                        Dim ItemList As List(Of CatalogItemRightsRef)
 
                         If m_Mode = REGMode.Reference Then
-                            ItemsDT = FMUmweltRechtsregisterLayer.SelectItems(dr_ug("CatalogID"),
+                            ItemList = FMUmweltRechtsregisterLayer.SelectItems(dr_ug("CatalogID"),
                                                                               dr_ug("OGroupId"),
                                                                               dr_ug("IDN"),
                                                                               m_LiegIdSelected,
@@ -326,10 +326,10 @@ Public Class CatalogRightsGrid
                                                                                                                       m_ds,
                                                                                                                       m_ShowOnlyNOTQuitt,
                                                                                                                       m_Textfilter)
-                            ItemsDT = New List(Of CatalogItemRightsRef)
+                            ItemList = New List(Of CatalogItemRightsRef)
                             Dim ObjektTyp As String = m_ds.GetValue("select objekttyp from t_liegenschaft where liegid=@liegid", New System.Data.Common.DbParameter() {m_ds.GetNewParameter("@liegid", Strings.Left(m_drREGIns("idt").ToString, 6))})
                             For Each it As CatalogItemRightsRef In lItems
-                                If IsShownInInstance(it, ObjektTyp) Then ItemsDT.Add(it)
+                                If IsShownInInstance(it, ObjektTyp) Then ItemList.Add(it)
                             Next
 
                         End If
@@ -338,15 +338,15 @@ Public Class CatalogRightsGrid
                         ' not match 112 or 123.
                         Dim ids As String = ";"
                         Dim al_Rows As New SortedList(Of Integer, Integer)
-                        For Each it As CatalogItemRightsRef In ItemsDT
+                        For Each it As CatalogItemRightsRef In ItemList
                             ids &= it.Id & ";"
                         Next
 
                         'alle Items aus grid entfernen die nicht mehr in datatable vorhanden
                         For idx As Integer = m_ItemsByUGroup(dr_ug("IDN")).Count - 1 To 0 Step -1
-                            Dim it As FrameworkElement = m_ItemsByUGroup(dr_ug("IDN"))(idx)
-                            If TypeOf it.Tag Is CatalogItemRightsRef Then
-                                Dim item As CatalogItemRightsRef = it.Tag
+                            Dim elem As FrameworkElement = m_ItemsByUGroup(dr_ug("IDN"))(idx)
+                            If TypeOf elem.Tag Is CatalogItemRightsRef Then
+                                Dim item As CatalogItemRightsRef = elem.Tag
                                 If Not ids.Contains(";" & item.Id & ";") Then
                                     ' Only elements whose Tag is the item are looked at. The first
                                     ' one found removes the item from m_ItemsDomain, so later
@@ -356,9 +356,9 @@ Public Class CatalogRightsGrid
                                     ' row is taken from the parent.
                                     If m_ItemsDomain.ContainsKey(item.Id) Then
                                         '--- alle rows in der liste speichern die entfernt werden sollen
-                                        Dim row As Integer = Grid.GetRow(it)
+                                        Dim row As Integer = Grid.GetRow(elem)
                                         '--- muss manchmal geholt werden! ???
-                                        If row = 0 Then row = Grid.GetRow(it.Parent)
+                                        If row = 0 Then row = Grid.GetRow(elem.Parent)
                                         al_Rows.Add(row, row)
 
                                         m_ItemsDomain.Remove(item.Id)
@@ -367,20 +367,20 @@ Public Class CatalogRightsGrid
                             End If
                         Next
 
-                        Dim COntrolsToRemove As New List(Of UIElement)
+                        Dim ControlsToRemove As New List(Of UIElement)
                         ' Rows are handled from the highest number down. Each MoveContentAtRow
                         ' shifts everything below the removed row up by one, so a lower row number
                         ' still left in the list stays valid.
                         For Each Element As Integer In al_Rows.Keys.ToArray.Reverse
                             '--- Löschen von Items in der GUI
-                            COntrolsToRemove.Clear()
+                            ControlsToRemove.Clear()
                             For Each Child As Object In LogicalTreeHelper.GetChildren(Me)
                                 If TypeOf Child Is UIElement Then
-                                    If Grid.GetRow(Child) = Element Then COntrolsToRemove.Add(Child)
+                                    If Grid.GetRow(Child) = Element Then ControlsToRemove.Add(Child)
                                 End If
                             Next
 
-                            For Each [rem] As UIElement In COntrolsToRemove
+                            For Each [rem] As UIElement In ControlsToRemove
                                 Children.Remove([rem])
                                 m_ItemsByUGroup(dr_ug("IDN")).Remove([rem])
                                 m_ItemsByOGroup(dr("IDN")).Remove([rem])
@@ -391,8 +391,8 @@ Public Class CatalogRightsGrid
                             MoveContentAtRow(Element, False)
                         Next
 
-                        If Not ItemsDT Is Nothing Then
-                            For Each item As CatalogItemRightsRef In ItemsDT
+                        If Not ItemList Is Nothing Then
+                            For Each item As CatalogItemRightsRef In ItemList
                                 If Not m_ItemsDomain.ContainsKey(item.Id) Then AddItem(item, dtPnrQuittiert)
                             Next
                         End If
@@ -630,10 +630,10 @@ Public Class CatalogRightsGrid
     Private Sub LoadItems(ByVal CatalogId As Integer, ByVal OGroupId As Integer, ByVal UGroupId As Integer, ByVal dtPnrQuittiert As DataTable)
 
         Try
-            Dim dt As List(Of CatalogItemRightsRef) = New List(Of CatalogItemRightsRef)
+            Dim ItemList As List(Of CatalogItemRightsRef) = New List(Of CatalogItemRightsRef)
 
             If m_Mode = REGMode.Reference Then
-                dt = FMUmweltRechtsregisterLayer.SelectItems(CatalogId,
+                ItemList = FMUmweltRechtsregisterLayer.SelectItems(CatalogId,
                                                              OGroupId,
                                                              UGroupId,
                                                              m_LiegIdSelected,
@@ -651,9 +651,9 @@ Public Class CatalogRightsGrid
                                                                                                          m_ds,
                                                                                                          m_ShowOnlyNOTQuitt,
                                                                                                          m_Textfilter)
-                dt = New List(Of CatalogItemRightsRef)
+                ItemList = New List(Of CatalogItemRightsRef)
                 For Each it As CatalogItemRightsRef In lItems
-                    dt.Add(it)
+                    ItemList.Add(it)
                 Next
 
             End If
@@ -667,8 +667,8 @@ Public Class CatalogRightsGrid
                 ObjektTyp = m_ds.GetValue("select objekttyp from t_liegenschaft where liegid='" & Strings.Left(m_drREGIns("idt").ToString, 6).Replace("'", "''") & "'")
             End If
 
-            If Not dt Is Nothing Then
-                For Each item As CatalogItemRightsRef In dt
+            If Not ItemList Is Nothing Then
+                For Each item As CatalogItemRightsRef In ItemList
 
                     ' Abfrage ob Vollversion oder Lieg.Objekt-Verknüpfung (21.11.2013)
                     If m_Mode = REGMode.Reference Then
