@@ -1425,7 +1425,7 @@ Public Class CatalogRightsGrid
 
 
             Dim btn As Button = CType(sender, Button)
-            Dim catalogitemid As CatalogItemRightsIns = btn.DataContext
+            Dim tItem As CatalogItemRightsIns = btn.DataContext
 
 
             ' Sequence: confirm, read the current user's PNR, pass every item of this instance
@@ -1443,8 +1443,8 @@ Public Class CatalogRightsGrid
 
                 Dim jetzt As String = Now.Year & Right("00" & Now.Month, 2) & Right("00" & Now.Day, 2)
 
-                Dim ItemCollection = FMUmweltRechtsregisterLayer.SelectItemsLieg(catalogitemid.CatalogIdRef,
-                                                                                 catalogitemid.CatalogId,
+                Dim ItemCollection = FMUmweltRechtsregisterLayer.SelectItemsLieg(tItem.CatalogIdRef,
+                                                                                 tItem.CatalogId,
                                                                                  m_ds)
 
                 For Each item As CatalogItemRightsIns In ItemCollection
@@ -1459,8 +1459,8 @@ Public Class CatalogRightsGrid
                 '  Strukut objektid, Liegenschaft, gueltig ab, gueltig bis
 
                 sql = "select * from t_umw_items where ';' + bearbeiter like '%;" & dr_quitt("pnr").ToString.Replace("'", "''") & ";%'" & vbNewLine
-                sql &= " and berid=230 and itemidref=" & catalogitemid.ItemIdRef & vbNewLine
-                sql &= " and catalogidref=" & catalogitemid.CatalogIdRef
+                sql &= " and berid=230 and itemidref=" & tItem.ItemIdRef & vbNewLine
+                sql &= " and catalogidref=" & tItem.CatalogIdRef
                 ISH.BLL.FMUmweltLayer.InsertLogSQL(m_ds, "Umweltmanagement", "", "OnQuittiertSelectAdmin auslesen aller punkte", sql)
 
                 Dim dt_items As DataTable = m_ds.RunQuery(sql)
@@ -1468,8 +1468,8 @@ Public Class CatalogRightsGrid
                 'für jeden punkt eintrag in tabelle einfügen 
                 For Each drItem As DataRow In dt_items.Rows
 
-                    Dim sqlInsert As String = "select itemautoid from T_UMW_ITEMS_QUITTIERT where pnr='" & dr_quitt("pnr").ToString.Replace(";", "").Replace("'", "''") & "' and itemautoid=" & drItem("autoid")
-                    Dim dt As DataTable = m_ds.RunQuery(sqlInsert)
+                    Dim sqlCheck As String = "select itemautoid from T_UMW_ITEMS_QUITTIERT where pnr='" & dr_quitt("pnr").ToString.Replace(";", "").Replace("'", "''") & "' and itemautoid=" & drItem("autoid")
+                    Dim dt As DataTable = m_ds.RunQuery(sqlCheck)
 
                     ' An acknowledgement row per PNR and item is inserted only once; repeated runs
                     ' add nothing.
@@ -1505,8 +1505,8 @@ Public Class CatalogRightsGrid
                         ' row with the same item reference, register reference and catalog id on
                         ' which the current user is a processor.
                         sql = "update t_umw_items set quittiert=1,UeberpruefungAbgeschlossen='Ja', Durchgefuehrt='" & jetzt & "' where ';' + bearbeiter like '%;" & dr_quitt("pnr").ToString.Replace("'", "''") & ";%'" & vbNewLine
-                        sql &= " and berid=230 and itemidref=" & catalogitemid.ItemIdRef & vbNewLine
-                        sql &= " and catalogidref=" & catalogitemid.CatalogIdRef
+                        sql &= " and berid=230 and itemidref=" & tItem.ItemIdRef & vbNewLine
+                        sql &= " and catalogidref=" & tItem.CatalogIdRef
                         sql &= " and catalogid=" & drItem("catalogid")
                         ISH.BLL.FMUmweltLayer.InsertLogSQL(m_ds, "Umweltmanagement", "", "OnQuittiertSelectAdmin", sql)
 
@@ -1677,14 +1677,14 @@ Public Class CatalogRightsGrid
         If bDeleted OrElse (Not bHasReferences AndAlso MsgBox("Wollen Sie diese Zeile wirklich löschen?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Zeile löschen...") = MsgBoxResult.Yes) Then
             '--- aktive row auf 0 stellen!!!
             Dim c As IEnumerable = LogicalTreeHelper.GetChildren(Me)
-            ' columnIndex holds the row number. In the write layout the delete button sits inside
-            ' a StackPanel and reads row 0, so the panel's row is used.
-            Dim columnIndex As Integer = Grid.GetRow(sender)
-            If columnIndex = 0 Then columnIndex = Grid.GetRow(CType(sender, Control).Parent)
+            ' In the write layout the delete button sits inside a StackPanel and reads row 0, so
+            ' the panel's row is used.
+            Dim rowIndex As Integer = Grid.GetRow(sender)
+            If rowIndex = 0 Then rowIndex = Grid.GetRow(CType(sender, Control).Parent)
             Dim list As New List(Of UIElement)
             For Each itm As Object In c
                 If TypeOf itm Is UIElement Then
-                    If Grid.GetRow(CType(itm, UIElement)) = columnIndex Then list.Add(itm)
+                    If Grid.GetRow(CType(itm, UIElement)) = rowIndex Then list.Add(itm)
                 End If
             Next
             For Each uie As UIElement In list
@@ -1694,7 +1694,7 @@ Public Class CatalogRightsGrid
 
             ' Every direct child on that row has already been removed, so the rows below can move
             ' up. The database delete follows, and then renumbering.
-            MoveContentAtRow(columnIndex, False)
+            MoveContentAtRow(rowIndex, False)
             FMUmweltRechtsregisterLayer.DeleteItemRight(tItem, m_LiegIdSelected, m_ds, m_userid)
 
             UpdateItemNumbers()
@@ -1997,10 +1997,10 @@ Public Class CatalogRightsGrid
                     FieldName = "Bemerkung" OrElse _
                     FieldName = "Quittiert" Then
 
-                    Dim RevReada As Boolean = True
+                    Dim bReadOnly As Boolean = True
                     If IsDBNull(m_drREGIns("responsibles")) = False AndAlso m_drREGIns("responsibles") <> String.Empty Then
                         If m_drREGIns("responsibles").ToString.Contains(LROOESecurityProvider.CurrentUser.PNR) Then
-                            RevReada = False
+                            bReadOnly = False
                         End If
                     End If
 
@@ -2012,16 +2012,16 @@ Public Class CatalogRightsGrid
                         End If
 
                         If itemR.Verantwortung.Contains(LROOESecurityProvider.CurrentUser.PNR) Then
-                            RevReada = False
+                            bReadOnly = False
                         End If
                         If itemR.Bearbeiter.Contains(LROOESecurityProvider.CurrentUser.PNR) Then
-                            RevReada = False
+                            bReadOnly = False
                         End If
 
                     End If
 
 
-                    Return RevReada
+                    Return bReadOnly
                 Else
                     '9.12.2013
 
