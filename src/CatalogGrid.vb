@@ -183,8 +183,8 @@ Public Class CatalogGrid
         Dim Items As List(Of Uwm.CatalogItem) = FMUmweltLayer.SelectItems(CatalogId, OGroupId, m_ds)
         ' No list means the group shows without items.
         If Items Is Nothing Then Exit Sub
-        For Each dr As Uwm.CatalogItem In Items
-            AddItem(dr)
+        For Each tItem As Uwm.CatalogItem In Items
+            AddItem(tItem)
         Next
     End Sub
 
@@ -334,16 +334,16 @@ Public Class CatalogGrid
                     tElement = IPAPanel
                 'Quittierte Verantwortung
                 Case "quittiertverantwortung"
-                    Dim strQueryItems As String = tItem.DbId
+                    Dim strItemId As String = tItem.DbId
                     Dim VerantwortungInput As TextBox = New TextBox()
                     FormatTextBox(VerantwortungInput)
-                    Dim querystring As String = "select verantwortung from t_umw_items where autoid=" & strQueryItems
+                    Dim querystring As String = "select verantwortung from t_umw_items where autoid=" & strItemId
                     Dim tablequeryItems As DataTable = m_ds.RunQuery(querystring)
                     ' If the item row is not found, tElement stays Nothing and this column gets no
                     ' control.
                     If tablequeryItems.Rows.Count > 0 Then
-                        Dim split As String = tablequeryItems.Rows(0)("verantwortung").ToString()
-                        Dim verantwortungSplit As String() = split.Split(";")
+                        Dim verantwortung As String = tablequeryItems.Rows(0)("verantwortung").ToString()
+                        Dim verantwortungSplit As String() = verantwortung.Split(";")
                         Dim dt As DataTable = New DataTable()
                         dt.Columns.Add("ident")
 
@@ -351,7 +351,7 @@ Public Class CatalogGrid
                         ' For example, "A;B;" splits into "A", "B" and "" and is read for i = 0
                         ' and 1 only.
                         For i As Integer = 0 To verantwortungSplit.Count() - 2
-                            querystring = "select pnr,crdat from t_umw_items_quittiert where itemautoid=" & strQueryItems & " and pnr='" & verantwortungSplit(i).Replace("'", "''") & "' order by crdat"
+                            querystring = "select pnr,crdat from t_umw_items_quittiert where itemautoid=" & strItemId & " and pnr='" & verantwortungSplit(i).Replace("'", "''") & "' order by crdat"
                             Dim tableVerantwortung As DataTable = m_ds.RunQuery(querystring)
                             Dim tmpRow As DataRow = dt.NewRow()
                             tmpRow("ident") = FMPerson.PNRs2Names(m_ds, (verantwortungSplit(i) + ";"), ";")
