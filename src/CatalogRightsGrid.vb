@@ -304,10 +304,10 @@ Public Class CatalogRightsGrid
 
                     Else
 
-                        Dim ItemsDT As List(Of CatalogItemRightsRef)
+                        Dim ItemList As List(Of CatalogItemRightsRef)
 
                         If m_Mode = REGMode.Reference Then
-                            ItemsDT = FMUmweltRechtsregisterLayer.SelectItems(dr_ug("CatalogID"),
+                            ItemList = FMUmweltRechtsregisterLayer.SelectItems(dr_ug("CatalogID"),
                                                                               dr_ug("OGroupId"),
                                                                               dr_ug("IDN"),
                                                                               m_LiegIdSelected,
@@ -326,10 +326,10 @@ Public Class CatalogRightsGrid
                                                                                                                       m_ds,
                                                                                                                       m_ShowOnlyNOTQuitt,
                                                                                                                       m_Textfilter)
-                            ItemsDT = New List(Of CatalogItemRightsRef)
+                            ItemList = New List(Of CatalogItemRightsRef)
                             Dim ObjektTyp As String = m_ds.GetValue("select objekttyp from t_liegenschaft where liegid=@liegid", New System.Data.Common.DbParameter() {m_ds.GetNewParameter("@liegid", Strings.Left(m_drREGIns("idt").ToString, 6))})
                             For Each it As CatalogItemRightsRef In lItems
-                                If IsShownInInstance(it, ObjektTyp) Then ItemsDT.Add(it)
+                                If IsShownInInstance(it, ObjektTyp) Then ItemList.Add(it)
                             Next
 
                         End If
@@ -338,15 +338,15 @@ Public Class CatalogRightsGrid
                         ' not match 112 or 123.
                         Dim ids As String = ";"
                         Dim al_Rows As New SortedList(Of Integer, Integer)
-                        For Each it As CatalogItemRightsRef In ItemsDT
+                        For Each it As CatalogItemRightsRef In ItemList
                             ids &= it.Id & ";"
                         Next
 
                         'alle Items aus grid entfernen die nicht mehr in datatable vorhanden
                         For idx As Integer = m_ItemsByUGroup(dr_ug("IDN")).Count - 1 To 0 Step -1
-                            Dim it As FrameworkElement = m_ItemsByUGroup(dr_ug("IDN"))(idx)
-                            If TypeOf it.Tag Is CatalogItemRightsRef Then
-                                Dim item As CatalogItemRightsRef = it.Tag
+                            Dim elem As FrameworkElement = m_ItemsByUGroup(dr_ug("IDN"))(idx)
+                            If TypeOf elem.Tag Is CatalogItemRightsRef Then
+                                Dim item As CatalogItemRightsRef = elem.Tag
                                 If Not ids.Contains(";" & item.Id & ";") Then
                                     ' Only elements whose Tag is the item are looked at. The first
                                     ' one found removes the item from m_ItemsDomain, so later
@@ -356,9 +356,9 @@ Public Class CatalogRightsGrid
                                     ' row is taken from the parent.
                                     If m_ItemsDomain.ContainsKey(item.Id) Then
                                         '--- alle rows in der liste speichern die entfernt werden sollen
-                                        Dim row As Integer = Grid.GetRow(it)
+                                        Dim row As Integer = Grid.GetRow(elem)
                                         '--- muss manchmal geholt werden! ???
-                                        If row = 0 Then row = Grid.GetRow(it.Parent)
+                                        If row = 0 Then row = Grid.GetRow(elem.Parent)
                                         al_Rows.Add(row, row)
 
                                         m_ItemsDomain.Remove(item.Id)
@@ -367,20 +367,20 @@ Public Class CatalogRightsGrid
                             End If
                         Next
 
-                        Dim COntrolsToRemove As New List(Of UIElement)
+                        Dim ControlsToRemove As New List(Of UIElement)
                         ' Rows are handled from the highest number down. Each MoveContentAtRow
                         ' shifts everything below the removed row up by one, so a lower row number
                         ' still left in the list stays valid.
                         For Each Element As Integer In al_Rows.Keys.ToArray.Reverse
                             '--- Löschen von Items in der GUI
-                            COntrolsToRemove.Clear()
+                            ControlsToRemove.Clear()
                             For Each Child As Object In LogicalTreeHelper.GetChildren(Me)
                                 If TypeOf Child Is UIElement Then
-                                    If Grid.GetRow(Child) = Element Then COntrolsToRemove.Add(Child)
+                                    If Grid.GetRow(Child) = Element Then ControlsToRemove.Add(Child)
                                 End If
                             Next
 
-                            For Each [rem] As UIElement In COntrolsToRemove
+                            For Each [rem] As UIElement In ControlsToRemove
                                 Children.Remove([rem])
                                 m_ItemsByUGroup(dr_ug("IDN")).Remove([rem])
                                 m_ItemsByOGroup(dr("IDN")).Remove([rem])
@@ -391,8 +391,8 @@ Public Class CatalogRightsGrid
                             MoveContentAtRow(Element, False)
                         Next
 
-                        If Not ItemsDT Is Nothing Then
-                            For Each item As CatalogItemRightsRef In ItemsDT
+                        If Not ItemList Is Nothing Then
+                            For Each item As CatalogItemRightsRef In ItemList
                                 If Not m_ItemsDomain.ContainsKey(item.Id) Then AddItem(item, dtPnrQuittiert)
                             Next
                         End If
@@ -630,10 +630,10 @@ Public Class CatalogRightsGrid
     Private Sub LoadItems(ByVal CatalogId As Integer, ByVal OGroupId As Integer, ByVal UGroupId As Integer, ByVal dtPnrQuittiert As DataTable)
 
         Try
-            Dim dt As List(Of CatalogItemRightsRef) = New List(Of CatalogItemRightsRef)
+            Dim ItemList As List(Of CatalogItemRightsRef) = New List(Of CatalogItemRightsRef)
 
             If m_Mode = REGMode.Reference Then
-                dt = FMUmweltRechtsregisterLayer.SelectItems(CatalogId,
+                ItemList = FMUmweltRechtsregisterLayer.SelectItems(CatalogId,
                                                              OGroupId,
                                                              UGroupId,
                                                              m_LiegIdSelected,
@@ -651,9 +651,9 @@ Public Class CatalogRightsGrid
                                                                                                          m_ds,
                                                                                                          m_ShowOnlyNOTQuitt,
                                                                                                          m_Textfilter)
-                dt = New List(Of CatalogItemRightsRef)
+                ItemList = New List(Of CatalogItemRightsRef)
                 For Each it As CatalogItemRightsRef In lItems
-                    dt.Add(it)
+                    ItemList.Add(it)
                 Next
 
             End If
@@ -667,8 +667,8 @@ Public Class CatalogRightsGrid
                 ObjektTyp = m_ds.GetValue("select objekttyp from t_liegenschaft where liegid='" & Strings.Left(m_drREGIns("idt").ToString, 6).Replace("'", "''") & "'")
             End If
 
-            If Not dt Is Nothing Then
-                For Each item As CatalogItemRightsRef In dt
+            If Not ItemList Is Nothing Then
+                For Each item As CatalogItemRightsRef In ItemList
 
                     ' Abfrage ob Vollversion oder Lieg.Objekt-Verknüpfung (21.11.2013)
                     If m_Mode = REGMode.Reference Then
@@ -1400,7 +1400,6 @@ Public Class CatalogRightsGrid
     Private Sub OnQuittiertSelect(ByVal sender As Object, ByVal e As RoutedEventArgs)
         Dim btn As Button = CType(sender, Button)
         Dim ItemId As Integer = CType(btn.DataContext, CatalogItemRightsIns).DbId
-        Dim DP As DockPanel = btn.Parent
 
         Dim FQ As New FQuittiert(m_ds, ItemId, True)
         Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
@@ -1426,9 +1425,7 @@ Public Class CatalogRightsGrid
 
 
             Dim btn As Button = CType(sender, Button)
-            Dim catalogitemid As CatalogItemRightsIns = btn.DataContext
-            Dim ItemId As Integer = CType(btn.DataContext, CatalogItemRightsIns).DbId
-            Dim DP As DockPanel = btn.Parent
+            Dim tItem As CatalogItemRightsIns = btn.DataContext
 
 
             ' Sequence: confirm, read the current user's PNR, pass every item of this instance
@@ -1446,8 +1443,8 @@ Public Class CatalogRightsGrid
 
                 Dim jetzt As String = Now.Year & Right("00" & Now.Month, 2) & Right("00" & Now.Day, 2)
 
-                Dim ItemCollection = FMUmweltRechtsregisterLayer.SelectItemsLieg(catalogitemid.CatalogIdRef,
-                                                                                 catalogitemid.CatalogId,
+                Dim ItemCollection = FMUmweltRechtsregisterLayer.SelectItemsLieg(tItem.CatalogIdRef,
+                                                                                 tItem.CatalogId,
                                                                                  m_ds)
 
                 For Each item As CatalogItemRightsIns In ItemCollection
@@ -1462,8 +1459,8 @@ Public Class CatalogRightsGrid
                 '  Strukut objektid, Liegenschaft, gueltig ab, gueltig bis
 
                 sql = "select * from t_umw_items where ';' + bearbeiter like '%;" & dr_quitt("pnr").ToString.Replace("'", "''") & ";%'" & vbNewLine
-                sql &= " and berid=230 and itemidref=" & catalogitemid.ItemIdRef & vbNewLine
-                sql &= " and catalogidref=" & catalogitemid.CatalogIdRef
+                sql &= " and berid=230 and itemidref=" & tItem.ItemIdRef & vbNewLine
+                sql &= " and catalogidref=" & tItem.CatalogIdRef
                 ISH.BLL.FMUmweltLayer.InsertLogSQL(m_ds, "Umweltmanagement", "", "OnQuittiertSelectAdmin auslesen aller punkte", sql)
 
                 Dim dt_items As DataTable = m_ds.RunQuery(sql)
@@ -1471,8 +1468,8 @@ Public Class CatalogRightsGrid
                 'für jeden punkt eintrag in tabelle einfügen 
                 For Each drItem As DataRow In dt_items.Rows
 
-                    Dim sqlInsert As String = "select itemautoid from T_UMW_ITEMS_QUITTIERT where pnr='" & dr_quitt("pnr").ToString.Replace(";", "").Replace("'", "''") & "' and itemautoid=" & drItem("autoid")
-                    Dim dt As DataTable = m_ds.RunQuery(sqlInsert)
+                    Dim sqlCheck As String = "select itemautoid from T_UMW_ITEMS_QUITTIERT where pnr='" & dr_quitt("pnr").ToString.Replace(";", "").Replace("'", "''") & "' and itemautoid=" & drItem("autoid")
+                    Dim dt As DataTable = m_ds.RunQuery(sqlCheck)
 
                     ' An acknowledgement row per PNR and item is inserted only once; repeated runs
                     ' add nothing.
@@ -1508,8 +1505,8 @@ Public Class CatalogRightsGrid
                         ' row with the same item reference, register reference and catalog id on
                         ' which the current user is a processor.
                         sql = "update t_umw_items set quittiert=1,UeberpruefungAbgeschlossen='Ja', Durchgefuehrt='" & jetzt & "' where ';' + bearbeiter like '%;" & dr_quitt("pnr").ToString.Replace("'", "''") & ";%'" & vbNewLine
-                        sql &= " and berid=230 and itemidref=" & catalogitemid.ItemIdRef & vbNewLine
-                        sql &= " and catalogidref=" & catalogitemid.CatalogIdRef
+                        sql &= " and berid=230 and itemidref=" & tItem.ItemIdRef & vbNewLine
+                        sql &= " and catalogidref=" & tItem.CatalogIdRef
                         sql &= " and catalogid=" & drItem("catalogid")
                         ISH.BLL.FMUmweltLayer.InsertLogSQL(m_ds, "Umweltmanagement", "", "OnQuittiertSelectAdmin", sql)
 
@@ -1680,14 +1677,14 @@ Public Class CatalogRightsGrid
         If bDeleted OrElse (Not bHasReferences AndAlso MsgBox("Wollen Sie diese Zeile wirklich löschen?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Zeile löschen...") = MsgBoxResult.Yes) Then
             '--- aktive row auf 0 stellen!!!
             Dim c As IEnumerable = LogicalTreeHelper.GetChildren(Me)
-            ' columnIndex holds the row number. In the write layout the delete button sits inside
-            ' a StackPanel and reads row 0, so the panel's row is used.
-            Dim columnIndex As Integer = Grid.GetRow(sender)
-            If columnIndex = 0 Then columnIndex = Grid.GetRow(CType(sender, Control).Parent)
+            ' In the write layout the delete button sits inside a StackPanel and reads row 0, so
+            ' the panel's row is used.
+            Dim rowIndex As Integer = Grid.GetRow(sender)
+            If rowIndex = 0 Then rowIndex = Grid.GetRow(CType(sender, Control).Parent)
             Dim list As New List(Of UIElement)
             For Each itm As Object In c
                 If TypeOf itm Is UIElement Then
-                    If Grid.GetRow(CType(itm, UIElement)) = columnIndex Then list.Add(itm)
+                    If Grid.GetRow(CType(itm, UIElement)) = rowIndex Then list.Add(itm)
                 End If
             Next
             For Each uie As UIElement In list
@@ -1697,7 +1694,7 @@ Public Class CatalogRightsGrid
 
             ' Every direct child on that row has already been removed, so the rows below can move
             ' up. The database delete follows, and then renumbering.
-            MoveContentAtRow(columnIndex, False)
+            MoveContentAtRow(rowIndex, False)
             FMUmweltRechtsregisterLayer.DeleteItemRight(tItem, m_LiegIdSelected, m_ds, m_userid)
 
             UpdateItemNumbers()
@@ -1709,9 +1706,6 @@ Public Class CatalogRightsGrid
     Private Sub OnLiegZuw(ByVal sender As Object, ByVal e As RoutedEventArgs)
         Try
             Dim tItem As CatalogItemRightsRef = CType(CType(sender, Button).Tag, CatalogItemRightsRef)
-
-            Dim bDeleted As Boolean = False
-            Dim bHasReferences As Boolean = False
 
             Dim frmLiegItemZuw As New FLiegItemZuw(m_ds, tItem, Nothing, FLiegItemZuw.TableModes.UmwItems)
             frmLiegItemZuw.Text = "Zuweisung Liegenschaften"
@@ -2003,10 +1997,10 @@ Public Class CatalogRightsGrid
                     FieldName = "Bemerkung" OrElse _
                     FieldName = "Quittiert" Then
 
-                    Dim RevReada As Boolean = True
+                    Dim bReadOnly As Boolean = True
                     If IsDBNull(m_drREGIns("responsibles")) = False AndAlso m_drREGIns("responsibles") <> String.Empty Then
                         If m_drREGIns("responsibles").ToString.Contains(LROOESecurityProvider.CurrentUser.PNR) Then
-                            RevReada = False
+                            bReadOnly = False
                         End If
                     End If
 
@@ -2018,16 +2012,16 @@ Public Class CatalogRightsGrid
                         End If
 
                         If itemR.Verantwortung.Contains(LROOESecurityProvider.CurrentUser.PNR) Then
-                            RevReada = False
+                            bReadOnly = False
                         End If
                         If itemR.Bearbeiter.Contains(LROOESecurityProvider.CurrentUser.PNR) Then
-                            RevReada = False
+                            bReadOnly = False
                         End If
 
                     End If
 
 
-                    Return RevReada
+                    Return bReadOnly
                 Else
                     '9.12.2013
 
