@@ -1,3 +1,4 @@
+Imports PMRuntime.CatalogUI
 Imports System.Windows
 
 ''' <summary>
