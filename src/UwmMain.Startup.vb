@@ -83,18 +83,18 @@ Partial Public Class UwmMain
 
     Public Function XMLDeSerialize(Of T)(ByVal FileName As String)
 
-        Dim y As New XmlSerializer(GetType(T))
+        Dim serializer As New XmlSerializer(GetType(T))
         ' FileMode.Open throws if the file does not exist.
         Dim xmlStream As New FileStream(FileName, FileMode.Open)
-        Dim Person As Object
+        Dim result As Object
 
         Try
-            Person = y.Deserialize(xmlStream)
+            result = serializer.Deserialize(xmlStream)
         Finally
             xmlStream.Close()
         End Try
 
-        Return Person
+        Return result
 
     End Function
 
