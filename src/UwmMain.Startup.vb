@@ -352,24 +352,24 @@ Partial Public Class UwmMain
                 ' Without read access the rows are kept here. ApplyRights hides the whole grid
                 ' instead.
                 If m_SecPolicy.AllowRead Then
-                    Dim vcliste As New ArrayList
-                    For Each vc As DataRow In m_ObjList.Rows
+                    Dim hiddenRows As New ArrayList
+                    For Each row As DataRow In m_ObjList.Rows
                         Try
-                            Dim secPolicy As DRARALIOSecurityPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend(ProvidedName, vc("RKV_ID"))
+                            Dim secPolicy As DRARALIOSecurityPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend(ProvidedName, row("RKV_ID"))
                             If secPolicy.AllowRead Then
                             Else
-                                vcliste.Add(vc)
+                                hiddenRows.Add(row)
                             End If
 
                         Catch ex As Exception
                             ' If the per-row policy cannot be determined, the row is hidden.
-                            vcliste.Add(vc)
+                            hiddenRows.Add(row)
                         End Try
                     Next
                     ' Rows are only collected inside the first loop and removed afterwards.
                     ' Removing them while enumerating m_ObjList.Rows would break the For Each.
-                    For Each vc As DataRow In vcliste
-                        m_ObjList.Rows.Remove(vc)
+                    For Each row As DataRow In hiddenRows
+                        m_ObjList.Rows.Remove(row)
                     Next
                 End If
             End If
