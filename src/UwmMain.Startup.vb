@@ -224,7 +224,7 @@ Partial Public Class UwmMain
 
     Private Sub LoadIndividuelleTexte()
         Try
-            Dim dict As New Dictionary(Of String, String)
+            Dim dict As Dictionary(Of String, String)
             dict = TORTERIO.BLL.FMCommon.GetIndividuelleModulText(m_datasource, Me.ProvidedName)
 
             ' A missing key throws and ends up in the catch block. Captions after it stay unset
