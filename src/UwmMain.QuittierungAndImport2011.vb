@@ -148,8 +148,8 @@ Partial Public Class UwmMain
 
             'Rechtsregister
 
-            Dim catOid As Integer = 71
-            sql = "select * from t_umw_definitionen where  catalogidref = " & catOid
+            Dim catIDSource As Integer = 71
+            sql = "select * from t_umw_definitionen where  catalogidref = " & catIDSource
             Dim dt As DataTable = m_datasource.RunQuery(sql)
 
             ' One new definition is created per source definition. Nothing here checks for an
