@@ -369,8 +369,8 @@ Partial Public Class UwmMain
             DefList = m_datasource.RunQuery(sqlItemsRef)
             For Each DR As DataRow In DefList.Rows
                 sqlStr = "select * from t_umw_items where berid=130 and catalogid=" & DR("catalogid") & " and sortierung='" & DR("itemidref").ToString.Replace(" ", "").Replace("'", "''") & "' order by autoid desc"
-                Dim SR As DataTable = m_datasource.RunQuery(sqlStr)
-                For Each itemRow As DataRow In SR.Rows
+                Dim dtItems As DataTable = m_datasource.RunQuery(sqlStr)
+                For Each itemRow As DataRow In dtItems.Rows
                     q = "update t_umw_items set itemidref=-" & itemRow("autoid") & " where catalogid=" & DR("catalogid") & " and catalogOid=" & DR("catalogoid") & " and itemidref=" & itemRow("sortierung").ToString.Replace(" ", "") & ""
                     q += " and berid <> 4"
                     itemref &= itemRow("autoid") _
