@@ -47,7 +47,7 @@ Partial Class UwmMain
     Friend WithEvents cmnProzesseNeu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents cmnuImportRechtsregister2013 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents cmnuAktivePers As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents cmnuUeberprufefung As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmnuUeberpruefung As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents DataGridViewTextBoxColumn3 As System.Windows.Forms.DataGridViewTextBoxColumn

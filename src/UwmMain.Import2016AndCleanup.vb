@@ -410,7 +410,7 @@ Partial Public Class UwmMain
         form.Show()
     End Sub
 
-    Private Sub ÜberprüfungÄnderungenRechtsregisterdefinitionToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles cmnuUeberprufefung.Click
+    Private Sub cmnuUeberpruefung_Click(sender As Object, e As EventArgs) Handles cmnuUeberpruefung.Click
         Dim form As New FUeberpruefung(m_datasource)
         form.StartPosition = FormStartPosition.CenterParent
         form.Show()

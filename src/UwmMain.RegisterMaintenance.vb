@@ -164,7 +164,7 @@ Partial Public Class UwmMain
     ''' Reports duplicates only and changes no data; the result is collected as text and placed
     ''' on the clipboard.
     ''' </summary>
-    Private Sub uberpruefungDoppelterEintraegeBearbeiterUndVerantwortungToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UeberpruefungDoppelterEintraegeBearbeiterUndVerantwortungToolStripMenuItem.Click
+    Private Sub UeberpruefungDoppelterEintraegeBearbeiterUndVerantwortungToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UeberpruefungDoppelterEintraegeBearbeiterUndVerantwortungToolStripMenuItem.Click
         Try
             If MsgBox("Wollen Sie die Daten überprüfgen(mehrfache Einträge beim Bearbeiter/Verantwortung)", vbYesNo + vbQuestion) = vbYes Then
                 Dim reportText As String = ""

@@ -70,7 +70,7 @@ Partial Public Class UwmMain
     ''' columns are NULL when the catalog is not a berid 200 definition. Returns Nothing when no
     ''' item has this AutoID.
     ''' </summary>
-    Private Function GetDefenitonFromItemAutoID(id As Integer)
+    Private Function GetDefinitionFromItemAutoID(id As Integer)
         Dim query As String = "select def.*, case when item.Paragraph is NULL then aitem.Paragraph else item.Paragraph end as Paragraph from T_UMW_items as item" + vbNewLine
         query += "left join T_UMW_DEFINITIONEN as def on item.CatalogID = def.AutoID and def.BerID = 200" + vbNewLine
         query += "left join T_UMW_items as aitem on item.ItemIDRef = aitem.AutoID" + vbNewLine
@@ -119,7 +119,7 @@ Partial Public Class UwmMain
                     ' take effect before dgInv is searched.
                     Application.DoEvents()
                     'in der Liste suchen
-                    Dim def = GetDefenitonFromItemAutoID(newItemID)
+                    Dim def = GetDefinitionFromItemAutoID(newItemID)
                     If def IsNot Nothing Then
 
                         ' LiegID is DBNull when the left join found no berid 200 definition for

@@ -82,7 +82,7 @@ Partial Public Class UwmMain
         End If
     End Sub
 
-    Private Sub dgLIG_RowHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgInv.RowHeaderMouseClick
+    Private Sub dgInv_RowHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgInv.RowHeaderMouseClick
     End Sub
 
     Private Sub dgInv_SelectionChanged(sender As Object, e As EventArgs) Handles dgInv.SelectionChanged

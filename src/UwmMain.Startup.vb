@@ -54,7 +54,7 @@ Partial Public Class UwmMain
 #End Region
 
 
-    Public Sub LIGMan_OnLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Public Sub UwmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Call Me.InitializeControlState()
         m_PManager = PlugInManager
 
@@ -156,13 +156,13 @@ Partial Public Class UwmMain
             cmsKorrBearbeiter.Enabled = True
             cmsBezeichnungAnpassen.Enabled = True
             cmnuAktivePers.Enabled = True
-            cmnuUeberprufefung.Enabled = True
+            cmnuUeberpruefung.Enabled = True
             DRARALIOBereinigungBearbeiterToolStripMenuItem.Enabled = True
             ' This item stays disabled even in the administration branch.
             UeberpruefungDoppelterEintraegeBearbeiterUndVerantwortungToolStripMenuItem.Enabled = False
 
             dgInv.Columns("colZuw").Visible = True
-            UpdaeDerPersonenZuEinerLiegenschaftToolStripMenuItem.Visible = True
+            UpdateDerPersonenZuEinerLiegenschaftToolStripMenuItem.Visible = True
         Else
             cmdVerwaltung.Visible = False
             dgInv.Columns("colZuw").Visible = False

@@ -37,11 +37,11 @@ Partial Class UwmMain
         Me.cmnuAbschließendeNamen = New System.Windows.Forms.ToolStripMenuItem()
         Me.cmnuQuittiertBereinigen = New System.Windows.Forms.ToolStripMenuItem()
         Me.cmnBearbeiterBereinigen = New System.Windows.Forms.ToolStripMenuItem()
-        Me.UpdaeDerPersonenZuEinerLiegenschaftToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.UpdateDerPersonenZuEinerLiegenschaftToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.cmbKataloge = New System.Windows.Forms.ToolStripComboBox()
         Me.DatenAktualisierenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.cmnuAktivePers = New System.Windows.Forms.ToolStripMenuItem()
-        Me.cmnuUeberprufefung = New System.Windows.Forms.ToolStripMenuItem()
+        Me.cmnuUeberpruefung = New System.Windows.Forms.ToolStripMenuItem()
         Me.cmsImportRechtsreg2011 = New System.Windows.Forms.ToolStripMenuItem()
         Me.cmsImportRechtsreg2012 = New System.Windows.Forms.ToolStripMenuItem()
         Me.cmnuImportRechtsregister2013 = New System.Windows.Forms.ToolStripMenuItem()
@@ -242,7 +242,7 @@ Partial Class UwmMain
         '
         'cmsVerwaltung
         '
-        Me.cmsVerwaltung.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cmsBezeichnungAnpassen, Me.cmsKorrBearbeiter, Me.cmsKorrQuittierung, Me.cmnuAbschließendeNamen, Me.cmnuQuittiertBereinigen, Me.cmnBearbeiterBereinigen, Me.UpdaeDerPersonenZuEinerLiegenschaftToolStripMenuItem, Me.cmnuAktivePers, Me.cmnuUeberprufefung, Me.cmsImportRechtsreg2011, Me.cmsImportRechtsreg2012, Me.cmnuImportRechtsregister2013, Me.cmnuImportRechtsregister2014, Me.cmnProzesseNeu, Me.cmnuImportRechtsregister2015, Me.cmnuImportRechtsregister2016, Me.cmnuAnlagenSynch, Me.ImportRechtsregister2017ToolStripMenuItem, Me.ImportRechtsregister2019ToolStripMenuItem, Me.ImportToolStripMenuItem, Me.UpdateRechtsregister2018DRARALIOAufVirtuelleAutomAnlageToolStripMenuItem, Me.DRARALIOBereinigungBearbeiterToolStripMenuItem, Me.UeberpruefungDoppelterEintraegeBearbeiterUndVerantwortungToolStripMenuItem, Me.LORVEMEXImportRechtsregisterToolStripMenuItem, Me.ImportRechtsregister2020ToolStripMenuItem, Me.ImportRechtsregister2021ToolStripMenuItem})
+        Me.cmsVerwaltung.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cmsBezeichnungAnpassen, Me.cmsKorrBearbeiter, Me.cmsKorrQuittierung, Me.cmnuAbschließendeNamen, Me.cmnuQuittiertBereinigen, Me.cmnBearbeiterBereinigen, Me.UpdateDerPersonenZuEinerLiegenschaftToolStripMenuItem, Me.cmnuAktivePers, Me.cmnuUeberpruefung, Me.cmsImportRechtsreg2011, Me.cmsImportRechtsreg2012, Me.cmnuImportRechtsregister2013, Me.cmnuImportRechtsregister2014, Me.cmnProzesseNeu, Me.cmnuImportRechtsregister2015, Me.cmnuImportRechtsregister2016, Me.cmnuAnlagenSynch, Me.ImportRechtsregister2017ToolStripMenuItem, Me.ImportRechtsregister2019ToolStripMenuItem, Me.ImportToolStripMenuItem, Me.UpdateRechtsregister2018DRARALIOAufVirtuelleAutomAnlageToolStripMenuItem, Me.DRARALIOBereinigungBearbeiterToolStripMenuItem, Me.UeberpruefungDoppelterEintraegeBearbeiterUndVerantwortungToolStripMenuItem, Me.LORVEMEXImportRechtsregisterToolStripMenuItem, Me.ImportRechtsregister2020ToolStripMenuItem, Me.ImportRechtsregister2021ToolStripMenuItem})
         Me.cmsVerwaltung.Name = "cmsVerwaltung"
         Me.cmsVerwaltung.Size = New System.Drawing.Size(555, 576)
         '
@@ -289,13 +289,13 @@ Partial Class UwmMain
         Me.cmnBearbeiterBereinigen.Text = "T_UMW_QUITTIERT bereinigen (Personen die es nicht mehr(als Bearbeiter gibt) rausl" & _
     "öschen)"
         '
-        'UpdaeDerPersonenZuEinerLiegenschaftToolStripMenuItem
+        'UpdateDerPersonenZuEinerLiegenschaftToolStripMenuItem
         '
-        Me.UpdaeDerPersonenZuEinerLiegenschaftToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cmbKataloge, Me.DatenAktualisierenToolStripMenuItem})
-        Me.UpdaeDerPersonenZuEinerLiegenschaftToolStripMenuItem.Name = "UpdaeDerPersonenZuEinerLiegenschaftToolStripMenuItem"
-        Me.UpdaeDerPersonenZuEinerLiegenschaftToolStripMenuItem.Size = New System.Drawing.Size(554, 22)
-        Me.UpdaeDerPersonenZuEinerLiegenschaftToolStripMenuItem.Text = "Virtuelle Personen Autom. Anlage aktualisieren"
-        Me.UpdaeDerPersonenZuEinerLiegenschaftToolStripMenuItem.Visible = False
+        Me.UpdateDerPersonenZuEinerLiegenschaftToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cmbKataloge, Me.DatenAktualisierenToolStripMenuItem})
+        Me.UpdateDerPersonenZuEinerLiegenschaftToolStripMenuItem.Name = "UpdateDerPersonenZuEinerLiegenschaftToolStripMenuItem"
+        Me.UpdateDerPersonenZuEinerLiegenschaftToolStripMenuItem.Size = New System.Drawing.Size(554, 22)
+        Me.UpdateDerPersonenZuEinerLiegenschaftToolStripMenuItem.Text = "Virtuelle Personen Autom. Anlage aktualisieren"
+        Me.UpdateDerPersonenZuEinerLiegenschaftToolStripMenuItem.Visible = False
         '
         'cmbKataloge
         '
@@ -316,12 +316,12 @@ Partial Class UwmMain
         Me.cmnuAktivePers.Size = New System.Drawing.Size(554, 22)
         Me.cmnuAktivePers.Text = "Überprüfung - Personenzuweisungen bearbeiten"
         '
-        'cmnuUeberprufefung
+        'cmnuUeberpruefung
         '
-        Me.cmnuUeberprufefung.Enabled = False
-        Me.cmnuUeberprufefung.Name = "cmnuUeberprufefung"
-        Me.cmnuUeberprufefung.Size = New System.Drawing.Size(554, 22)
-        Me.cmnuUeberprufefung.Text = "Überprüfung - Änderungen Rechtsregisterdefinition"
+        Me.cmnuUeberpruefung.Enabled = False
+        Me.cmnuUeberpruefung.Name = "cmnuUeberpruefung"
+        Me.cmnuUeberpruefung.Size = New System.Drawing.Size(554, 22)
+        Me.cmnuUeberpruefung.Text = "Überprüfung - Änderungen Rechtsregisterdefinition"
         '
         'cmsImportRechtsreg2011
         '

@@ -72,7 +72,7 @@ Partial Public Class UwmMain
     Friend WithEvents ImportRechtsregister2017ToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ImportToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents UpdateRechtsregister2018LROOEAufVirtuelleAutomAnlageToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents UpdaeDerPersonenZuEinerLiegenschaftToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents UpdateDerPersonenZuEinerLiegenschaftToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents LROOEBereinigungBearbeiterToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents UeberpruefungDoppelterEintraegeBearbeiterUndVerantwortungToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ImportRechtsregister2019ToolStripMenuItem As ToolStripMenuItem

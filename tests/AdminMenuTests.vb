@@ -488,7 +488,7 @@ Public Class AdminMenuTests
         Try
             ' A copy of item 100 (same item identity) in definition 11 is no change.
             Query("insert into t_umw_items (berid, catalogid, catalogidref, catalogoid, cataloguid, itemdefid, nr, paragraph) values (130, 11, 11, 12, 22, 100, '3', '§ 15 AWG 2002')")
-            Plugin(form).cmnuUeberprufefung.PerformClick()
+            Plugin(form).cmnuUeberpruefung.PerformClick()
             Pump()
             Dim fu = Application.OpenForms.OfType(Of GarlaRen.FUeberpruefung)().Single()
             fu.cmbRegVon.SelectedIndex = fu.cmbRegVon.FindStringExact("Rechtsregister Abfall")
