@@ -1,6 +1,4 @@
 Partial Class UwmMain
-    Inherits ISH.PlugInLib.AbstractPlugInUC
-
     Friend WithEvents toolTipMain As System.Windows.Forms.ToolTip
     Friend WithEvents errPro As System.Windows.Forms.ErrorProvider
     Friend WithEvents DataGridViewImageColumn1 As System.Windows.Forms.DataGridViewImageColumn

@@ -9,8 +9,6 @@ Imports TORTERIO.PM.Runtime.ClientInterface
 Imports TORTERIO.PlugInLib
 
 Partial Public Class UwmMain
-    Inherits ISH.PlugInLib.AbstractPlugInUC
-
     ''' <summary>
     ''' Copies the register of old catalog 1124 into new catalog 1291, one new header per active
     ''' property header. Nothing here checks for an earlier run, so running it again inserts a

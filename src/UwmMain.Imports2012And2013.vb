@@ -4,7 +4,6 @@ Imports TORTERIO.LogHandler
 Imports TORTERIO.PlugInLib
 
 Partial Public Class UwmMain
-    Inherits AbstractPlugInUC
 #Region "IMPORT RECHTSREGISTER 2012"
     ''' <summary>
     ''' Creates one 2012 waste-law register per register under catalog 262. Each new register gets

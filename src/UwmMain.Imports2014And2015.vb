@@ -4,8 +4,6 @@ Imports TORTERIO.BLL.Uwm
 Imports TORTERIO.PlugInLib
 
 Partial Public Class UwmMain
-    Inherits TORTERIO.PlugInLib.AbstractPlugInUC
-
     ''' <summary>
     ''' Imports the 2014 waste-law register after a Yes confirmation. For each open definition
     ''' (status null, berid 200) under ori_catalogid, it creates a new definition under

@@ -19,8 +19,6 @@ Imports System.Windows.Forms.VisualStyles.VisualStyleElement
 
 
 Partial Public Class UwmMain
-    Inherits ISH.PlugInLib.AbstractPlugInUC
-
     ''' <summary>
     ''' This copies the active site definitions of the earlier waste register into catalogue 1884.
     ''' For each new definition it inserts content items for every group pair and then recomputes

@@ -8,8 +8,6 @@ Imports TORTERIO.Wpf.Common
 Imports TORTERIO.BLL
 
 Partial Public Class UwmMain
-    Inherits ISH.PlugInLib.AbstractPlugInUC
-
 
     ''' <summary>
     ''' For each ticked inventory row, this collects the people responsible for the site's

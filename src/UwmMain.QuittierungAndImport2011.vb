@@ -14,8 +14,6 @@ Imports TORTERIO.TORTERIO_DataGridView.Columns.TORTERIO_ButtonColumn
 Imports TORTERIO.TORTERIO_DataGridView.Columns.TORTERIO_VersionColumn
 Imports TORTERIO.TORTERIO_DataGridView.Columns.TORTERIO_ComboBoxColumn
 Partial Public Class UwmMain
-    Inherits TORTERIO.PlugInLib.AbstractPlugInUC
-
 
 #Region "Vorbereitung Tool 18042011"
 

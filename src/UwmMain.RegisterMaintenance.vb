@@ -11,8 +11,6 @@ Imports TORTERIO.XMLStructure
 Imports PMRuntime.ClientInterface
 
 Partial Public Class UwmMain
-    Inherits AbstractPlugInUC
-
     Private Sub UpdateRechtsregister2018LROOEAufVirtuelleAutomAnlageToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UpdateRechtsregister2018LROOEAufVirtuelleAutomAnlageToolStripMenuItem.Click, UpdateRechtsregister2018DRARALIOAufVirtuelleAutomAnlageToolStripMenuItem.Click
         Try
             Dim ucatid = 1593

@@ -5,8 +5,6 @@ Imports RKVView.BLL
 Imports System.Data.Common
 
 Partial Public Class UwmMain
-    Inherits TORTERIO.PlugInLib.AbstractPlugInUC
-
     Private Sub cmnuAnlagenSynch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuAnlagenSynch.Click
 
         If MsgBox("Wollen Sie die noch nicht angelegten Punkte aus dem Anlagenmanagement" + vbNewLine + _

@@ -7,8 +7,6 @@ Imports TORTERIO.TORTERIO2DEngine.TORTERIODocuments
 Imports TORTERIO.RKVView.CommonUIControls
 
 Partial Public Class UwmMain
-    Inherits AbstractPlugInUC
-
     Private Shared m_PManager As PlugInManager
     Friend Shared ReadOnly Property PManager As PlugInManager
         Get

@@ -7,8 +7,6 @@ Imports TORTERIO.XMLStructure
 Imports System.Data.Common
 
 Partial Public Class UwmMain
-    Inherits ISH.PlugInLib.AbstractPlugInUC
-
     ''' <summary>
     ''' Verdoppelt Hochkommas, damit ein Wert sicher in einem SQL-Text steht.
     ''' </summary>

@@ -10,8 +10,6 @@ Imports System.Xml.Serialization
 Imports TORTERIO.Wpf.Common
 
 Partial Public Class UwmMain
-    Inherits AbstractPlugInUC
-
     Friend WithEvents UpdateRechtsregister2018DRARALIOAufVirtuelleAutomAnlageToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DRARALIOBereinigungBearbeiterToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents LORVEMEXImportRechtsregisterToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
