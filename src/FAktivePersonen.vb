@@ -32,7 +32,7 @@ Public Class FAktivePersonen
         dgStammdaten.AutoGenerateColumns = False
     End Sub
 
-    Private Sub FSortierung_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub FAktivePersonen_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Try
             LoadStruktur()
             ' An empty Tag lets Tag.ToString work before any person has been picked. An empty Tag

@@ -28,7 +28,7 @@ Public Class FItemFaerbung
         dgZuweisung.AutoGenerateColumns = False
     End Sub
 
-    Private Sub FZuweisung_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FItemFaerbung_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
 
 

@@ -14,7 +14,7 @@ Public Class FNewRegisterInstance
         m_uid = DRARALIOSecurityProvider.CurrentUser.ID
     End Sub
 
-    Private Sub FneueRechtsregisterZuweisung_Load() Handles MyBase.Load
+    Private Sub FNewRegisterInstance_Load() Handles MyBase.Load
         Try
             Dim resdt As DataTable
 
@@ -95,7 +95,7 @@ Public Class FNewRegisterInstance
         Try
             ' This reloads the definitions and resets the year to the current year, discarding the
             ' user's choices. The checkbox is hidden, so only code can raise this event.
-            FneueRechtsregisterZuweisung_Load()
+            FNewRegisterInstance_Load()
 
         Catch ex As Exception
 

@@ -227,7 +227,7 @@ Public Class FQuittiert
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
+    Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
         Me.DialogResult = m_Result
         Close()
     End Sub
