@@ -53,7 +53,7 @@ Public Class FAddGruppen
     Private Sub cmdAdd_Click(sender As Object, e As EventArgs) Handles cmdAdd.Click
         Try
             ' Empty text inserts nothing and leaves the dialog result unchanged.
-            If TextBox1.Text.ToString <> String.Empty Then
+            If TextBox1.Text <> String.Empty Then
                 If m_UgrpId > 0 Then
                     ' The next item number is read just before the insert and passed as the first
                     ' value of the new entry.

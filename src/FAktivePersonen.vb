@@ -393,7 +393,7 @@ Public Class FAktivePersonen
                     If cmbPerstyp.Text = "Beide" Then
                         ' With no replacement chosen, the pnr is deleted together with its
                         ' separator. Example: "12;34;" with 12 removed becomes "34;".
-                        If tbErsetzenDurch.Text.ToString = String.Empty Then
+                        If tbErsetzenDurch.Text = String.Empty Then
                             sqlBear = sqlBear & " verantwortung= " & ListReplace("verantwortung", cmbVorh.SelectedValue, "") & " ," & vbCrLf
                             sqlBear = sqlBear & " bearbeiter= " & ListReplace("bearbeiter", cmbVorh.SelectedValue, "") & " "
                         Else
@@ -404,13 +404,13 @@ Public Class FAktivePersonen
                             sqlBear = sqlBear & " bearbeiter= " & ListReplace("bearbeiter", cmbVorh.SelectedValue, tbErsetzenDurch.Tag.ToString.Replace(";", "")) & " "
                         End If
                     ElseIf cmbPerstyp.Text = "Verantwortung" Then
-                        If tbErsetzenDurch.Text.ToString = String.Empty Then
+                        If tbErsetzenDurch.Text = String.Empty Then
                             sqlBear = sqlBear & " verantwortung= " & ListReplace("verantwortung", cmbVorh.SelectedValue, "") & " " & vbCrLf
                         Else
                             sqlBear = sqlBear & " verantwortung= " & ListReplace("verantwortung", cmbVorh.SelectedValue, tbErsetzenDurch.Tag.ToString.Replace(";", "")) & " " & vbCrLf
                         End If
                     ElseIf cmbPerstyp.Text = "Bearbeiter" Then
-                        If tbErsetzenDurch.Text.ToString = String.Empty Then
+                        If tbErsetzenDurch.Text = String.Empty Then
                             sqlBear = sqlBear & " bearbeiter= " & ListReplace("bearbeiter", cmbVorh.SelectedValue, "") & " "
                         Else
                             sqlBear = sqlBear & " bearbeiter= " & ListReplace("bearbeiter", cmbVorh.SelectedValue, tbErsetzenDurch.Tag.ToString.Replace(";", "")) & " "

@@ -36,7 +36,7 @@ Public Class FFussnote
         Try
 
             Dim updManager As New BLL.InsertUpateManager(m_ds, "t_umw_definitionen")
-            updManager.AddDataParameter("footers", tbFussnoten.Text.ToString)
+            updManager.AddDataParameter("footers", tbFussnoten.Text)
             updManager.AddWhereParameter("autoid", m_CatalogID)
             updManager.PerformUpdate()
             ' Shown only when PerformUpdate returns without throwing.
