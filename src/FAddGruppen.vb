@@ -57,8 +57,8 @@ Public Class FAddGruppen
                 If m_UgrpId > 0 Then
                     ' The next item number is read just before the insert and passed as the first
                     ' value of the new entry.
-                    Dim lastitemnumber As Integer = TORTERIO.BLL.FMUmweltRechtsregisterLayer.GetNextItemNumberRights(m_CatalogIDRef, m_OgrpId, m_UgrpId, m_ds)
-                    TORTERIO.BLL.FMUmweltRechtsregisterLayer.InsertItemRights(m_CatalogIDRef, m_OgrpId, m_UgrpId, "", New TORTERIO.BLL.Uwm.CatalogItemRightsRef(lastitemnumber, "", TextBox1.Text, "", "", "", "", "", "", "", "", "", "", "", ""), m_ds)
+                    Dim nextItemNumber As Integer = TORTERIO.BLL.FMUmweltRechtsregisterLayer.GetNextItemNumberRights(m_CatalogIDRef, m_OgrpId, m_UgrpId, m_ds)
+                    TORTERIO.BLL.FMUmweltRechtsregisterLayer.InsertItemRights(m_CatalogIDRef, m_OgrpId, m_UgrpId, "", New TORTERIO.BLL.Uwm.CatalogItemRightsRef(nextItemNumber, "", TextBox1.Text, "", "", "", "", "", "", "", "", "", "", "", ""), m_ds)
 
                 ElseIf m_OgrpId > 0 AndAlso m_UgrpId = 0 Then
                     TORTERIO.BLL.FMUmweltRechtsregisterLayer.InsertUGroup(m_CatalogIDRef, m_OgrpId, TextBox1.Text, m_ds)

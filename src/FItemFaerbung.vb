@@ -213,11 +213,11 @@ Public Class FItemFaerbung
             ' Negative indices mean a header was double-clicked.
             If (e.RowIndex >= 0) AndAlso (e.ColumnIndex >= 0) Then
                 If dgZuweisung.Columns(e.ColumnIndex).Name = "colColorName" Then
-                    Dim col As New ColorDialog
-                    If col.ShowDialog() = DialogResult.OK Then
+                    Dim dlg As New ColorDialog
+                    If dlg.ShowDialog() = DialogResult.OK Then
                         ' The integer is stored as text in the String column. CellFormatting
                         ' converts it back with CInt when repainting.
-                        dgZuweisung.Rows(e.RowIndex).Cells("colARGB").Value = col.Color.ToArgb
+                        dgZuweisung.Rows(e.RowIndex).Cells("colARGB").Value = dlg.Color.ToArgb
                         cmdSpeichern.Enabled = True
                     End If
                 End If

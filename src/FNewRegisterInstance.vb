@@ -81,8 +81,8 @@ Public Class FNewRegisterInstance
             sql = "select * from t_umw_items where berid=130 and catalogidref=" & CInt(cbRechtsregisterdef.SelectedValue)
             resdt = m_datasource.RunQuery(sql)
 
-            Dim irecuritemlieg As Object = FMUmweltRechtsregisterLayer.SelectItemsLieg(CInt(cbRechtsregisterdef.SelectedValue), registerid, m_datasource)
-            For Each iRe As TORTERIO.BLL.Uwm.CatalogItemRightsIns In irecuritemlieg
+            Dim itemsLieg As Object = FMUmweltRechtsregisterLayer.SelectItemsLieg(CInt(cbRechtsregisterdef.SelectedValue), registerid, m_datasource)
+            For Each iRe As TORTERIO.BLL.Uwm.CatalogItemRightsIns In itemsLieg
                 FMUmweltRechtsregisterLayer.UpdateItemRightsLieg(iRe, m_uid, m_datasource)
             Next
 

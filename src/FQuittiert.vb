@@ -10,14 +10,14 @@ Public Class FQuittiert
     ''' </summary>
     Private m_Result As DialogResult = Windows.Forms.DialogResult.Cancel
     Private m_SingleQuit As Boolean
-    Public Sub New(ByVal ds As TORTERIO.XMLStructure.TORTERIODataSource, ByVal AutoidItems As Generic.List(Of Integer), ByVal Rechsregister As Boolean, ByVal singleQuit As Boolean)
+    Public Sub New(ByVal ds As TORTERIO.XMLStructure.TORTERIODataSource, ByVal AutoidItems As Generic.List(Of Integer), ByVal Rechtsregister As Boolean, ByVal singleQuit As Boolean)
         ' Dieser Aufruf ist für den Designer erforderlich.
         InitializeComponent()
         m_ds = ds
         m_AutoID_Items = AutoidItems
         ' The user ID is captured once, when the dialog is built.
         m_uid = DRARALIOSecurityProvider.CurrentUser.ID
-        m_Rechtsreg = Rechsregister
+        m_Rechtsreg = Rechtsregister
         m_SingleQuit = singleQuit
 
 
@@ -32,10 +32,10 @@ Public Class FQuittiert
         
 
     End Sub
-    Public Sub New(ByVal ds As TORTERIO.XMLStructure.TORTERIODataSource, ByVal AutoidItems As Integer, ByVal Rechsregister As Boolean)
+    Public Sub New(ByVal ds As TORTERIO.XMLStructure.TORTERIODataSource, ByVal AutoidItems As Integer, ByVal Rechtsregister As Boolean)
         ' The single-item constructor always sets singleQuit to True, which enables the "already
         ' signed off" message.
-        Me.New(ds, New Generic.List(Of Integer)(New Integer() {AutoidItems}), Rechsregister, True)
+        Me.New(ds, New Generic.List(Of Integer)(New Integer() {AutoidItems}), Rechtsregister, True)
 
 
     End Sub
@@ -43,13 +43,13 @@ Public Class FQuittiert
 
         Try
             AddTextboxColumnToDG(Me.dgQuittiert, "colName", "Name", "ident", 10, 140, DataGridViewAutoSizeColumnsMode.Fill, True)
-            Dim dataGridViewColumn5 As New DataGridViewTextBoxColumn()
-            dataGridViewColumn5.Name = "colCheck"
-            dataGridViewColumn5.DataPropertyName = "checkTxt"
-            dataGridViewColumn5.HeaderText = "ist quittiert"
-            dataGridViewColumn5.ToolTipText = ""
-            dataGridViewColumn5.ReadOnly = True
-            Me.dgQuittiert.Columns.Add(dataGridViewColumn5)
+            Dim checkColumn As New DataGridViewTextBoxColumn()
+            checkColumn.Name = "colCheck"
+            checkColumn.DataPropertyName = "checkTxt"
+            checkColumn.HeaderText = "ist quittiert"
+            checkColumn.ToolTipText = ""
+            checkColumn.ReadOnly = True
+            Me.dgQuittiert.Columns.Add(checkColumn)
 
 
         Catch ex As Exception
