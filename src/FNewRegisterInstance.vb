@@ -14,7 +14,7 @@ Public Class FNewRegisterInstance
         m_uid = DRARALIOSecurityProvider.CurrentUser.ID
     End Sub
 
-    Private Sub FneueRechtsregisterZuweisung_Load() Handles MyBase.Load
+    Private Sub FNewRegisterInstance_Load() Handles MyBase.Load
         Try
             Dim resdt As DataTable
 
@@ -81,8 +81,8 @@ Public Class FNewRegisterInstance
             sql = "select * from t_umw_items where berid=130 and catalogidref=" & CInt(cbRechtsregisterdef.SelectedValue)
             resdt = m_datasource.RunQuery(sql)
 
-            Dim irecuritemlieg As Object = FMUmweltRechtsregisterLayer.SelectItemsLieg(CInt(cbRechtsregisterdef.SelectedValue), registerid, m_datasource)
-            For Each iRe As TORTERIO.BLL.Uwm.CatalogItemRightsIns In irecuritemlieg
+            Dim itemsLieg As Object = FMUmweltRechtsregisterLayer.SelectItemsLieg(CInt(cbRechtsregisterdef.SelectedValue), registerid, m_datasource)
+            For Each iRe As TORTERIO.BLL.Uwm.CatalogItemRightsIns In itemsLieg
                 FMUmweltRechtsregisterLayer.UpdateItemRightsLieg(iRe, m_uid, m_datasource)
             Next
 
@@ -95,7 +95,7 @@ Public Class FNewRegisterInstance
         Try
             ' This reloads the definitions and resets the year to the current year, discarding the
             ' user's choices. The checkbox is hidden, so only code can raise this event.
-            FneueRechtsregisterZuweisung_Load()
+            FNewRegisterInstance_Load()
 
         Catch ex As Exception
 
