@@ -94,7 +94,6 @@ Public Class FSortZuw
 
         Try
 
-            Dim SQLWhere As String = ""
             Dim i As New BLL.InsertUpateManager(m_ds, "t_umw_items")
             i.AddDataParameter("catalogOid", cmbObergrp.SelectedValue)
             i.AddDataParameter("catalogUid", cmbUntergrp.SelectedValue)

@@ -118,16 +118,6 @@ Public Class FSortierung
             ' Replaces m_dt, so any edits not yet saved are dropped.
             m_dt = m_ds.RunQuery(sql)
 
-
-            Dim dtneu As New DataTable
-            dtneu = m_dt.Clone
-            Dim lstID As New List(Of Integer)
-            For Each r As DataRow In m_dt.Rows
-
-                Dim rn = dtneu.NewRow
-
-            Next
-
             dgStammdaten.DataSource = m_dt
 
         Catch ex As Exception
@@ -176,9 +166,7 @@ Public Class FSortierung
                 If r.RowState = DataRowState.Modified Then
                     ' Passes only if a subgroup row with this ID exists under this group ID.
                     Dim sql As String = "select * from t_umw_gruppen where berid=120 and ogrpid=" & r("item_ogroup_id") & " and autoid=" & r("item_ugroup_id")
-                    Dim tmp = m_ds.RunQuery(sql)
-
-                    If tmp.Rows.Count > 0 Then
+                    If m_ds.RunQuery(sql).Rows.Count > 0 Then
                     Else
                         canSpeichern = False
                         MsgBox("Ugroup und Ogroup passen bei der ID:" & r("item_id") & " nicht zusammen", MsgBoxStyle.Information)
