@@ -18,8 +18,7 @@ Public Class FZuwLieg
         Me.dgZuw.AutoGenerateColumns = False
         LoadStruktur()
         LoadComboCatalog()
-        ' The lookup and label use only the first six characters of m_rkvid, so an id shorter than
-        ' six characters throws here.
+        ' The lookup uses only the first six characters of m_rkvid; a shorter id is used whole.
         Me.lbLiegenschaft.Text = "Zuweisungen zur Liegenschaft: " + FMLiegenschaftsLayer.GetLiegDaten(m_ds, Strings.Left(m_rkvid, 6), True, False) + "(" + m_rkvid + ")"
     End Sub
 
@@ -83,8 +82,6 @@ Public Class FZuwLieg
     Private Sub LoadDaten()
         Dim sql As String
         Try
-            sql = ""
-
             ' The "chk" and "infoobjekttyp" columns start at 0 and are set per row below.
             ' DataTable column names ignore case, so row("CHK") and the "chk" grid binding reach
             ' the same column.
@@ -145,7 +142,7 @@ Public Class FZuwLieg
                         End If
                         If Not ischeckt Then
                             If strLieg.Length = 6 Then
-                                If strLieg = Strings.Left(m_rkvid.ToString, 6) Then
+                                If strLieg = Strings.Left(m_rkvid, 6) Then
                                     row("CHK") = 1
                                 End If
                             End If
@@ -287,12 +284,12 @@ Public Class FZuwLieg
                                     newliegid &= strLieg & ","
                                 End If
                             Next
-                            Dim sql As String = "update t_umw_items set liegid='" & newliegid.ToString.TrimEnd(",").Replace("'", "''") & "' where autoid=" & row("itemid")
+                            Dim sql As String = "update t_umw_items set liegid='" & newliegid.TrimEnd(",").Replace("'", "''") & "' where autoid=" & row("itemid")
                             ' The log record is written before the update, so it also exists when
                             ' the update fails.
                             FMUmweltLayer.InsertLogSQL(m_ds, "Umweltmanagement", "", "Speichern Liegzuw", sql)
                             m_ds.ExcecuteNonQuery(sql)
-                            row("liegid") = newliegid.ToString.TrimEnd(",")
+                            row("liegid") = newliegid.TrimEnd(",")
                         Else 'Zuweisen
                             If CBool(row("chk")) = True AndAlso Not row("liegid").ToString.Split(",").Contains(m_rkvid) Then
                                 Dim newliegid As String = ""
