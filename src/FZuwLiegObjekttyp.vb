@@ -70,10 +70,10 @@ Public Class FZuwLiegObjekttyp
                 Dim spl() As String = dt.Rows(0)("objekttyp").ToString().Split(","c)
                 For Each sp As String In spl
                     Dim dr As DataRow = m_dt.NewRow
-                    dr("objekttyp") = sp.ToString
+                    dr("objekttyp") = sp
                     dr("chk") = True
                     ' Empty entries are skipped, such as an empty column or the gap in "A,,B".
-                    If sp.ToString <> String.Empty Then
+                    If sp <> String.Empty Then
                         m_dt.Rows.Add(dr)
                     End If
 
@@ -126,7 +126,7 @@ Public Class FZuwLiegObjekttyp
 
             ' Drops the trailing comma and doubles single quotes for the SQL literal. For example,
             ' ticked "A" and "B'C" give 'A,B''C'. With nothing ticked, an empty string is stored.
-            SQL = "update t_umw_items set objekttyp='" & StrObjekttypen.ToString.TrimEnd(","c).Replace("'", "''") & "' where autoid=" & m_ItemAutoid
+            SQL = "update t_umw_items set objekttyp='" & StrObjekttypen.TrimEnd(","c).Replace("'", "''") & "' where autoid=" & m_ItemAutoid
 
             ' The log entry is written before the update runs.
             FMUmweltLayer.InsertLogSQL(m_ds, "Umweltmanagement", "", "Speichern Objekttypen", SQL)
