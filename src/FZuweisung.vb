@@ -168,39 +168,36 @@ Public Class FZuweisung
     Private Sub cmdZuweisen_Click(sender As Object, e As EventArgs) Handles cmdZuweisen.Click
         Try
             Dim success As Boolean = False
-            Dim sqlKat As String = ""
             ' Copying a definition onto itself is refused.
             If cmbFromDef.SelectedValue <> cmbToDef.SelectedValue Then ' andere katalogid
 
-                Dim fromAutoId As Integer = CType(cmbFromDef.SelectedValue, Integer)
                 Dim toAutoId As Integer = CType(cmbToDef.SelectedValue, Integer)
-                Dim dt As DataTable = DgZuweisung.DataSource
 
                 For Each dr As DataGridViewRow In dgZuweisung.Rows
                     Dim drv As DataRowView = dr.DataBoundItem
                     ' Only ticked rows are copied. An untouched checkbox does not equal True, so
                     ' its row is skipped.
                     If dr.Cells("colSelected").Value = True Then
-                        Dim fromKat As String
-                        fromKat = "select autoid from t_umw_definitionen where autoid=@autoid"
+                        Dim sqlKat As String
+                        sqlKat = "select autoid from t_umw_definitionen where autoid=@autoid"
                         ' This looks up the target definition. Its autoid becomes the new item's
                         ' catalogid.
-                        Dim dt1 As DataTable = m_ds.RunQuery(fromKat, New DbParameter() {m_ds.GetNewParameter("@autoid", cmbToDef.SelectedValue)})
+                        Dim dt1 As DataTable = m_ds.RunQuery(sqlKat, New DbParameter() {m_ds.GetNewParameter("@autoid", cmbToDef.SelectedValue)})
 
                         If dt1.Rows.Count > 0 Then
-                            Dim fromKatId As Integer = dt1.Rows(0).Item("autoid")
+                            Dim toKatId As Integer = dt1.Rows(0).Item("autoid")
                             ' Groups are matched by name inside the target definition. -1 means
                             ' not found, and the group is then created. A renamed group therefore
                             ' yields a new group.
-                            Dim fromOgrpAutoId As Integer = BLL.FMUmweltRechtsregisterLayer.SelectOGroupIdByName(m_ds, toAutoId, dr.Cells("colOGrp").Value)
-                            If fromOgrpAutoId = -1 Then
-                                fromOgrpAutoId = BLL.FMUmweltRechtsregisterLayer.InsertOGroup(toAutoId, dr.Cells("colOGrp").Value, m_ds)
+                            Dim toOgrpAutoId As Integer = BLL.FMUmweltRechtsregisterLayer.SelectOGroupIdByName(m_ds, toAutoId, dr.Cells("colOGrp").Value)
+                            If toOgrpAutoId = -1 Then
+                                toOgrpAutoId = BLL.FMUmweltRechtsregisterLayer.InsertOGroup(toAutoId, dr.Cells("colOGrp").Value, m_ds)
                             End If
                             ' The U group is searched and created under the target's O group, not
                             ' the source's.
-                            Dim fromUgrpAutoId As Integer = BLL.FMUmweltRechtsregisterLayer.SelectUGroupIdByName(m_ds, toAutoId, fromOgrpAutoId, dr.Cells("colUGrp").Value)
-                            If fromUgrpAutoId = -1 Then
-                                fromUgrpAutoId = BLL.FMUmweltRechtsregisterLayer.InsertUGroup(toAutoId, fromOgrpAutoId, dr.Cells("colUGrp").Value, m_ds)
+                            Dim toUgrpAutoId As Integer = BLL.FMUmweltRechtsregisterLayer.SelectUGroupIdByName(m_ds, toAutoId, toOgrpAutoId, dr.Cells("colUGrp").Value)
+                            If toUgrpAutoId = -1 Then
+                                toUgrpAutoId = BLL.FMUmweltRechtsregisterLayer.InsertUGroup(toAutoId, toOgrpAutoId, dr.Cells("colUGrp").Value, m_ds)
                             End If
 
                             Dim sql As String
@@ -223,16 +220,16 @@ Public Class FZuweisung
                             ' Duplicate check: same target definition, same O and U group and same
                             ' relevanteVerpflichtung among non-deleted items. A match shows a
                             ' message and the loop carries on with the next row.
-                            spa = "select * from t_umw_items where catalogidref=" & toAutoId & " and catalogOid=" & fromOgrpAutoId & vbNewLine
-                            spa &= " and catalogUid=" & fromUgrpAutoId & " and berid=" & 130 & " and relevanteVerpflichtung=@verpfl  and (status is null or status <> 'del') "
+                            spa = "select * from t_umw_items where catalogidref=" & toAutoId & " and catalogOid=" & toOgrpAutoId & vbNewLine
+                            spa &= " and catalogUid=" & toUgrpAutoId & " and berid=" & 130 & " and relevanteVerpflichtung=@verpfl  and (status is null or status <> 'del') "
 
                             Dim dts As DataTable = m_ds.RunQuery(spa, New DbParameter() {m_ds.GetNewParameter("@verpfl", dr.Cells("colRelVerpf").Value)})
 
                             If dts.Rows.Count = 0 Then
                                 Dim insManager As New BLL.InsertUpateManager(m_ds, "T_UMW_ITEMS")
-                                insManager.AddDataParameter("catalogid", fromKatId)
-                                insManager.AddDataParameter("catalogOid", fromOgrpAutoId)
-                                insManager.AddDataParameter("catalogUid", fromUgrpAutoId)
+                                insManager.AddDataParameter("catalogid", toKatId)
+                                insManager.AddDataParameter("catalogOid", toOgrpAutoId)
+                                insManager.AddDataParameter("catalogUid", toUgrpAutoId)
                                 insManager.AddDataParameter("berid", 130)
                                 insManager.AddDataParameter("relevanteVerpflichtung", dr.Cells("colRelVerpf").Value)
                                 insManager.AddDataParameter("catalogIDRef", cmbToDef.SelectedValue)
@@ -263,8 +260,8 @@ Public Class FZuweisung
                                 MsgBox("Eintrag bereits vorhanden. ", MsgBoxStyle.Information)
                             End If
                         Else
-                            MsgBox("sql_kat" & fromKat)
-                            Utilites.Clipboard.SetText(fromKat)
+                            MsgBox("sql_kat" & sqlKat)
+                            Utilites.Clipboard.SetText(sqlKat)
                         End If
                     End If
                 Next
