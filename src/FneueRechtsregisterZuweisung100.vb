@@ -233,20 +233,15 @@ Public Class FneueRechtsregisterZuweisung100
                         objInsert1.AddDataParameter("FromAnlagen", drRef("fromAnlagen"))
 
                         'Wie wird Verpflichtung umgesetzt
-                        Dim verpfelichtungWie As String = ""
-                        Dim VerantwortungBemerkung As String = ""
-                        Dim Verantwortung1 As String = ""
 
                         '<VerpflichtungWie>61005#</VerpflichtungWie>
                         If Me.cbWie.SelectedValue = 2 Then
 
                             If Not drRef("verpflichtungWie").ToString = dr("VerpflichtungWie").ToString Then
                                 objInsert1.AddDataParameter("VerpflichtungWie", dr("VerpflichtungWie"))
-                                verpfelichtungWie = dr("verpflichtungWie").ToString
                             Else
 
                                 objInsert1.AddDataParameter("VerpflichtungWie", drRef("VerpflichtungWie"))
-                                verpfelichtungWie = drRef("VerpflichtungWie").ToString
                             End If
 
                         End If
@@ -254,11 +249,9 @@ Public Class FneueRechtsregisterZuweisung100
                             'Verantwortungsbemerkung
                             If Not drRef("Verantwortungsbemerkung").ToString = dr("Verantwortungsbemerkung").ToString Then
                                 objInsert1.AddDataParameter("Verantwortungsbemerkung", dr("Verantwortungsbemerkung"))
-                                VerantwortungBemerkung = dr("Verantwortungsbemerkung").ToString
 
                             Else
                                 objInsert1.AddDataParameter("Verantwortungsbemerkung", drRef("Verantwortungsbemerkung"))
-                                VerantwortungBemerkung = drRef("Verantwortungsbemerkung").ToString
 
                             End If
 
@@ -271,10 +264,8 @@ Public Class FneueRechtsregisterZuweisung100
 
                             If Not drRef("Verantwortung").ToString = dr("Verantwortung").ToString Then
                                 objInsert1.AddDataParameter("Verantwortung", dr("Verantwortung"))
-                                Verantwortung1 = dr("verantwortung").ToString
                             Else
                                 objInsert1.AddDataParameter("Verantwortung", drRef("Verantwortung"))
-                                Verantwortung1 = drRef("verantwortung").ToString
                             End If
                         Else
                             'Neu nur reale Personen bei Übernahme
@@ -399,9 +390,9 @@ Public Class FneueRechtsregisterZuweisung100
 
                     Dim verfok As String = ""
 
-                    For Each sValue As String In objCatalog.Verantwortung.ToString.Split(";")
+                    For Each sValue As String In objCatalog.Verantwortung.Split(";")
                         If Not sValue = String.Empty Then
-                            sqliegpunkte = "Select * From t_fms_person where pnr='" & sValue.ToString().Replace(";", "").Replace("'", "''") & "'"
+                            sqliegpunkte = "Select * From t_fms_person where pnr='" & sValue.Replace(";", "").Replace("'", "''") & "'"
                             Dim arraydata As DataTable = Me.m_datasource.RunQuery(sqliegpunkte)
                             ' Only numbers found in t_fms_person go through the virtual-person
                             ' lookup; any other entry is kept as it stands.
@@ -420,8 +411,8 @@ Public Class FneueRechtsregisterZuweisung100
                                 ' ten, or Substring(7, 3) throws and the outer Catch ends the
                                 ' whole save.
                                 If (Me.m_rkvID.Length > 6) Then
-                                    sqlpnrs = "select   dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.ToString().Replace(";", "").Replace("'", "''") & "')" & vbNewLine
-                                    sqlpnrs &= "And lieg_id='" & Me.m_rkvID.ToString().Substring(0, 6).Replace("'", "''") & "' and obj_id = '" & Me.m_rkvID.ToString().Substring(7, 3).Replace("'", "''") & "'"
+                                    sqlpnrs = "select   dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.Replace(";", "").Replace("'", "''") & "')" & vbNewLine
+                                    sqlpnrs &= "And lieg_id='" & Me.m_rkvID.Substring(0, 6).Replace("'", "''") & "' and obj_id = '" & Me.m_rkvID.Substring(7, 3).Replace("'", "''") & "'"
                                     dt_GewaehlteVirtuellePersonData = Me.m_datasource.RunQuery(sqlpnrs)
                                 End If
 
@@ -431,8 +422,8 @@ Public Class FneueRechtsregisterZuweisung100
                                     sValue = dt_GewaehlteVirtuellePersonData.Rows(0)("PNR")
                                 Else
 
-                                    sqlpnrs = "select  dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.ToString().Replace(";", "").Replace("'", "''") & "')" & vbNewLine
-                                    sqlpnrs &= "And lieg_id='" & Strings.Left(Me.m_rkvID.ToString(), 6).Replace("'", "''") & "' and obj_id is null"
+                                    sqlpnrs = "select  dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.Replace(";", "").Replace("'", "''") & "')" & vbNewLine
+                                    sqlpnrs &= "And lieg_id='" & Strings.Left(Me.m_rkvID, 6).Replace("'", "''") & "' and obj_id is null"
 
 
                                     Dim dt_VirtuellePersonData As DataTable = Me.m_datasource.RunQuery(sqlpnrs)
@@ -440,7 +431,7 @@ Public Class FneueRechtsregisterZuweisung100
                                         sValue = dt_VirtuellePersonData.Rows(0)("PNR")
 
                                     Else
-                                        Dim sqlpnrsbase As String = "Select    dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.ToString().Replace(";", "").Replace("'", "''") & "')" & vbNewLine
+                                        Dim sqlpnrsbase As String = "Select    dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.Replace(";", "").Replace("'", "''") & "')" & vbNewLine
                                         sqlpnrsbase &= "And lieg_id Is null And obj_id Is null "
                                         Dim dt_VirtuellePersonDataBase As DataTable = Me.m_datasource.RunQuery(sqlpnrsbase)
 
@@ -452,7 +443,7 @@ Public Class FneueRechtsregisterZuweisung100
                                             'Neu nur reale Personen bei Übernahme
                                             Dim objRealeS As New HashSet(Of String)
                                             Dim real_ver As String = ""
-                                            For Each sValueneu As String In sValue.ToString().Split(";")
+                                            For Each sValueneu As String In sValue.Split(";")
                                                 If Not sValueneu = String.Empty Then
                                                     Call TORTERIO.BLL.FMPersonVirtuelle.GetZuweisungRealePersonen(Me.m_datasource, sValueneu, True, 1, objRealeS)
                                                 End If
@@ -473,7 +464,7 @@ Public Class FneueRechtsregisterZuweisung100
                             If Not verfok = String.Empty Then
 
                                 'Abfragen ob bereits vorhanden doppelten Namen abfragen
-                                For Each Value As String In sValue.ToString.Split(";")
+                                For Each Value As String In sValue.Split(";")
                                     If Not Value = String.Empty Then
                                         If verfok.Contains(Value) Then
                                             'Verantwortung bereits vorhanden
@@ -491,9 +482,9 @@ Public Class FneueRechtsregisterZuweisung100
                     ' without a trailing one, and the list stays empty when no entry was given.
                     objCatalog.Verantwortung = verfok
 
-                    For Each sValue As String In objCatalog.Bearbeiter.ToString.Split(";")
+                    For Each sValue As String In objCatalog.Bearbeiter.Split(";")
                         If Not sValue = String.Empty Then
-                            sqliegpunkte = "Select * From t_fms_person where pnr='" & sValue.ToString().Replace(";", "").Replace("'", "''") & "'"
+                            sqliegpunkte = "Select * From t_fms_person where pnr='" & sValue.Replace(";", "").Replace("'", "''") & "'"
 
                             Dim arraydata As DataTable = Me.m_datasource.RunQuery(sqliegpunkte)
                             If (arraydata.Rows.Count > 0) Then
@@ -502,8 +493,8 @@ Public Class FneueRechtsregisterZuweisung100
                                 'Einfügen virutalle Personen automatik beim Anlegen mit spezieller id Vorrang
                                 Dim dt_GewaehlteVirtuellePersonData As DataTable = Nothing
                                 If (Me.m_rkvID.Length > 6) Then
-                                    sqlpnrs = "select   dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.ToString().Replace(";", "").Replace("'", "''") & "')" & vbNewLine
-                                    sqlpnrs &= "And lieg_id='" & Me.m_rkvID.ToString().Substring(0, 6).Replace("'", "''") & "' and obj_id = '" & Me.m_rkvID.ToString().Substring(7, 3).Replace("'", "''") & "'"
+                                    sqlpnrs = "select   dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.Replace(";", "").Replace("'", "''") & "')" & vbNewLine
+                                    sqlpnrs &= "And lieg_id='" & Me.m_rkvID.Substring(0, 6).Replace("'", "''") & "' and obj_id = '" & Me.m_rkvID.Substring(7, 3).Replace("'", "''") & "'"
                                     dt_GewaehlteVirtuellePersonData = Me.m_datasource.RunQuery(sqlpnrs)
                                 End If
 
@@ -511,14 +502,14 @@ Public Class FneueRechtsregisterZuweisung100
                                     sValue = dt_GewaehlteVirtuellePersonData.Rows(0)("PNR")
                                 Else
 
-                                    sqlpnrs = "select  dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.ToString().Replace(";", "").Replace("'", "''") & "')" & vbNewLine
-                                    sqlpnrs &= "And lieg_id='" & Strings.Left(Me.m_rkvID.ToString(), 6).Replace("'", "''") & "' and obj_id is null"
+                                    sqlpnrs = "select  dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.Replace(";", "").Replace("'", "''") & "')" & vbNewLine
+                                    sqlpnrs &= "And lieg_id='" & Strings.Left(Me.m_rkvID, 6).Replace("'", "''") & "' and obj_id is null"
                                     Dim dt_VirtuellePersonData As DataTable = Me.m_datasource.RunQuery(sqlpnrs)
                                     If (dt_VirtuellePersonData.Rows.Count > 0) AndAlso (dt_VirtuellePersonData.Rows(0)("PNR") <> String.Empty) Then
                                         sValue = dt_VirtuellePersonData.Rows(0)("PNR")
 
                                     Else
-                                        Dim sqlpnrsbase As String = "Select    dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.ToString().Replace(";", "").Replace("'", "''") & "')" & vbNewLine
+                                        Dim sqlpnrsbase As String = "Select    dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.Replace(";", "").Replace("'", "''") & "')" & vbNewLine
                                         sqlpnrsbase &= "And lieg_id Is null And obj_id Is null "
                                         Dim dt_VirtuellePersonDataBase As DataTable = Me.m_datasource.RunQuery(sqlpnrsbase)
 
@@ -530,7 +521,7 @@ Public Class FneueRechtsregisterZuweisung100
                                             'Neu nur reale Personen bei Übernahme
                                             Dim objRealeS As New HashSet(Of String)
                                             Dim real_ver As String = ""
-                                            For Each sValueneu As String In sValue.ToString().Split(";")
+                                            For Each sValueneu As String In sValue.Split(";")
                                                 If Not sValueneu = String.Empty Then
                                                     Call TORTERIO.BLL.FMPersonVirtuelle.GetZuweisungRealePersonen(Me.m_datasource, sValueneu, True, 1, objRealeS)
                                                 End If
@@ -551,7 +542,7 @@ Public Class FneueRechtsregisterZuweisung100
                             If Not verError = String.Empty Then
 
                                 'Abfragen ob bereits vorhanden doppelten Namen abfragen
-                                For Each Value As String In sValue.ToString.Split(";")
+                                For Each Value As String In sValue.Split(";")
                                     If Not Value = String.Empty Then
                                         If verError.Contains(Value) Then
                                             'Verantwortung bereits vorhanden
