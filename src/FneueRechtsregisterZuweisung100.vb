@@ -166,7 +166,7 @@ Public Class FneueRechtsregisterZuweisung100
     Private Sub cmdSave_Click(sender As System.Object, e As System.EventArgs) Handles cmdSave.Click
         Try
 
-            Dim sqliegpunkte As String = ""
+            Dim sqlPerson As String = ""
             Dim sqlp As String = ""
             Dim newcatalogID As Integer = 0
             ' With a comparison register, its items are copied one by one. Otherwise the register
@@ -197,19 +197,19 @@ Public Class FneueRechtsregisterZuweisung100
 
                 'Prüfen ob schon zugewiesen 
                 For Each dr As DataRow In dataPunkterefCatalog.Rows
-                    Dim sqlp41 As String = ""
+                    Dim sqlRefItem As String = ""
 
-                    sqlp41 += "select ItemA.* " & vbNewLine
-                    sqlp41 += "from T_UMW_ITEMS as ItemA" & vbNewLine
+                    sqlRefItem += "select ItemA.* " & vbNewLine
+                    sqlRefItem += "from T_UMW_ITEMS as ItemA" & vbNewLine
                     ' The match is by ItemDefID, not AutoID, so the comparison register may stem
                     ' from another definition. Only the first match is used, and an item with no
                     ' match in the chosen definition is not created.
-                    sqlp41 += " where itema.BerID=130 and ItemDefID=" & dr("itemdefid130") & "  and ItemA.CatalogIDref=" & Me.cbRechtsregisterdef.SelectedValue & vbNewLine
+                    sqlRefItem += " where itema.BerID=130 and ItemDefID=" & dr("itemdefid130") & "  and ItemA.CatalogIDref=" & Me.cbRechtsregisterdef.SelectedValue & vbNewLine
 
-                    Dim datarefrow As DataTable = Me.m_datasource.RunQuery(sqlp41)
+                    Dim dtRefItem As DataTable = Me.m_datasource.RunQuery(sqlRefItem)
 
-                    If datarefrow.Rows.Count > 0 Then
-                        Dim drRef As DataRow = datarefrow.Rows(0)
+                    If dtRefItem.Rows.Count > 0 Then
+                        Dim drRef As DataRow = dtRefItem.Rows(0)
 
                         ' The new item belongs to the new register (catalogid, BerID 230) and
                         ' points back to the definition item (itemidref, catalogidref). Its
@@ -383,20 +383,18 @@ Public Class FneueRechtsregisterZuweisung100
                 End If
                 If newcatalogID = 0 Then Exit Sub
 
-                Dim datax = FMUmweltRechtsregisterLayer.SelectItemsLieg(Me.cbRechtsregisterdef.SelectedValue, newcatalogID, Me.m_datasource)
+                For Each objCatalog As TORTERIO.BLL.Uwm.CatalogItemRightsIns In FMUmweltRechtsregisterLayer.SelectItemsLieg(Me.cbRechtsregisterdef.SelectedValue, newcatalogID, Me.m_datasource)
+                    Dim neueBearbeiter As String = ""
 
-                For Each objCatalog As TORTERIO.BLL.Uwm.CatalogItemRightsIns In datax
-                    Dim verError As String = ""
-
-                    Dim verfok As String = ""
+                    Dim neueVerantwortung As String = ""
 
                     For Each sValue As String In objCatalog.Verantwortung.Split(";")
                         If Not sValue = String.Empty Then
-                            sqliegpunkte = "Select * From t_fms_person where pnr='" & sValue.Replace(";", "").Replace("'", "''") & "'"
-                            Dim arraydata As DataTable = Me.m_datasource.RunQuery(sqliegpunkte)
+                            sqlPerson = "Select * From t_fms_person where pnr='" & sValue.Replace(";", "").Replace("'", "''") & "'"
+                            Dim dtPerson As DataTable = Me.m_datasource.RunQuery(sqlPerson)
                             ' Only numbers found in t_fms_person go through the virtual-person
                             ' lookup; any other entry is kept as it stands.
-                            If (arraydata.Rows.Count > 0) Then
+                            If (dtPerson.Rows.Count > 0) Then
                                 Dim sqlpnrs As String = ""
 
                                 'Einfügen virutalle Personen automatik beim Anlegen mit spezieller id Vorrang
@@ -461,33 +459,33 @@ Public Class FneueRechtsregisterZuweisung100
                                 sValue = sValue.TrimEnd(";")
                             End If
 
-                            If Not verfok = String.Empty Then
+                            If Not neueVerantwortung = String.Empty Then
 
                                 'Abfragen ob bereits vorhanden doppelten Namen abfragen
                                 For Each Value As String In sValue.Split(";")
                                     If Not Value = String.Empty Then
-                                        If verfok.Contains(Value) Then
+                                        If neueVerantwortung.Contains(Value) Then
                                             'Verantwortung bereits vorhanden
                                         Else
-                                            verfok += ";" & Value
+                                            neueVerantwortung += ";" & Value
                                         End If
                                     End If
                                 Next
                             Else
-                                verfok = sValue
+                                neueVerantwortung = sValue
                             End If
                         End If
                     Next
                     ' The merged list replaces the item's persons. Entries are joined with ";"
                     ' without a trailing one, and the list stays empty when no entry was given.
-                    objCatalog.Verantwortung = verfok
+                    objCatalog.Verantwortung = neueVerantwortung
 
                     For Each sValue As String In objCatalog.Bearbeiter.Split(";")
                         If Not sValue = String.Empty Then
-                            sqliegpunkte = "Select * From t_fms_person where pnr='" & sValue.Replace(";", "").Replace("'", "''") & "'"
+                            sqlPerson = "Select * From t_fms_person where pnr='" & sValue.Replace(";", "").Replace("'", "''") & "'"
 
-                            Dim arraydata As DataTable = Me.m_datasource.RunQuery(sqliegpunkte)
-                            If (arraydata.Rows.Count > 0) Then
+                            Dim dtPerson As DataTable = Me.m_datasource.RunQuery(sqlPerson)
+                            If (dtPerson.Rows.Count > 0) Then
                                 Dim sqlpnrs As String = ""
 
                                 'Einfügen virutalle Personen automatik beim Anlegen mit spezieller id Vorrang
@@ -539,27 +537,27 @@ Public Class FneueRechtsregisterZuweisung100
                             End If
                             sValue = sValue.TrimEnd(";")
 
-                            If Not verError = String.Empty Then
+                            If Not neueBearbeiter = String.Empty Then
 
                                 'Abfragen ob bereits vorhanden doppelten Namen abfragen
                                 For Each Value As String In sValue.Split(";")
                                     If Not Value = String.Empty Then
-                                        If verError.Contains(Value) Then
+                                        If neueBearbeiter.Contains(Value) Then
                                             'Verantwortung bereits vorhanden
                                         Else
-                                            verError += ";" & Value
+                                            neueBearbeiter += ";" & Value
                                         End If
                                     End If
                                 Next
                             Else
-                                verError = sValue
+                                neueBearbeiter = sValue
                             End If
                         End If
 
                     Next
                     ' Bearbeiter is merged the same way as Verantwortung and replaces the item's
                     ' value.
-                    objCatalog.Bearbeiter = verError
+                    objCatalog.Bearbeiter = neueBearbeiter
 
                     ' Writes the resolved persons back for this item, with m_uid as the editing
                     ' user.
