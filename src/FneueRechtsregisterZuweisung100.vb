@@ -166,7 +166,7 @@ Public Class FneueRechtsregisterZuweisung100
     Private Sub cmdSave_Click(sender As System.Object, e As System.EventArgs) Handles cmdSave.Click
         Try
 
-            Dim sqliegpunkte As String = ""
+            Dim sqlPerson As String = ""
             Dim sqlp As String = ""
             Dim newcatalogID As Integer = 0
             ' With a comparison register, its items are copied one by one. Otherwise the register
@@ -197,19 +197,19 @@ Public Class FneueRechtsregisterZuweisung100
 
                 'Prüfen ob schon zugewiesen 
                 For Each dr As DataRow In dataPunkterefCatalog.Rows
-                    Dim sqlp41 As String = ""
+                    Dim sqlRefItem As String = ""
 
-                    sqlp41 += "select ItemA.* " & vbNewLine
-                    sqlp41 += "from T_UMW_ITEMS as ItemA" & vbNewLine
+                    sqlRefItem += "select ItemA.* " & vbNewLine
+                    sqlRefItem += "from T_UMW_ITEMS as ItemA" & vbNewLine
                     ' The match is by ItemDefID, not AutoID, so the comparison register may stem
                     ' from another definition. Only the first match is used, and an item with no
                     ' match in the chosen definition is not created.
-                    sqlp41 += " where itema.BerID=130 and ItemDefID=" & dr("itemdefid130") & "  and ItemA.CatalogIDref=" & Me.cbRechtsregisterdef.SelectedValue & vbNewLine
+                    sqlRefItem += " where itema.BerID=130 and ItemDefID=" & dr("itemdefid130") & "  and ItemA.CatalogIDref=" & Me.cbRechtsregisterdef.SelectedValue & vbNewLine
 
-                    Dim datarefrow As DataTable = Me.m_datasource.RunQuery(sqlp41)
+                    Dim dtRefItem As DataTable = Me.m_datasource.RunQuery(sqlRefItem)
 
-                    If datarefrow.Rows.Count > 0 Then
-                        Dim drRef As DataRow = datarefrow.Rows(0)
+                    If dtRefItem.Rows.Count > 0 Then
+                        Dim drRef As DataRow = dtRefItem.Rows(0)
 
                         ' The new item belongs to the new register (catalogid, BerID 230) and
                         ' points back to the definition item (itemidref, catalogidref). Its
@@ -233,20 +233,15 @@ Public Class FneueRechtsregisterZuweisung100
                         objInsert1.AddDataParameter("FromAnlagen", drRef("fromAnlagen"))
 
                         'Wie wird Verpflichtung umgesetzt
-                        Dim verpfelichtungWie As String = ""
-                        Dim VerantwortungBemerkung As String = ""
-                        Dim Verantwortung1 As String = ""
 
                         '<VerpflichtungWie>61005#</VerpflichtungWie>
                         If Me.cbWie.SelectedValue = 2 Then
 
                             If Not drRef("verpflichtungWie").ToString = dr("VerpflichtungWie").ToString Then
                                 objInsert1.AddDataParameter("VerpflichtungWie", dr("VerpflichtungWie"))
-                                verpfelichtungWie = dr("verpflichtungWie").ToString
                             Else
 
                                 objInsert1.AddDataParameter("VerpflichtungWie", drRef("VerpflichtungWie"))
-                                verpfelichtungWie = drRef("VerpflichtungWie").ToString
                             End If
 
                         End If
@@ -254,11 +249,9 @@ Public Class FneueRechtsregisterZuweisung100
                             'Verantwortungsbemerkung
                             If Not drRef("Verantwortungsbemerkung").ToString = dr("Verantwortungsbemerkung").ToString Then
                                 objInsert1.AddDataParameter("Verantwortungsbemerkung", dr("Verantwortungsbemerkung"))
-                                VerantwortungBemerkung = dr("Verantwortungsbemerkung").ToString
 
                             Else
                                 objInsert1.AddDataParameter("Verantwortungsbemerkung", drRef("Verantwortungsbemerkung"))
-                                VerantwortungBemerkung = drRef("Verantwortungsbemerkung").ToString
 
                             End If
 
@@ -271,10 +264,8 @@ Public Class FneueRechtsregisterZuweisung100
 
                             If Not drRef("Verantwortung").ToString = dr("Verantwortung").ToString Then
                                 objInsert1.AddDataParameter("Verantwortung", dr("Verantwortung"))
-                                Verantwortung1 = dr("verantwortung").ToString
                             Else
                                 objInsert1.AddDataParameter("Verantwortung", drRef("Verantwortung"))
-                                Verantwortung1 = drRef("verantwortung").ToString
                             End If
                         Else
                             'Neu nur reale Personen bei Übernahme
@@ -392,20 +383,18 @@ Public Class FneueRechtsregisterZuweisung100
                 End If
                 If newcatalogID = 0 Then Exit Sub
 
-                Dim datax = FMUmweltRechtsregisterLayer.SelectItemsLieg(Me.cbRechtsregisterdef.SelectedValue, newcatalogID, Me.m_datasource)
+                For Each objCatalog As TORTERIO.BLL.Uwm.CatalogItemRightsIns In FMUmweltRechtsregisterLayer.SelectItemsLieg(Me.cbRechtsregisterdef.SelectedValue, newcatalogID, Me.m_datasource)
+                    Dim neueBearbeiter As String = ""
 
-                For Each objCatalog As TORTERIO.BLL.Uwm.CatalogItemRightsIns In datax
-                    Dim verError As String = ""
+                    Dim neueVerantwortung As String = ""
 
-                    Dim verfok As String = ""
-
-                    For Each sValue As String In objCatalog.Verantwortung.ToString.Split(";")
+                    For Each sValue As String In objCatalog.Verantwortung.Split(";")
                         If Not sValue = String.Empty Then
-                            sqliegpunkte = "Select * From t_fms_person where pnr='" & sValue.ToString().Replace(";", "").Replace("'", "''") & "'"
-                            Dim arraydata As DataTable = Me.m_datasource.RunQuery(sqliegpunkte)
+                            sqlPerson = "Select * From t_fms_person where pnr='" & sValue.Replace(";", "").Replace("'", "''") & "'"
+                            Dim dtPerson As DataTable = Me.m_datasource.RunQuery(sqlPerson)
                             ' Only numbers found in t_fms_person go through the virtual-person
                             ' lookup; any other entry is kept as it stands.
-                            If (arraydata.Rows.Count > 0) Then
+                            If (dtPerson.Rows.Count > 0) Then
                                 Dim sqlpnrs As String = ""
 
                                 'Einfügen virutalle Personen automatik beim Anlegen mit spezieller id Vorrang
@@ -420,8 +409,8 @@ Public Class FneueRechtsregisterZuweisung100
                                 ' ten, or Substring(7, 3) throws and the outer Catch ends the
                                 ' whole save.
                                 If (Me.m_rkvID.Length > 6) Then
-                                    sqlpnrs = "select   dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.ToString().Replace(";", "").Replace("'", "''") & "')" & vbNewLine
-                                    sqlpnrs &= "And lieg_id='" & Me.m_rkvID.ToString().Substring(0, 6).Replace("'", "''") & "' and obj_id = '" & Me.m_rkvID.ToString().Substring(7, 3).Replace("'", "''") & "'"
+                                    sqlpnrs = "select   dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.Replace(";", "").Replace("'", "''") & "')" & vbNewLine
+                                    sqlpnrs &= "And lieg_id='" & Me.m_rkvID.Substring(0, 6).Replace("'", "''") & "' and obj_id = '" & Me.m_rkvID.Substring(7, 3).Replace("'", "''") & "'"
                                     dt_GewaehlteVirtuellePersonData = Me.m_datasource.RunQuery(sqlpnrs)
                                 End If
 
@@ -431,8 +420,8 @@ Public Class FneueRechtsregisterZuweisung100
                                     sValue = dt_GewaehlteVirtuellePersonData.Rows(0)("PNR")
                                 Else
 
-                                    sqlpnrs = "select  dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.ToString().Replace(";", "").Replace("'", "''") & "')" & vbNewLine
-                                    sqlpnrs &= "And lieg_id='" & Strings.Left(Me.m_rkvID.ToString(), 6).Replace("'", "''") & "' and obj_id is null"
+                                    sqlpnrs = "select  dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.Replace(";", "").Replace("'", "''") & "')" & vbNewLine
+                                    sqlpnrs &= "And lieg_id='" & Strings.Left(Me.m_rkvID, 6).Replace("'", "''") & "' and obj_id is null"
 
 
                                     Dim dt_VirtuellePersonData As DataTable = Me.m_datasource.RunQuery(sqlpnrs)
@@ -440,7 +429,7 @@ Public Class FneueRechtsregisterZuweisung100
                                         sValue = dt_VirtuellePersonData.Rows(0)("PNR")
 
                                     Else
-                                        Dim sqlpnrsbase As String = "Select    dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.ToString().Replace(";", "").Replace("'", "''") & "')" & vbNewLine
+                                        Dim sqlpnrsbase As String = "Select    dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.Replace(";", "").Replace("'", "''") & "')" & vbNewLine
                                         sqlpnrsbase &= "And lieg_id Is null And obj_id Is null "
                                         Dim dt_VirtuellePersonDataBase As DataTable = Me.m_datasource.RunQuery(sqlpnrsbase)
 
@@ -452,7 +441,7 @@ Public Class FneueRechtsregisterZuweisung100
                                             'Neu nur reale Personen bei Übernahme
                                             Dim objRealeS As New HashSet(Of String)
                                             Dim real_ver As String = ""
-                                            For Each sValueneu As String In sValue.ToString().Split(";")
+                                            For Each sValueneu As String In sValue.Split(";")
                                                 If Not sValueneu = String.Empty Then
                                                     Call TORTERIO.BLL.FMPersonVirtuelle.GetZuweisungRealePersonen(Me.m_datasource, sValueneu, True, 1, objRealeS)
                                                 End If
@@ -470,40 +459,40 @@ Public Class FneueRechtsregisterZuweisung100
                                 sValue = sValue.TrimEnd(";")
                             End If
 
-                            If Not verfok = String.Empty Then
+                            If Not neueVerantwortung = String.Empty Then
 
                                 'Abfragen ob bereits vorhanden doppelten Namen abfragen
-                                For Each Value As String In sValue.ToString.Split(";")
+                                For Each Value As String In sValue.Split(";")
                                     If Not Value = String.Empty Then
-                                        If verfok.Contains(Value) Then
+                                        If neueVerantwortung.Contains(Value) Then
                                             'Verantwortung bereits vorhanden
                                         Else
-                                            verfok += ";" & Value
+                                            neueVerantwortung += ";" & Value
                                         End If
                                     End If
                                 Next
                             Else
-                                verfok = sValue
+                                neueVerantwortung = sValue
                             End If
                         End If
                     Next
                     ' The merged list replaces the item's persons. Entries are joined with ";"
                     ' without a trailing one, and the list stays empty when no entry was given.
-                    objCatalog.Verantwortung = verfok
+                    objCatalog.Verantwortung = neueVerantwortung
 
-                    For Each sValue As String In objCatalog.Bearbeiter.ToString.Split(";")
+                    For Each sValue As String In objCatalog.Bearbeiter.Split(";")
                         If Not sValue = String.Empty Then
-                            sqliegpunkte = "Select * From t_fms_person where pnr='" & sValue.ToString().Replace(";", "").Replace("'", "''") & "'"
+                            sqlPerson = "Select * From t_fms_person where pnr='" & sValue.Replace(";", "").Replace("'", "''") & "'"
 
-                            Dim arraydata As DataTable = Me.m_datasource.RunQuery(sqliegpunkte)
-                            If (arraydata.Rows.Count > 0) Then
+                            Dim dtPerson As DataTable = Me.m_datasource.RunQuery(sqlPerson)
+                            If (dtPerson.Rows.Count > 0) Then
                                 Dim sqlpnrs As String = ""
 
                                 'Einfügen virutalle Personen automatik beim Anlegen mit spezieller id Vorrang
                                 Dim dt_GewaehlteVirtuellePersonData As DataTable = Nothing
                                 If (Me.m_rkvID.Length > 6) Then
-                                    sqlpnrs = "select   dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.ToString().Replace(";", "").Replace("'", "''") & "')" & vbNewLine
-                                    sqlpnrs &= "And lieg_id='" & Me.m_rkvID.ToString().Substring(0, 6).Replace("'", "''") & "' and obj_id = '" & Me.m_rkvID.ToString().Substring(7, 3).Replace("'", "''") & "'"
+                                    sqlpnrs = "select   dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.Replace(";", "").Replace("'", "''") & "')" & vbNewLine
+                                    sqlpnrs &= "And lieg_id='" & Me.m_rkvID.Substring(0, 6).Replace("'", "''") & "' and obj_id = '" & Me.m_rkvID.Substring(7, 3).Replace("'", "''") & "'"
                                     dt_GewaehlteVirtuellePersonData = Me.m_datasource.RunQuery(sqlpnrs)
                                 End If
 
@@ -511,14 +500,14 @@ Public Class FneueRechtsregisterZuweisung100
                                     sValue = dt_GewaehlteVirtuellePersonData.Rows(0)("PNR")
                                 Else
 
-                                    sqlpnrs = "select  dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.ToString().Replace(";", "").Replace("'", "''") & "')" & vbNewLine
-                                    sqlpnrs &= "And lieg_id='" & Strings.Left(Me.m_rkvID.ToString(), 6).Replace("'", "''") & "' and obj_id is null"
+                                    sqlpnrs = "select  dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.Replace(";", "").Replace("'", "''") & "')" & vbNewLine
+                                    sqlpnrs &= "And lieg_id='" & Strings.Left(Me.m_rkvID, 6).Replace("'", "''") & "' and obj_id is null"
                                     Dim dt_VirtuellePersonData As DataTable = Me.m_datasource.RunQuery(sqlpnrs)
                                     If (dt_VirtuellePersonData.Rows.Count > 0) AndAlso (dt_VirtuellePersonData.Rows(0)("PNR") <> String.Empty) Then
                                         sValue = dt_VirtuellePersonData.Rows(0)("PNR")
 
                                     Else
-                                        Dim sqlpnrsbase As String = "Select    dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.ToString().Replace(";", "").Replace("'", "''") & "')" & vbNewLine
+                                        Dim sqlpnrsbase As String = "Select    dbo.resolvePNRS(RefPNR,';') as pnr from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where kategorie in (select kategorie from T_FMS_PERSON_VIRTUELLE_AUTOMATISCHE_ANLAGE where refpnr = '" & sValue.Replace(";", "").Replace("'", "''") & "')" & vbNewLine
                                         sqlpnrsbase &= "And lieg_id Is null And obj_id Is null "
                                         Dim dt_VirtuellePersonDataBase As DataTable = Me.m_datasource.RunQuery(sqlpnrsbase)
 
@@ -530,7 +519,7 @@ Public Class FneueRechtsregisterZuweisung100
                                             'Neu nur reale Personen bei Übernahme
                                             Dim objRealeS As New HashSet(Of String)
                                             Dim real_ver As String = ""
-                                            For Each sValueneu As String In sValue.ToString().Split(";")
+                                            For Each sValueneu As String In sValue.Split(";")
                                                 If Not sValueneu = String.Empty Then
                                                     Call TORTERIO.BLL.FMPersonVirtuelle.GetZuweisungRealePersonen(Me.m_datasource, sValueneu, True, 1, objRealeS)
                                                 End If
@@ -548,27 +537,27 @@ Public Class FneueRechtsregisterZuweisung100
                             End If
                             sValue = sValue.TrimEnd(";")
 
-                            If Not verError = String.Empty Then
+                            If Not neueBearbeiter = String.Empty Then
 
                                 'Abfragen ob bereits vorhanden doppelten Namen abfragen
-                                For Each Value As String In sValue.ToString.Split(";")
+                                For Each Value As String In sValue.Split(";")
                                     If Not Value = String.Empty Then
-                                        If verError.Contains(Value) Then
+                                        If neueBearbeiter.Contains(Value) Then
                                             'Verantwortung bereits vorhanden
                                         Else
-                                            verError += ";" & Value
+                                            neueBearbeiter += ";" & Value
                                         End If
                                     End If
                                 Next
                             Else
-                                verError = sValue
+                                neueBearbeiter = sValue
                             End If
                         End If
 
                     Next
                     ' Bearbeiter is merged the same way as Verantwortung and replaces the item's
                     ' value.
-                    objCatalog.Bearbeiter = verError
+                    objCatalog.Bearbeiter = neueBearbeiter
 
                     ' Writes the resolved persons back for this item, with m_uid as the editing
                     ' user.
