@@ -1,4 +1,4 @@
-''' <summary>Issue 7: the administration menu (Verwaltung) of UwmMain, clicked as the host loads the plug-in.</summary>
+''' <summary>The administration menu (Verwaltung) of UwmMain, clicked as the host loads the plug-in.</summary>
 <Collection("UI")>
 Public Class AdminMenuTests
     ''' <summary>Ticks a row of the site list in its check column, as a user clicks it.</summary>

@@ -1,4 +1,4 @@
-''' <summary>Issue 3: a site's catalogs and registers, and the register definitions (ucCatalogs).</summary>
+''' <summary>A site's catalogs and registers, and the register definitions (ucCatalogs).</summary>
 <Collection("UI")>
 Public Class CatalogsViewTests
     Private Shared Function OpenedView(ByVal uwm As GarlaRen.UwmMain) As GarlaRen.ucCatalogs

@@ -1,7 +1,7 @@
 Imports TORTERIO.BLL
 
 ''' <summary>
-''' Issues 5 and 6: the WinForms dialogs that the WPF catalog and register editors open, each opened with the
+''' The WinForms dialogs that the WPF catalog and register editors open, each opened with the
 ''' arguments its WPF caller passes (CatalogGrid, CatalogRightsGrid), after the host has started the plug-in.
 ''' </summary>
 <Collection("UI")>

@@ -1,4 +1,4 @@
-''' <summary>Issue 2: the plug-in loads in the host stand-in and shows its site list.</summary>
+''' <summary>The plug-in loads in the host stand-in and shows its site list.</summary>
 <Collection("UI")>
 Public Class MainListTests
     Private Shared Function Ids(ByVal uwm As GarlaRen.UwmMain) As List(Of String)

@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-''' <summary>Issue 4: creating, copying and preparing registers, through the dialogs that ucCatalogs opens.</summary>
+''' <summary>Creating, copying and preparing registers, through the dialogs that ucCatalogs opens.</summary>
 <Collection("UI")>
 Public Class RegisterCreationTests
     Private Const Def10 As String = "Rechtsregister Abfall"

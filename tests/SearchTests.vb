@@ -1,7 +1,7 @@
 Imports TORTERIO.RKVView
 Imports TORTERIO.Search
 
-''' <summary>Issue 9: the plug-in's search provider, as UwmMain registers it with the host's search.</summary>
+''' <summary>The plug-in's search provider, as UwmMain registers it with the host's search.</summary>
 <Collection("UI")>
 Public Class SearchTests
     Private Shared Function Ids(ByVal form As Host.HostForm, ByVal name As String, ByVal value As Object) As List(Of Integer)

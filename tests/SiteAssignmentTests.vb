@@ -1,6 +1,6 @@
 Imports GarlaRen
 
-''' <summary>Issue 8: a site's assignment of register definition items (FZuwLieg, FZuwLiegObjekttyp) from the main list.</summary>
+''' <summary>A site's assignment of register definition items (FZuwLieg, FZuwLiegObjekttyp) from the main list.</summary>
 <Collection("UI")>
 Public Class SiteAssignmentTests
     ''' <summary>Clicks the assignment cell of a site in the main list; returns the assignment window it shows.</summary>
