@@ -97,7 +97,7 @@ Public Class FZuwLiegObjekttyp
             If cmdSave.Enabled Then
                 If MsgBox("Daten wurden noch nicht gespeichert" & vbNewLine & "Wollen Sie vor dem Schließen speichern?", vbQuestion + vbYesNo) = vbYes Then
                     ' Save reports its own errors, so the dialog closes even when saving failed.
-                    cmdSave_Click(e, Nothing)
+                    cmdSave_Click(sender, e)
                     Me.Close()
                 Else
                     Me.Close()
