@@ -278,7 +278,4 @@ Partial Public Class UwmMain
 
     End Sub
 
-
-
-
 End Class

@@ -2,7 +2,6 @@ Option Explicit On
 
 Imports TORTERIO.Parsers
 
-
 Public Class LiegIdParser
   Implements IParser
   Dim m_ErrorText As String
